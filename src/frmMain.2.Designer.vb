@@ -1,0 +1,49 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents GPS情報付きJPEGファイル読み込みToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 閉じるToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents 印刷ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStrip2 As ToolStrip
+    Friend WithEvents ToolStripLabel1 As ToolStripLabel
+    Friend WithEvents ComboBox As ToolStripComboBox
+    Friend WithEvents ToolStrip1 As ToolStrip
+    Friend WithEvents 終了ToolStripButton1 As ToolStripButton
+    Friend WithEvents サムネイル印刷ToolStripButton1 As ToolStripButton
+    Friend WithEvents 戻るToolStripButton1 As ToolStripButton
+    Friend WithEvents 進むToolStripButton1 As ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents 拡大ToolStripButton1 As ToolStripButton
+    Friend WithEvents 縮小ToolStripButton1 As ToolStripButton
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents サムネイル全選択ToolStripButton1 As ToolStripButton
+    Friend WithEvents サムネイル全解除ToolStripButton1 As ToolStripButton
+    Friend WithEvents btnRefresh As ToolStripButton
+    Friend WithEvents Split1 As SplitContainer
+    Friend WithEvents Split2 As SplitContainer
+    Friend WithEvents VScroll1 As VScrollBar
+    Friend WithEvents ListView2 As ListView
+    Friend WithEvents PicPanel As PictureBox
+    Friend WithEvents ListView1 As ListView
+    Friend WithEvents btnWindowSize As Button
+    Friend WithEvents btnExifCopy As Button
+    Friend WithEvents mnuThumbnailPopUp As ContextMenuStrip
+    Friend WithEvents ファイル名ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As ToolStripSeparator
+    Friend WithEvents 画像表示ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents 名前の変更ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents Exif撮影情報表示ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents 削除ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripSeparator
+    Friend WithEvents 印刷ToolStripMenuItem4 As ToolStripMenuItem
+    Friend WithEvents 撮影位置を表示ToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents GoogleEarthToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents GoogleMapToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents StatusStrip1 As StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel2 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel3 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel4 As ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel5 As ToolStripStatusLabel
+End Class

@@ -1,0 +1,51 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripStatusLabel6 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents mnuPopUp As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents コピーToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents フォルダツリー表示更新ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ヘルプToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents バージョン情報ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ホームページに移動ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ヘルプToolStripMenuItem2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents GPS情報検索ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GoogleEarthToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GoogleMapToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents 撮影位置図の作成ToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Split4 As System.Windows.Forms.SplitContainer
+    Friend WithEvents PanelMessage3 As System.Windows.Forms.Panel
+    Friend WithEvents lblMessage3 As System.Windows.Forms.Label
+    Friend WithEvents ListFavorite As System.Windows.Forms.ListView
+    Friend WithEvents mnuFavoriteList As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuFavoriteEdit0 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFavoriteEdit2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFavoriteEdit3 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem13 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFolderEdit As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuFolderPath As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRegFavorite As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFolderSetting As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FavoriteFolderOnOff As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents GPXデータの表示ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRefresh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuPerfectRefresh As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuFileFolderCut As ToolStripMenuItem
+    Friend WithEvents mnuFileFolderCopy As ToolStripMenuItem
+End Class
