@@ -225,7 +225,7 @@ Partial Public Class frmCatalogInfo
 
         FlagFormShown = False
 
-        If CatalogInfoCallFrom = enmCatalogInfoCallFrom.Ekran Then
+        If CatalogInfoCallFrom = CallFromWhere.From_Thumbnail Then
             CatalogFilePath = frmMain.PresentCatalogFilePath
             strFolderPath = mstrPath
         Else

@@ -30,7 +30,7 @@ Partial Public Class frmGoogleMap
 
     Private Async Sub Google_MapReturnBefore()
         ' Going back to the previous view is skipped in real-time mode.
-        If emKeisokuMode = enumKeisokuMode.emRealTime Then Return
+        If emKeisokuMode <> KeisokuMode.mm_None Then Return
         Try
             Await ExecuteScriptFunctionAsync("ReturnBefore")
         Catch

@@ -342,7 +342,7 @@ Partial Public Class frmGoogleMap
         strMapText = strMapText.Replace("m_Param", cPublicVar.GetDensiParam)
         strMapText = strMapText.Replace("m_Ext", cPublicVar.GetDensiExt)
 
-        If emKeisokuMode = KeisokuMode.mm_NoneKeisoku Then
+        If emKeisokuMode = KeisokuMode.mm_None Then
             strMapText = strMapText.Replace("マウスカーソル", String.Empty)
             strMapText = strMapText.Replace("Flag距離面積", "//")
         ElseIf emKeisokuMode = KeisokuMode.mm_KyoriKeisoku Then
@@ -430,7 +430,7 @@ Partial Public Class frmGoogleMap
                             strMapText = My.Resources.Resources.mapSpinMarkerOpenLayers
                         End If
 
-                        If emKeisokuMode = KeisokuMode.mm_NoneKeisoku Then
+                        If emKeisokuMode = KeisokuMode.mm_None Then
                             strMapText = strMapText.Replace("マウスカーソル", String.Empty)
 
                             strMapText = strMapText.Replace("Flag距離面積コメントアウト開始", "/*")
@@ -602,7 +602,7 @@ Partial Public Class frmGoogleMap
 
         '/***** 中心の赤十字を表示 *****/
         gpsLineLeftMargin = 10
-        If emKeisokuMode = KeisokuMode.mm_NoneKeisoku Then
+        If emKeisokuMode = KeisokuMode.mm_None Then
             If cPublicVar.m_FlagCenterCrossLineShow Then
                 strMapText = GetCrossLineText(centerIDO, centerKEIDO, directoryName, numbering + 100)
                 strResultText = strResultText & vbNewLine & strMapText
@@ -637,7 +637,7 @@ Partial Public Class frmGoogleMap
         End If
 
 
-        If emKeisokuMode = KeisokuMode.mm_NoneKeisoku Then
+        If emKeisokuMode = KeisokuMode.mm_None Then
             If cPublicVar.m_FlagCenterCrossLineShow = True Then
                 strMapText = strMapText.Replace("Flag距離面積なし", String.Empty)
                 strMapText = strMapText.Replace("緯度経度表示コメントアウト開始", String.Empty)

@@ -240,10 +240,10 @@ Partial Public Class frmGoogleMap
             DrawSelectedPicBackColor(MEMORY_DCNum)
             mDrawPicture.SetTextColor(MEMORY_DCNum, fonttextcolor)   '文字色白
             mDrawPicture.SetBkMode(MEMORY_DCNum, mDrawPicture.TRANSPARENT)
-            mDrawPicture.SetMapMode(MEMORY_DCNum, mDrawPicture.MM_TEXT)
+            mDrawPicture.SetMapMode(MEMORY_DCNum, mDrawPicture.MMETRIC.MM_TEXT)
             ' HALFTONE gives a smoother reduction in StretchBlt; Win32 requires SetBrushOrgEx
             ' after switching to HALFTONE, which the next line does.
-            mDrawPicture.SetStretchBltMode(MEMORY_DCNum, mDrawPicture.HALFTONE)
+            mDrawPicture.SetStretchBltMode(MEMORY_DCNum, StretchBltMode.STRETCH_HALFTONE)
             mDrawPicture.SetBrushOrgEx(MEMORY_DCNum, 0, 0, 0)
             For p = ThumbNailEndNum To lngEnd
                 ' Q is indexed by display position minus one, so p may run at most to UBound(Q) +

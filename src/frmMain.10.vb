@@ -498,7 +498,7 @@ Partial Public Class frmMain
         tmpTop = DT_CENTER
         Call SetTextColor(pHDC, TargetTextColor)
         Call SetBkMode(pHDC, TRANSPARENT)
-        Call SetMapMode(pHDC, MM_TEXT)
+        Call SetMapMode(pHDC, MMETRIC.MM_TEXT)
         ' DT_CALCRECT only measures the text. The height difference then centres it vertically: a
         ' 17 px label with 12 px text is offset by CInt(2.5) = 2.
         DrawTextExLong(pHDC, tmpString, tmpIndex, tmpRc1, DT_CALCRECT, Nothing)

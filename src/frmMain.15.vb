@@ -504,7 +504,7 @@ Partial Public Class frmMain
                         ファイル名ToolStripMenuItem.Text = tmpstr
 
                         '撮影位置を表示に制限を加えるコードを挿入2014/11/18
-                        撮影位置を表示ToolStripMenuItem.Enabled = cGPS.HasIDOKEIDOInfo(GetstrFilePath(0))
+                        撮影位置を表示ToolStripMenuItem.Enabled = cGPS.HasIDOKEIDOInfo(mDrawPicture.mstrPath & tmpstr)
                         Me.PicPanel.ContextMenuStrip = Me.mnuThumbnailPopUp
                 End Select
                 '１件選択の場合\

@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Windows.Forms.ComponentModel.Com2Interop
-Imports Interop.Shell32
+'Imports Interop.Shell32
 Imports Microsoft.VisualBasic.Devices
 Imports Newtonsoft.Json.Linq
 Imports Sky_eye.mDrawPicture
@@ -50,7 +50,7 @@ Partial Public Class frmMain
                 .biHeight = MyH
                 .biWidth = MyW
                 .biPlanes = 1
-                .biCompression = BI_RGB.BI_RGB
+                .biCompression = BI_RGB
             End With
 
             ' GetHbitmap creates a new GDI bitmap owned by this method, which is freed with

@@ -658,7 +658,7 @@ Partial Public Class frmMain
 
         yy = Year(dt)
         mm = Month(dt)
-        dd = Day(dt)
+        dd = DateAndTime.Day(dt)
 
         hh = Hour(dt)
         nn = Minute(dt)

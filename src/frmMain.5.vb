@@ -628,7 +628,7 @@ Next_i:
         Else
             ' When started from Photomaster, settings are not saved. Only the map window is
             ' closed, and any error from that is ignored.
-            If emDisplayTool = DisplayTool.GoogleMap Then
+            If emDisplayTool = DisplayTool.MM_Google_Map Then
                 Try
                     frmGoogleMap.Close()
                 Catch

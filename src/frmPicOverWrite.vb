@@ -61,7 +61,7 @@ Public Class frmPicOverWrite
         m_OverWriteReturnKind = EnumOverWriteReturnKind.MM_OverWrite
         Dim strDispFileName As String
         ' Any other value is handled as a folder.
-        If frmMain.emFileFolderOverWrite = EnumFileFolderOverWrite.EM_File Then
+        If frmMain.emFileFolderOverWrite = frmMain.EnumFileFolderOverWrite.MM_File Then
             strDispFileName = System.IO.Path.GetFileName(frmMain.emDestFileFolderPath)
             lblPath.Text = mDrawPicture.mstrPath & vbCrLf & "このフォルダには既に" & strDispFileName & "ファイルが存在します。"
             SrcFileSize.Text = "ファイルサイズ：" & Space(1) & frmMain.GetFileSize(frmMain.emSrcFileFolderPath).ToString & "KB"

@@ -12,7 +12,7 @@ Friend Class frmProgressBar
         ' the designer captions.
         FlagBreak = False
         Select Case emProgressBarFrom
-            Case ProgressBarFrom.mm_None
+            Case ProgressBarFrom.MM_PrintPreview
                 Me.Text = "印刷プレビュー準備中"
                 Label2.Text = "ページ"
             Case ProgressBarFrom.MM_GPSSearch

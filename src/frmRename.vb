@@ -21,7 +21,7 @@ Public Class frmRename
     '入力された新しい名前にスラッシュが入っていれば入力できないようにする
     Private Sub FolderNameText_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFileName.KeyPress
         Select Case e.KeyChar
-            Case ControlChars.Return
+            Case ControlChars.Cr
                 If OK.Enabled = True Then
                     OK.PerformClick()
                 End If
