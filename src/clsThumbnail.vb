@@ -4,7 +4,9 @@ Public Class clsThumbnail
 
 #Region "ShellInterop"
     Public Class ShellInterop
+#If WINDOWS_DLL Then
         Public Declare Auto Function SHGetDesktopFolder Lib "shell32.dll" Alias "SHGetDesktopFolder" (<Runtime.InteropServices.Out()> ByRef ppshf As IShellFolder) As Integer
+#End If
     End Class
 #End Region
 

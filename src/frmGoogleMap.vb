@@ -87,7 +87,9 @@ Partial Public Class frmGoogleMap
     ''' returns an HRESULT, where zero means success. The bounds are marshalled as four 32-bit
     ''' integers in the order of the Win32 RECT structure: left, top, right, bottom.
     ''' </summary>
+#If WINDOWS_DLL Then
     Private Declare Function OleDraw Lib "ole32.dll" (ByVal pUnk As IntPtr, ByVal dwAspect As Integer, ByVal hDCDraw As IntPtr, ByRef lprcBounds As Rectangle) As Integer
+#End If
 
     Private emKeisokuMode As KeisokuMode
     Private FlagSplitter As Boolean

@@ -204,6 +204,7 @@ Module mDrawPicture
 
     '共有関数定義
 
+#If WINDOWS_DLL Then
     Declare Function IsIDOKEIDOInfoExists Lib "View2.dll" Alias "HasExifIDOKEIDO" (ByVal FileSTR As String) As Integer
     Declare Function GetGPSIDOKEIDO Lib "View2.dll" Alias "GetGPSIDOKEIDOInfomation" (ByVal lpFileName As String, ByRef strIDOKEIDO As String) As Integer
     ''' <summary>
@@ -220,6 +221,7 @@ Module mDrawPicture
     '写真ファイルの整理＆写真データ選択項目　20110112UP 終了
 
     Declare Function JPGInfo Lib "View2.dll" Alias "GetPicInfo" (ByVal FileSTR As String, ByVal OffSet As Integer, ByVal Mode As Integer, ByRef Info As PictureInfo) As Integer
+#End If
     <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Pack:=1)> _
     Structure PictureInfo
         Dim left_Renamed As Integer                                       ' 4バイト
@@ -232,6 +234,7 @@ Module mDrawPicture
         Dim quality As Short        ' 2バイト true color などの情報
         Dim hInfo As Integer        ' 4バイト
     End Structure                   '全部で28バイト なんだけどAPI側が32バイト
+#If WINDOWS_DLL Then
     Declare Function GetExifInfo Lib "View2.dll" Alias "GetExifInfomation" (ByVal FileSTR As String, ByRef strExif As String) As Integer
     Declare Function GetJPEGFileInfo Lib "View2.dll" Alias "GetJPEGFileInfomation" (ByVal FileSTR As String, ByRef strJPEGFile As String) As Integer
 
@@ -242,11 +245,13 @@ Module mDrawPicture
     Declare Function DeleteCatalogThumbNail Lib "View2.dll" (ByVal lpFileName As String, ByVal CatalogFilePath As String) As Integer
 
     Declare Function GetCatalogInfo Lib "View2.dll" (ByVal buf As String, ByVal lpCatalogCallback As CatalogCallBackDelegate) As Integer
+#End If
     ''' <summary>
     ''' The callback receives the addresses of the file name and date strings as Integer. A delegate
     ''' handed to native code must stay referenced for as long as the DLL may call it.
     ''' </summary>
     Public Delegate Function CatalogCallBackDelegate(ByVal lpstrFileName As Integer, ByVal bW As Integer, ByVal bH As Integer, ByVal bitCount As Integer, ByVal lpstrDate As Integer, ByVal nSize As Integer) As Integer
+#If WINDOWS_DLL Then
     Declare Function CatalogFileReWrite Lib "View2.dll" (ByVal CatalogFilePath As String, ByVal strFolderPath As String) As Integer
     Declare Function GetCatalogThumbInfo Lib "View2.dll" (ByVal CatalogFilePath As String, ByRef ThumbNum As Integer, ByRef bW As Integer, ByRef bH As Integer) As Integer
     Declare Function SaveThumbnail Lib "View2.dll" (ByVal pszFileName As String, ByVal hDC As Integer, ByVal hBitmap As Integer, ByVal PicW As Integer, ByVal PicH As Integer, ByVal bitCount As Integer, ByVal bW As Integer, ByVal bH As Integer, ByVal Handle As Integer) As Integer
@@ -266,7 +271,9 @@ Module mDrawPicture
     Declare Function GetVer8LicenseVersion Lib "View2.dll" (ByVal srcPassWord As String, ByRef tmpLicenseVersion As cPublicVar.EnumLicenseVersion) As Boolean
     Declare Function SHGetSpecialFolderPath Lib "shell32" Alias "SHGetSpecialFolderPathA" (ByVal hwndOwner As Integer, ByRef lpszPath As String, ByVal nFolder As Integer, ByVal fCreate As Integer) As Integer
     Declare Function SetWindowPos Lib "user32" Alias "SetWindowPos" (ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Integer
+#End If
 #Region "Tiff操作関数"
+#If WINDOWS_DLL Then
     Declare Function MakeTiffhBitmap Lib "View3.dll" (ByVal FileName As String, ByRef hBitmap As Integer, ByVal page As Integer, ByRef Width As Integer, ByRef Height As Integer, ByRef bitCount As Integer, ByVal flags As Integer) As Integer
     Declare Function GetBitmapObject Lib "gdi32" Alias "GetObjectA" (ByVal hObject As Integer, ByVal nCount As Integer, ByRef lpObject As BitmapEx) As Integer
 
@@ -279,20 +286,25 @@ Module mDrawPicture
     Declare Function Rotate270 Lib "View3.dll" (ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
     Declare Function RotateAnyAngleEx Lib "View3.dll" Alias "RotateAnyAngle" (ByVal hBitmap As Integer, ByVal dAngle As Single, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
     Declare Function SaveAsTiff Lib "albumtif.dll" (ByVal FileName As String, ByVal hBitmap As Integer, ByVal Res As Integer, ByVal flags As Integer) As Integer
+#End If
 #End Region
 
 #Region "フォルダセレクト(ディレクトリーツリービュー)"
 
+#If WINDOWS_DLL Then
     Declare Function SetTreeViewlParamAndImage Lib "View3.dll" (ByVal hWnd As Integer, ByVal hParent As Integer, ByRef hChild As Integer, ByVal pidlfq As IntPtr, ByVal pidlrel As IntPtr, ByVal FlaglParam As Boolean, ByVal FlagImage As Boolean) As Integer
+#End If
 #End Region
 
 #Region "Exifへのデータ追加・削除"
 
+#If WINDOWS_DLL Then
     Declare Function AddExifGPS Lib "View2.dll" (ByVal srcFileSTR As String, ByVal outFileSTR As String, ByRef gpsdata As cGPS.GPSDATA) As Integer
     Declare Function RemoveExif Lib "View2.dll" (ByVal srcFileSTR As String, ByVal outFileSTR As String, ByVal IFDType As cGPS.IFD_TYPE) As Integer
     Declare Function DeleteExifBuffer Lib "View2.dll" () As Boolean
     Declare Function HasExifGPSInfo Lib "View2.dll" (ByVal FileSTR As String) As Integer
     Declare Function SetExifBuffer Lib "View2.dll" () As Boolean
+#End If
 #End Region
 
 #Region "表示選択項目追加(2013/01/08)"
@@ -312,6 +324,7 @@ Module mDrawPicture
     ''' The three CopyMemory overloads differ only in parameter types, so the argument types pick
     ''' the one that runs.
     ''' </summary>
+#If WINDOWS_DLL Then
     Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As Integer, ByVal hpvSource As Integer, ByVal cbCopy As Integer)
     Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (<Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal hpvDest As String, ByVal hpvSource As Integer, ByVal cbCopy As Integer)
     Public Declare Sub CopyMemory Lib "kernel32" Alias "RtlMoveMemory" (ByVal hpvDest As Integer, ByVal hpvSource As IntPtr, ByVal cbCopy As Integer)
@@ -358,6 +371,7 @@ Module mDrawPicture
     Public Declare Function SetBkColor Lib "gdi32" (ByVal hdc As Integer, ByVal crColor As Integer) As Integer
 
     Public Declare Function SetMapMode Lib "gdi32" (ByVal hdc As Integer, ByVal nMapMode As Integer) As Integer
+#End If
     Public Enum MMETRIC
         MM_TWIPS = 0
         MM_TEXT = 1
@@ -371,6 +385,7 @@ Module mDrawPicture
     End Enum
 
     'タイマー
+#If WINDOWS_DLL Then
     Public Declare Function CreateWaitableTimer Lib "kernel32" Alias "CreateWaitableTimerA" (ByVal lpSemaphoreAttributes As Integer, ByVal bManualReset As Integer, ByVal lpName As String) As Integer
     Public Declare Function OpenWaitableTimer Lib "kernel32" Alias "OpenWaitableTimerA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
     Public Declare Function SetWaitableTimer Lib "kernel32" (ByVal hTimer As Integer, ByVal lpDueTime As FILETIME, ByVal lPeriod As Integer, ByVal pfnCompletionRoutine As Integer, ByVal lpArgToCompletionRoutine As Integer, ByVal fResume As Integer) As Integer
@@ -404,6 +419,7 @@ Module mDrawPicture
     Public Declare Function PtInRect Lib "user32" (ByRef lpRect As RECTEx, ByVal X As Integer, ByVal Y As Integer) As Integer
 
     Public Declare Function SendMessageInt Lib "user32" Alias "SendMessageA" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Integer) As Integer
+#End If
 
     '定数の定義
     Public Const BFFM_SETSELECTIONW As Integer = &H467
@@ -431,9 +447,11 @@ Module mDrawPicture
     End Structure
 
     'Win32 APIの定義
+#If WINDOWS_DLL Then
     Public Declare Sub CoTaskMemFree Lib "ole32.dll" (ByVal pv_Renamed As Integer)
     Public Declare Function SendMessageUnicode Lib "user32" Alias "SendMessageW" (ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lParam As String) As Integer
     Public Declare Function SHBrowseForFolder Lib "shell32" Alias "SHBrowseForFolderW" (ByRef lpbi As BROWSEINFO) As Integer
+#End If
     Delegate Function VBSHBrowseCallbackProcDelegate(ByVal hwnd As Integer, ByVal uMsg As Integer, ByVal lParam As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lpData As String) As Integer
 #End Region
 

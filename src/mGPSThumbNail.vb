@@ -376,6 +376,7 @@ Module mGPSThumbNail
 #End Region
 
 #Region "【Declare定数宣言】"
+#If WINDOWS_DLL Then
     Private Declare Function RegQueryInfoKeyV3 Lib "advapi32.dll" Alias "RegQueryInfoKeyA" _
        (ByVal hKey As Integer, _
         ByVal lpClass As String, _
@@ -415,6 +416,7 @@ Module mGPSThumbNail
     '611番 Mapget Pro連動機能
     Public Declare Function ShellExecute Lib "shell32.dll" Alias "ShellExecuteW" (ByVal hwnd As Integer, <MarshalAs(UnmanagedType.LPWStr)> ByVal lpOperation As String, <MarshalAs(UnmanagedType.LPWStr)> ByVal lpFile As String, <MarshalAs(UnmanagedType.LPWStr)> ByVal lpParameters As String, <MarshalAs(UnmanagedType.LPWStr)> ByVal lpDirectory As String, ByVal nShowCmd As Integer) As Integer
     Public Declare Function ShellExecuteEX Lib "shell32.dll" Alias "ShellExecuteEx" (ByRef SEI As SHELLEXECUTEINFOEx) As Integer
+#End If
 
 
 #End Region

@@ -139,8 +139,10 @@ Module mListViewCompare
         ByVal wMsg As Integer,
         ByVal wParam As Integer,
         ByVal lParam As ListViewCompareProcDelegate) As Integer
+#If WINDOWS_DLL Then
     Private Declare Function lstrlenA Lib "kernel32" (ByRef lpString As Byte) As Integer
     Private Declare Sub MoveMemoryStr Lib "kernel32" Alias "RtlMoveMemory" (ByRef pDest As String, ByRef pSource As Byte, ByVal dwLength As Integer)
+#End If
 
 
 End Module

@@ -49,11 +49,13 @@ Module mPrintPreview
         Dim Param2 As Integer
     End Structure
 
+#If WINDOWS_DLL Then
     Public Declare Function OleCreatePictureIndirect Lib "olepro32.dll" (ByRef lpPictDesc As tagPICTDESC, ByRef riid As System.Guid, ByVal fPictureOwnsHandle As Integer, ByRef iPic As stdole.IPictureDisp) As Integer
     Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
     Public Declare Function GetDesktopWindow Lib "user32" () As Integer
     Public Declare Function GetDC Lib "user32.dll" (ByVal hwnd As IntPtr) As Integer
     Public Declare Function ReleaseDC Lib "user32.dll" (ByVal hwnd As Integer, ByVal hDC As Integer) As Integer
+#End If
 
     ' --- ビットマップ表示用変数 ---
     Public ExCopyPicture As stdole.IPictureDisp

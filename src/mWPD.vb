@@ -10,9 +10,11 @@ Module mWPD
     ''' <summary>
     ''' Looks up the program associated with a file; used below to locate magick.exe.
     ''' </summary>
+#If WINDOWS_DLL Then
     <DllImport("shell32.dll", EntryPoint:="FindExecutable")>
     Private Function FindExecutable(ByVal lpFile As String, ByVal lpDirectory As String, ByVal lpResult As StringBuilder) As Integer
     End Function
+#End If
 
     ''' <summary>
     ''' Separate from PortableDeviceObject.ObjectKind, which is the one WrapObject sets and callers
