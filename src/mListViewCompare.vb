@@ -129,6 +129,7 @@ Module mListViewCompare
     ''' </summary>
     Public Const SORT_DESCENDING As Integer = &H80000000
 
+#If WINDOWS_DLL Then
     Private Declare Function SendMessageLVITEM Lib "user32" Alias "SendMessageA" _
         (ByVal hwnd As Integer,
         ByVal wMsg As Integer,
@@ -139,7 +140,6 @@ Module mListViewCompare
         ByVal wMsg As Integer,
         ByVal wParam As Integer,
         ByVal lParam As ListViewCompareProcDelegate) As Integer
-#If WINDOWS_DLL Then
     Private Declare Function lstrlenA Lib "kernel32" (ByRef lpString As Byte) As Integer
     Private Declare Sub MoveMemoryStr Lib "kernel32" Alias "RtlMoveMemory" (ByRef pDest As String, ByRef pSource As Byte, ByVal dwLength As Integer)
 #End If
