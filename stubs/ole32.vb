@@ -3,16 +3,17 @@
 
 Partial Class frmGoogleMap
 
-    ' frmGoogleMap.vb:90
+    ' frmGoogleMap.vb:90 (not called)
     Private Shared Function OleDraw(ByVal pUnk As IntPtr, ByVal dwAspect As Integer, ByVal hDCDraw As IntPtr, ByRef lprcBounds As Rectangle) As Integer
-        Throw New NotImplementedException("OleDraw")
+        Return 0
     End Function
 End Class
 
 Partial Module mDrawPicture
 
     ' mDrawPicture.vb:434
+    ''' <summary>Frees an item ID list of SHBrowseForFolder (a handle of GdiHandles).</summary>
     Public Sub CoTaskMemFree(ByVal pv_Renamed As Integer)
-        Throw New NotImplementedException("CoTaskMemFree")
+        GdiHandles.RemoveHandle(pv_Renamed)
     End Sub
 End Module
