@@ -402,7 +402,7 @@ Friend Class ImageView
             End With
             ' objDX only supplies a screen-compatible DC. Its HDC is released in both the normal
             ' path and the exception path.
-            DC = objDX.GetHdc.ToInt32
+            DC = GdiHandles.HdcFromGraphics(objDX)
             SetTextColor(DC, cPublicVar.FromColor(System.Drawing.Color.Black)) '文字色を設定
             SetBkMode(DC, 1) 'モードを背景透過に設定
 
@@ -452,13 +452,13 @@ Friend Class ImageView
                 End If
             End If
             If DC <> 0 Then
-                objDX.ReleaseHdc(DC)
+                GdiHandles.ReleaseHdcOf(objDX, DC)
                 DC = 0
             End If
             objDX.Dispose()
         Catch ex As Exception
             If DC <> 0 Then
-                objDX.ReleaseHdc(DC)
+                GdiHandles.ReleaseHdcOf(objDX, DC)
             End If
             objDX.Dispose()
             hDIB = 0
@@ -598,9 +598,9 @@ Friend Class ImageView
         Dim bmpImage As Bitmap
         GetBppPallet(hBitmap, cBitPerPixel, HasPallet, hPalette)
         If hPalette <> 0 Then
-            bmpImage = System.Drawing.Image.FromHbitmap(hBitmap, hPalette)
+            bmpImage = GdiHandles.BitmapFromHBitmap(hBitmap)
         Else
-            bmpImage = System.Drawing.Image.FromHbitmap(hBitmap)
+            bmpImage = GdiHandles.BitmapFromHBitmap(hBitmap)
         End If
         FreePallet(hPalette)
         Return bmpImage
@@ -2427,7 +2427,7 @@ Friend Class ImageView
         RatioX = PictW / bW
         With Pict
 
-            x = g.GetHdc.ToInt32
+            x = GdiHandles.HdcFromGraphics(g)
 
             If hBitmap <> 0 Then
                 Dim TmpDC As Integer
@@ -2472,7 +2472,7 @@ Friend Class ImageView
 
             End If
 
-            g.ReleaseHdc(x)
+            GdiHandles.ReleaseHdcOf(g, x)
             x = 0
 
         End With
@@ -2534,14 +2534,14 @@ Friend Class ImageView
 
             PictBmp = New Bitmap(DestWidth, DestHeight)
             Dim g As Graphics = Graphics.FromImage(PictBmp)
-            hdc = g.GetHdc.ToInt32
+            hdc = GdiHandles.HdcFromGraphics(g)
             bmp = CreateCompatibleDC(hdc) 'デスクトップと互換性のあるメモリDCの作成
             SelectObject(bmp, hBitmap) 'リソースのビットマップの選択
             SetStretchBltMode(hdc, 4) 'イメージをスムーズにする設定
             SetBrushOrgEx(hdc, 0, 0, 0)
             Call StretchBlt(hdc, 0, 0, DestWidth, DestHeight, bmp, 0, 0, bW, bH, 13369376)
             DeleteDC(bmp)
-            g.ReleaseHdc(hdc)
+            GdiHandles.ReleaseHdcOf(g, hdc)
 
             My.Computer.Clipboard.Clear()
             My.Computer.Clipboard.SetImage(PictBmp)

@@ -109,7 +109,7 @@ Partial Public Class frmMain
 
                 TmpImage = New Bitmap(PicWidth, PicHeight)
                 g = Graphics.FromImage(TmpImage)
-                retDC = g.GetHdc  'デバイスコンテクスト取得
+                retDC = GdiHandles.HdcFromGraphics(g)  'デバイスコンテクスト取得
                 'メモリデバイスコンテキストに取得したDCを選択
 
                 'retに取得したDCを使用
@@ -129,7 +129,7 @@ Partial Public Class frmMain
                 ' ReleaseHdc must run before g is disposed and before TmpImage is handed to the
                 ' clipboard, because the Graphics stays locked while its HDC is out. Setting retDC
                 ' to 0 afterwards stops the Catch block from releasing it a second time.
-                g.ReleaseHdc(retDC)
+                GdiHandles.ReleaseHdcOf(g, retDC)
                 retDC = 0
                 g.Dispose()
                 g = Nothing
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                 ' already.
                 If g IsNot Nothing Then
                     If retDC <> 0 Then
-                        g.ReleaseHdc(retDC)
+                        GdiHandles.ReleaseHdcOf(g, retDC)
                     End If
                 End If
                 Me.Cursor = Cursors.Default

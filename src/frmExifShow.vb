@@ -366,7 +366,7 @@ Public Class frmExifShow
                 ExifPic.Image = strBmp
                 With Graphics.FromImage(strBmp)
                     '３．生成した dc から DeviceContextハンドルを取得する
-                    hDCDest = .GetHdc.ToInt32
+                    hDCDest = .HdcFromGraphics()
 
                     ' With no bitmap handle, the blank new bitmap is shown over the white
                     ' background.
@@ -401,7 +401,7 @@ Public Class frmExifShow
                     End If
 
                     'Graphicの後始末
-                    .ReleaseHdc(hDCDest)
+                    .ReleaseHdcOf(hDCDest)
                 End With
             End If
         End With

@@ -188,7 +188,7 @@ Partial Public Class frmGoogleMap
             ' The strip is drawn into a 32-bit DIB held by a memory DC and copied to the panel
             ' with one BitBlt at the end, so the panel never shows a half-drawn frame. While the
             ' HDC is held the Graphics cannot be used, so every exit path releases it.
-            DCDest = g.GetHdc()
+            DCDest = GdiHandles.HdcFromGraphics(g)
             BackColor = RGB(70, 70, 70)
             iWidth = Picpanel.ClientRectangle.Width
             iHeight = Picpanel.ClientRectangle.Height
@@ -205,7 +205,7 @@ Partial Public Class frmGoogleMap
             hdibDest = mDrawPicture.CreateDIBSection(DCDest, tmpBITMAPINFO, mDrawPicture.DIB_RGB_COLORS, bits, 0, 0)
             ' Release the HDC before leaving, otherwise the Graphics stays locked.
             If hdibDest = 0 Then
-                g.ReleaseHdc(DCDest)
+                GdiHandles.ReleaseHdcOf(g, DCDest)
                 DCDest = 0
                 Exit Sub
             End If
@@ -358,13 +358,13 @@ Partial Public Class frmGoogleMap
             mDrawPicture.DeleteDC(MEMORY_DCNum)
             mDrawPicture.DeleteObject(hdibDest)
 
-            g.ReleaseHdc(DCDest)
+            GdiHandles.ReleaseHdcOf(g, DCDest)
             DCDest = 0
         Catch
             ' A failure while drawing still releases the HDC so the panel's Graphics can be used
             ' again.
             If DCDest <> 0 Then
-                g.ReleaseHdc()
+                GdiHandles.ReleaseHdcOf(g, DCDest)
                 DCDest = 0
             End If
         End Try

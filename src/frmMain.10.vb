@@ -239,7 +239,7 @@ Partial Public Class frmMain
         Dim WorkI As Integer
         Dim blankIndex As Integer
         myZoomFactorY = g.DpiY / 72.0F
-        hDC = g.GetHdc
+        hDC = GdiHandles.HdcFromGraphics(g)
         MyBI.Initialize()
         With MyBI.bmiHeader
             .biSize = Marshal.SizeOf(MyBI.bmiHeader)
@@ -326,7 +326,7 @@ Partial Public Class frmMain
         SelectObject(hdcMemory, hBitMapOld)
         DeleteDC(hdcMemory)
         DeleteObject(hBitMap)
-        g.ReleaseHdc(hDC)
+        GdiHandles.ReleaseHdcOf(g, hDC)
     End Sub
 
     ''' <summary>
@@ -359,7 +359,7 @@ Partial Public Class frmMain
         End If
         With g
             Dim hDC As Integer
-            hDC = .GetHdc
+            hDC = .HdcFromGraphics()
             For i = 0 To intThumbKen - 1 + WorkI
                 totalIndex = i + m_PicRow * m_colConst
                 dx = i Mod m_colConst
@@ -384,7 +384,7 @@ Partial Public Class frmMain
                 End If
             Next i
             DrawThumbNailSelectedLine(hDC)
-            .ReleaseHdc(hDC)
+            .ReleaseHdcOf(hDC)
         End With
     End Sub
 

@@ -79,7 +79,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
         BMI.bmiHeader.biWidth = MyW         '幅
         BMI.bmiHeader.biPlanes = 1
         BMI.bmiHeader.biCompression = BI_RGB
-        DC = CInt(g.GetHdc())
+        DC = GdiHandles.HdcFromGraphics(g)
 
         With ListView2
             w = .Width
@@ -257,7 +257,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
             ' back from it.
             Call ClearListView(ListView2)
         End If
-        g.ReleaseHdc(DC)
+        GdiHandles.ReleaseHdcOf(g, DC)
         FolderSearch = True
         Me.Cursor = Cursors.Default
         Call HidelblConnecting()
@@ -315,7 +315,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
 
         If GetUbound(Q) >= 0 Then
             Dim g As Graphics = PicPanel.CreateGraphics
-            tmpThumbnailDC2 = CInt(g.GetHdc)
+            tmpThumbnailDC2 = GdiHandles.HdcFromGraphics(g)
             tmpTargetQIndex = Q(TargetDIndex)
             strTargetFile = strMyFile(TargetstrMyfileKen)
 
@@ -381,7 +381,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
                     ThumbBitmap(tmpTargetQIndex) = tmpTargetBitmap
                 End If
             End If
-            g.ReleaseHdc(tmpThumbnailDC2)
+            GdiHandles.ReleaseHdcOf(g, tmpThumbnailDC2)
             tmpThumbnailDC2 = Nothing
             g.Dispose()
         End If
@@ -619,7 +619,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
         'サムネイル処理
         emBitmapInfo = New mDrawPicture.BITMAPINFO
 
-        newBmp = CInt(Me.CreateGraphics.GetHdc)
+        newBmp = GdiHandles.HdcFromGraphics(Me.CreateGraphics)
 
         emBitmapInfo.Initialize()
         With emBitmapInfo

@@ -454,7 +454,7 @@ NextStep:
 
         ' This DC is released and graf disposed on every exit path, including the two early
         ' returns below.
-        GrDC1 = graf.GetHdc
+        GrDC1 = GdiHandles.HdcFromGraphics(graf)
         strMsg = "MS UI Gothic"
         Dim iFontSize As Integer = 9
         Dim iFontWeight As Integer = 400
@@ -536,7 +536,7 @@ NextStep:
                     End If
 
                     If Not GrDC1 = 0 Then
-                        Call graf.ReleaseHdc(CType(GrDC1, IntPtr))
+                        Call GdiHandles.ReleaseHdcOf(graf, GrDC1)
                         GrDC1 = 0
                         Call graf.Dispose()
                     End If
@@ -590,7 +590,7 @@ NextStep:
                     End If
 
                     If Not GrDC1 = 0 Then
-                        Call graf.ReleaseHdc(CType(GrDC1, IntPtr))
+                        Call GdiHandles.ReleaseHdcOf(graf, GrDC1)
                         GrDC1 = 0
                         Call graf.Dispose()
                     End If
@@ -639,7 +639,7 @@ NextLoop:
         End If
 
         If Not GrDC1 = 0 Then
-            Call graf.ReleaseHdc(CType(GrDC1, IntPtr))
+            Call GdiHandles.ReleaseHdcOf(graf, GrDC1)
             GrDC1 = 0
             Call graf.Dispose()
         End If

@@ -66,7 +66,7 @@ Partial Public Class frmMain
 
                         mygraphics = PicPanel.CreateGraphics
                         Try
-                            Myhdc = CInt(mygraphics.GetHdc)
+                            Myhdc = GdiHandles.HdcFromGraphics(mygraphics)
 
                             ' Any catalog file still open is closed first, so its handle is not
                             ' overwritten when emFileHandle is reused.
@@ -312,7 +312,7 @@ FunctionExit:
 
                         ' The HDC from GetHdc must be released before the Graphics object is
                         ' disposed. Myhdc is 0 when GetHdc was never reached.
-                        If Myhdc Then mygraphics.ReleaseHdc(Myhdc)
+                        If Myhdc Then GdiHandles.ReleaseHdcOf(mygraphics, Myhdc)
                         If Not mygraphics Is Nothing Then mygraphics.Dispose()
 
                         '環境の復帰

@@ -55,13 +55,13 @@ Partial Public Class frmMain
 
             ' GetHbitmap creates a new GDI bitmap owned by this method, which is freed with
             ' DeleteObject further down.
-            Dim SrchBitmap As Integer = My.Resources.image32x32.ToBitmap().GetHbitmap()
+            Dim SrchBitmap As Integer = GdiHandles.HBitmapFromBitmap(My.Resources.image32x32.ToBitmap())
             If SrchBitmap = 0 Then
                 g.Dispose()
                 Exit Sub
             End If
 
-            Dim dc As Integer = g.GetHdc()
+            Dim dc As Integer = GdiHandles.HdcFromGraphics(g)
             Dim srcDC As Integer = CreateCompatibleDC(dc)
             ' The DC's original bitmap is kept so it can be selected back before DeleteDC.
             Dim backup As Integer = SelectObject(srcDC, SrchBitmap)
@@ -120,7 +120,7 @@ Partial Public Class frmMain
             DeleteObject(SrchBitmap)
 
             ' The HDC must be released before the Graphics object is used or disposed again.
-            g.ReleaseHdc(dc)
+            GdiHandles.ReleaseHdcOf(g, dc)
             dc = 0
         Catch ex As Exception
         End Try

@@ -124,7 +124,7 @@ Partial Public Class frmMain
         lineDx = 1
         lineDy = 1
 
-        hScreenDC = CType(g2.GetHdc(), Integer)
+        hScreenDC = GdiHandles.HdcFromGraphics(g2)
         hDC = CreateCompatibleDC(hScreenDC)
 
         tmphDC = SelectObject(hDC, hBitmap)
@@ -147,7 +147,7 @@ Partial Public Class frmMain
         SelectObject(hDC, tmphDC)
         DeleteDC(hDC)
 
-        g2.ReleaseHdc(CType(hScreenDC, System.IntPtr))
+        GdiHandles.ReleaseHdcOf(g2, hScreenDC)
         g2.Dispose()
 
         If strSaveFolderPath.Substring(strSaveFolderPath.Length - 1, 1) <> strPathSeparatorChar Then
@@ -437,13 +437,13 @@ Next_i:
             Case PixelFormat.Format48bppRgb
                 ' 48 and 64 bpp images go straight to GetHbitmap and return here. Every other
                 ' format passes thumb on to GetDrawPichBitmap.
-                Dim hBitmap As Integer = thumb.GetHbitmap()
+                Dim hBitmap As Integer = GdiHandles.HBitmapFromBitmap(thumb)
                 thumb.Dispose()
                 thumb = Nothing
                 bitCount = 48
                 Return hBitmap
             Case PixelFormat.Format64bppArgb
-                Dim hBitmap As Integer = thumb.GetHbitmap()
+                Dim hBitmap As Integer = GdiHandles.HBitmapFromBitmap(thumb)
                 thumb.Dispose()
                 thumb = Nothing
                 bitCount = 64

@@ -167,7 +167,7 @@ Partial Class frmMain
         ' GetHbitmap creates a separate GDI handle, so the managed Bitmap can be disposed at once
         ' while the handle stays valid until freed with DeleteObject.
         Dim bmTmp As Bitmap = My.Resources.gps.ToBitmap
-        hGPSMarkerBitmap = bmTmp.GetHbitmap
+        hGPSMarkerBitmap = GdiHandles.HBitmapFromBitmap(bmTmp)
 
         bmTmp.Dispose()
 

@@ -330,7 +330,7 @@ Partial Public Class frmMain
 
         m_PicRow = PicRow
         Oldm_PicRow = PicRow
-        Dim lngHdc As Integer = g.GetHdc
+        Dim lngHdc As Integer = GdiHandles.HdcFromGraphics(g)
         Dim fBrush As Integer
         Dim rBrush As Integer
         Dim myRC As mPrintPreview.RECTEx
@@ -354,7 +354,7 @@ Partial Public Class frmMain
         ' the Graphics is disposed.
         mDrawPicture.SelectObject(lngHdc, rBrush)
         mDrawPicture.DeleteObject(fBrush)
-        g.ReleaseHdc(lngHdc)
+        GdiHandles.ReleaseHdcOf(g, lngHdc)
         g.Dispose()
     End Sub
     Private Sub btnWindowSize_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWindowSize.Click

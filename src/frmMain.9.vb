@@ -221,7 +221,7 @@ Partial Public Class frmMain
 
             ' Every GetHdc must be matched by ReleaseHdc, both here after the loop and in the
             ' Catch. The Catch releases only when mhDC is nonzero.
-            mhDC = g.GetHdc
+            mhDC = GdiHandles.HdcFromGraphics(g)
 
             Dim yC As Integer
 
@@ -336,7 +336,7 @@ Partial Public Class frmMain
 
             Next FolderNameIndex
 
-            g.ReleaseHdc(mhDC)
+            GdiHandles.ReleaseHdcOf(g, mhDC)
             mhDC = 0
             'mhDCをゼロに戻しておかないと、次の PicPanel_Paint用の mhDC = g.GetHdc でエラーになる
             '原因はたぶん g.ReleaseHdc(mhDC)したあと、PicPanel_Paint呼ばれるけどダブルバッファリングの関係で
@@ -358,7 +358,7 @@ Partial Public Class frmMain
         Catch ex As Exception
 
             If mhDC <> 0 Then
-                g.ReleaseHdc(mhDC)
+                GdiHandles.ReleaseHdcOf(g, mhDC)
             End If
 
             Cursor = Cursors.Default

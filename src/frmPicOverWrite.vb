@@ -35,9 +35,9 @@ Public Class frmPicOverWrite
             Dim gWindow As Graphics = Graphics.FromImage(imag)
             ' The icon is drawn through the bitmap's device context. ReleaseHdc must come before
             ' the bitmap is shown.
-            FileID = gWindow.GetHdc()
+            FileID = GdiHandles.HdcFromGraphics(gWindow)
             ShellDll.DrawIcon(FileID, 0, 0, SHFI.hIcon)
-            gWindow.ReleaseHdc(FileID)
+            GdiHandles.ReleaseHdcOf(gWindow, FileID)
             SrcPic.Image = imag
             '//Iconの解放
             ShellDll.DestroyIcon(SHFI.hIcon)
@@ -49,9 +49,9 @@ Public Class frmPicOverWrite
         If SHFI.hIcon <> IntPtr.Zero Then
             Dim imag As New Bitmap(DestPic.Width, DestPic.Height)
             Dim gWindow As Graphics = Graphics.FromImage(imag)
-            FileID = gWindow.GetHdc()
+            FileID = GdiHandles.HdcFromGraphics(gWindow)
             ShellDll.DrawIcon(FileID, 0, 0, SHFI.hIcon)
-            gWindow.ReleaseHdc(FileID)
+            GdiHandles.ReleaseHdcOf(gWindow, FileID)
             DestPic.Image = imag
             '//Iconの解放
             ShellDll.DestroyIcon(SHFI.hIcon)

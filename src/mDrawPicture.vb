@@ -927,7 +927,7 @@ Module mDrawPicture
         Dim myPicbox As Graphics = frmMain.PicPanel.CreateGraphics()
         ' The panel's DC serves only as the reference for the compatible DCs and is released
         ' before returning.
-        Dim lhDC As Integer = myPicbox.GetHdc()
+        Dim lhDC As Integer = GdiHandles.HdcFromGraphics(myPicbox)
         '*****メモリデバイスコンテキストの作成*****
         '(1)メモリデバイスコンテキストをピクセル描画先と同じデバイスコンテキストで作成する
         '(2)メモリデバイスコンテキストに、読み込もうとしているビットマップのサイズで、
@@ -1014,7 +1014,7 @@ Module mDrawPicture
         'メモリデバイスコンテキストの後始末
         'アンロックしてビットマップオブジェクトを開放する
         'ピクセル描画用のメモリデバイスコンテキストを開放する
-        myPicbox.ReleaseHdc(lhDC)
+        GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
         myPicbox.Dispose()
 
         GethBitmapEx = DibHandle
@@ -1036,7 +1036,7 @@ Module mDrawPicture
             Else
                 lngColor = cPublicVar.m_RGBOuterColor
             End If
-            Dim lhDC As Integer = myPicbox.GetHdc()
+            Dim lhDC As Integer = GdiHandles.HdcFromGraphics(myPicbox)
             Dim Rtn As Integer
             Dim bmpDC As Integer             'Memory DC
             Dim bmpInfo As BitmapEx
@@ -1073,7 +1073,7 @@ Module mDrawPicture
             SelectObject(bmpDC, hOrgPen)
             DeleteObject(hPen)
 
-            myPicbox.ReleaseHdc(lhDC)
+            GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             myPicbox.Dispose()
 
 
@@ -1524,7 +1524,7 @@ Module mDrawPicture
                         Exit Function
                     End If
                     Try
-                        hBitmap = CInt(bmp.GetHbitmap())
+                        hBitmap = GdiHandles.HBitmapFromBitmap(bmp)
                     Catch
                         bmp.Dispose()
                         DrawPic = -1
@@ -1736,13 +1736,13 @@ Module mDrawPicture
             ' 48- and 64-bit images skip the DIB conversion. The GDI+ handle is returned as is,
             ' with bitCount set to 48 or 64.
             Case Imaging.PixelFormat.Format48bppRgb
-                Dim hImage As Integer = CInt(bmp.GetHbitmap())
+                Dim hImage As Integer = GdiHandles.HBitmapFromBitmap(bmp)
                 bmp.Dispose()
                 bmp = Nothing
                 bitCount = &H30
                 Return hImage
             Case Imaging.PixelFormat.Format64bppArgb
-                Dim hImage As Integer = CInt(bmp.GetHbitmap())
+                Dim hImage As Integer = GdiHandles.HBitmapFromBitmap(bmp)
                 bmp.Dispose()
                 bmp = Nothing
                 bitCount = &H40
@@ -1764,7 +1764,7 @@ Module mDrawPicture
         Dim myPicbox As Graphics = frmMain.PicPanel.CreateGraphics()
         Dim InfoHead As BITMAPINFO
         Dim Ptr As Integer
-        Dim lhDC As Integer = myPicbox.GetHdc()
+        Dim lhDC As Integer = GdiHandles.HdcFromGraphics(myPicbox)
         Dim bmp1 As BitmapEx
         Dim bmpW As Integer
         Dim bmpH As Integer
@@ -1792,7 +1792,7 @@ Module mDrawPicture
         hDIBSection = CreateDIBSection(lhDC, InfoHead, DIB_RGB_COLORS, Ptr, Nothing, Nothing)
 
         If hDIBSection = 0 Then
-            myPicbox.ReleaseHdc(lhDC)
+            GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             lhDC = 0
             myPicbox.Dispose()
 
@@ -1813,7 +1813,7 @@ Module mDrawPicture
         SelectObject(hDCDib, hbmpNew)
         DeleteDC(hDCDib)
 
-        myPicbox.ReleaseHdc(lhDC)
+        GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
         myPicbox.Dispose()
 
         DeleteObject(hBitmap)
@@ -1869,7 +1869,7 @@ Module mDrawPicture
         Dim Ptr As Integer
         hDIBSection = 0
         Try
-            lhDC = myPicbox.GetHdc()
+            lhDC = GdiHandles.HdcFromGraphics(myPicbox)
             '色数の取得
             With InfoHead.bmiHeader
                 .biSize = System.Runtime.InteropServices.Marshal.SizeOf(InfoHead.bmiHeader)
@@ -1890,7 +1890,7 @@ Module mDrawPicture
             hDIBSection = CreateDIBSection(lhDC, InfoHead, DIB_RGB_COLORS, Ptr, Nothing, Nothing)
 
             If hDIBSection = 0 Then
-                myPicbox.ReleaseHdc(lhDC)
+                GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
                 lhDC = 0
                 myPicbox.Dispose()
                 Return Nothing
@@ -1906,12 +1906,12 @@ Module mDrawPicture
             ' Unlike the 1- and 4-bit path, no vertical flip happens before this copy. Row order
             ' is left to CopyMemoryUpSideDown, which receives the padded row length and the row
             ' count.
-            CopyMemoryUpSideDown(Ptr, bmpD.Scan0.ToInt32, lngWidth, bmp.Height)
+            CopyMemoryUpSideDown(Ptr, GdiHandles.HandleFromPointer(bmpD.Scan0), lngWidth, bmp.Height)
 
             bmp.UnlockBits(bmpD)
 
 
-            myPicbox.ReleaseHdc(lhDC)
+            GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             lhDC = 0
             myPicbox.Dispose()
 
@@ -1925,7 +1925,7 @@ Module mDrawPicture
             End If
         Catch
             If hDIBSection Then DeleteObject(hDIBSection)
-            If lhDC Then myPicbox.ReleaseHdc(lhDC)
+            If lhDC Then GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             Get24bpphBitmap = Nothing
         End Try
 
@@ -1958,7 +1958,7 @@ Module mDrawPicture
             '色が設定されている場合は、パレットに従って
             'DIBSectionを生成する
             If GetUbound(Pal.Entries) >= 0 Then
-                lhDC = myPicbox.GetHdc()
+                lhDC = GdiHandles.HdcFromGraphics(myPicbox)
                 With InfoHead.bmiHeader
                     .biSize = System.Runtime.InteropServices.Marshal.SizeOf(InfoHead.bmiHeader)
                     .biWidth = bmp.Width
@@ -1977,7 +1977,7 @@ Module mDrawPicture
                 hDIBSection = CreateDIBSection(lhDC, InfoHead, DIB_PAL_COLORS, Ptr, Nothing, Nothing)
 
                 If hDIBSection = 0 Then
-                    myPicbox.ReleaseHdc(lhDC)
+                    GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
                     lhDC = 0
                     myPicbox.Dispose()
 
@@ -1989,7 +1989,7 @@ Module mDrawPicture
                 '横幅(ピクセル) * カラービット数 ÷ 32 * 4 で計算する
                 lngWidth = CInt(Math.Floor(Math.Floor(CDec(bmp.Width * tmpBitCount + 31)) / 32L) * 4L)
                 bmpD = bmp.LockBits(New Rectangle(0, 0, bmp.Width, bmp.Height), Drawing.Imaging.ImageLockMode.ReadOnly, bmp.PixelFormat)
-                CopyMemoryUpSideDown(Ptr, bmpD.Scan0.ToInt32, lngWidth, bmp.Height)
+                CopyMemoryUpSideDown(Ptr, GdiHandles.HandleFromPointer(bmpD.Scan0), lngWidth, bmp.Height)
                 bmp.UnlockBits(bmpD)
 
                 ' The reserved byte of each RGBQUAD stays 0.
@@ -2013,19 +2013,19 @@ Module mDrawPicture
                 SelectObject(hMemDC, hBmp)
                 DeleteDC(hMemDC)
 
-                myPicbox.ReleaseHdc(lhDC)
+                GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
                 lhDC = 0
                 myPicbox.Dispose()
 
                 Get8bpphBitmap = hDIBSection
 
             Else        '色設定がない場合(PNGはあるだろうけど)はBITMAPでロード
-                Get8bpphBitmap = bmp.GetHbitmap().ToInt32
+                Get8bpphBitmap = GdiHandles.HBitmapFromBitmap(bmp)
             End If
         Catch
 
             If hDIBSection Then DeleteObject(hDIBSection)
-            If lhDC Then myPicbox.ReleaseHdc(lhDC)
+            If lhDC Then GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             Get8bpphBitmap = Nothing
         End Try
 
@@ -2056,7 +2056,7 @@ Module mDrawPicture
             '色が設定されている場合は、パレットに従って
             'DIBSectionを生成する
             If GetUbound(Pal.Entries) >= 0 Then
-                lhDC = myPicbox.GetHdc()
+                lhDC = GdiHandles.HdcFromGraphics(myPicbox)
                 With InfoHead.bmiHeader
                     .biSize = System.Runtime.InteropServices.Marshal.SizeOf(InfoHead.bmiHeader)
                     .biWidth = bmp.Width
@@ -2075,7 +2075,7 @@ Module mDrawPicture
                 hDIBSection = CreateDIBSection(lhDC, InfoHead, DIB_PAL_COLORS, Ptr, Nothing, Nothing)
 
                 If hDIBSection = 0 Then
-                    myPicbox.ReleaseHdc(lhDC)
+                    GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
                     lhDC = 0
                     myPicbox.Dispose()
 
@@ -2118,18 +2118,18 @@ Module mDrawPicture
                 SelectObject(hMemDC, hBmp)
                 DeleteDC(hMemDC)
 
-                myPicbox.ReleaseHdc(lhDC)
+                GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
                 lhDC = 0
                 myPicbox.Dispose()
 
                 GetWithPalletBitmap = hDIBSection
 
             Else        '色設定がない場合
-                GetWithPalletBitmap = bmp.GetHbitmap()
+                GetWithPalletBitmap = GdiHandles.HBitmapFromBitmap(bmp)
             End If
         Catch
             If hDIBSection Then DeleteObject(hDIBSection)
-            If lhDC Then myPicbox.ReleaseHdc(lhDC)
+            If lhDC Then GdiHandles.ReleaseHdcOf(myPicbox, lhDC)
             GetWithPalletBitmap = Nothing
         End Try
 

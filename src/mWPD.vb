@@ -425,7 +425,7 @@ Module mWPD
 
             ' GetHbitmap makes a separate GDI copy, so disposing bmp below leaves the handle
             ' valid.
-            picHandle = bmp.GetHbitmap()
+            picHandle = GdiHandles.HBitmapFromBitmap(bmp)
 
             GetBitmapObject(picHandle, Marshal.SizeOf(GetType(BitmapEx)), bm)
 

@@ -73,12 +73,14 @@ Public Module GdiHandles
     End Function
 
     ''' <summary>An HDC for drawing on a Graphics (in place of Graphics.GetHdc).</summary>
+    <Runtime.CompilerServices.Extension>
     Public Function HdcFromGraphics(ByVal g As Graphics) As Integer
         Return AddHandle(New DeviceContext With {.Target = g})
     End Function
 
     ''' <summary>Gives back an HDC from HdcFromGraphics (in place of Graphics.ReleaseHdc).</summary>
-    Public Sub ReleaseHdc(ByVal g As Graphics, ByVal hdc As Integer)
+    <Runtime.CompilerServices.Extension>
+    Public Sub ReleaseHdcOf(ByVal g As Graphics, ByVal hdc As Integer)
         Dim dc = TryCast(RemoveHandle(hdc), DeviceContext)
         If dc IsNot Nothing Then dc.Dispose()
     End Sub
