@@ -16,6 +16,7 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThrough()>
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = Global.Sky_eye.frmMain
+            Dim handle As IntPtr = Me.MainForm.Handle
         End Sub
     End Class
 End Namespace
