@@ -44,7 +44,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
         Dim lvitem As New LVITEM
         Dim psfParent As IShellFolder = Nothing, _
         psfFolder As IShellFolder = Nothing
-        Dim hr As Integer
+        Dim hr As Long
         Dim pfad As String '絶対パス
         Dim attr As SFGAO
         Dim penum As IEnumIDList = Nothing
@@ -186,7 +186,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
                                     'Lparam
                                     lvitem.iSubItem = 0
                                     lvitem.mask = LVIF_PARAM
-                                    lvitem.lParam = CInt(pidlCloneTmp)
+                                    lvitem.lParam = GdiHandles.AddHandle(pidlCloneTmp)
                                     ListView_SetItem(.Handle.ToInt32, lvitem)
 
                                     'フォルダー内フォルダの数を採集する

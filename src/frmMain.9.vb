@@ -588,7 +588,7 @@ Partial Public Class frmMain
                     m_Csh = New CShItem
 
                     m_Csh.PIDL = pidl
-                    m_Csh.PIDL = pidlRel
+                    m_Csh.relPIDL = pidlRel
                     m_Csh.Path = m_TreeViewRealNodePath
 
                 End If

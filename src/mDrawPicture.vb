@@ -587,7 +587,7 @@ Module mDrawPicture
                         strReturn = lstItem
                     End If
                     If mWPD.IsWPD(lstItem.Path) = False Then
-                        GetPicFileNumInFolder(CInt(lstItem.PIDL), FlagShowPicNum)
+                        GetPicFileNumInFolder(lstItem.PIDL, FlagShowPicNum)
                     End If
                 Next lstItem
             End If
@@ -598,7 +598,7 @@ Module mDrawPicture
 
     '関数名：GetPicFileNumInFolder
     '機能：指定されたフォルダーパス配下の写真・画像ファイルの数を返却する。
-    Function GetPicFileNumInFolder(ByVal pidl As Integer, ByVal FlagShowPicNum As Boolean) As Integer
+    Function GetPicFileNumInFolder(ByVal pidl As IntPtr, ByVal FlagShowPicNum As Boolean) As Integer
         ' Returns -1 when counting is switched off, for a zero PIDL, for a PIDL without a
         ' file-system path, for a missing folder, or on any exception such as access denied. Only
         ' files directly in the folder are counted.
@@ -615,7 +615,7 @@ Module mDrawPicture
             Dim strTmp As String
             Dim strExt As String
             If pidl <> 0 Then
-                strTmp = GetPathFromPIDL(CInt(pidl))
+                strTmp = GetPathFromPIDL(pidl)
                 If strTmp <> String.Empty Then
                     strTmp = mGPSThumbNail.gGetStrFromBuffer(strTmp)
                     If DirectoryExists(strTmp) = False Then
@@ -3244,12 +3244,12 @@ noexif:
 
     '関数名：GetPathFromPIDL
     'PIDLからパスを返却する
-    Public Function GetPathFromPIDL(ByVal pidl As Integer) As String
+    Public Function GetPathFromPIDL(ByVal pidl As IntPtr) As String
         ' SHGetPathFromIDList fails for PIDLs that are not file-system locations, and then
         ' String.Empty is returned.
         Dim strTmp As String
         strTmp = New String(vbNullChar, 520)
-        If SHGetPathFromIDList(pidl, strTmp) Then
+        If ShellDll.SHGetPathFromIDList(pidl, strTmp) Then
             GetPathFromPIDL = GetStrFromBufferA(strTmp)
         Else
             GetPathFromPIDL = String.Empty
@@ -3288,7 +3288,7 @@ noexif:
     End Function
     Public Function GetMyComputerVirtualFolderPath() As String
         Dim strdisplayname As String
-        Dim tmpPidl As Integer
+        Dim tmpPidl As IntPtr
 
         ShellDll.SHGetSpecialFolderLocation(0, 17, tmpPidl)     'マイコンピュータ
         ' The result is the TreeView path built by GetPIDLNames, not a file-system path.
@@ -3374,7 +3374,7 @@ noexif:
         isf = Nothing
         numItems = CShItem.PidlCount(pidlFQ)
 
-        relPidl = PointerOfInteger(attribs)
+        relPidl = IntPtr.Zero
         ShellDll.SHGetDesktopFolder(isf)
         Dim pidls() As IntPtr
         pidls = CShItem.DecomposePIDL(pidlFQ)

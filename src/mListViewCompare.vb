@@ -53,8 +53,8 @@ Module mListViewCompare
 
         '&H7FFFFFFFはintegerのMAX値。VB6.0ではLongの値。
         hr = m_isfParentFolder.CompareIDs(CType(lParamSort And &H7FFFFFFF, IntPtr),
-                                          CType(lParam1, IntPtr),
-                                          CType(lParam2, IntPtr))
+                                          CType(GdiHandles.GetHandleObject(lParam1), IntPtr),
+                                          CType(GdiHandles.GetHandleObject(lParam2), IntPtr))
         ' A success HRESULT carries the order in its low word as a signed value. Negating it
         ' reverses the order. A failure leaves iRet at 0, so the two items count as equal.
         If (hr >= 0) Then
