@@ -1294,7 +1294,7 @@ Module mDrawPicture
 
         ' The desktop folder is released right after parsing. isf1 refers to the same object and
         ' is not used again.
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(isf)
+        If System.Runtime.InteropServices.Marshal.IsComObject(isf) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(isf)
 
         ' Any non-zero HRESULT is treated as failure here, including positive success codes.
         If hr Then
