@@ -81,8 +81,8 @@ Public Class TV
         Do While penum.GetNext(1, rel, 0) = 0
             rels.Add(rel)
         Loop
-        ' The computer keeps its order (the user's folders, then the drives); folders go by name.
-        If parentItem.Path <> CShItem.MyComputerItem Then rels.Sort(Function(a, b) CShort(folder.CompareIDs(IntPtr.Zero, a, b) And &HFFFF))
+        ' The desktop and the computer keep their order (the computer first; the user's folders, then the drives); folders go by name.
+        If parentItem.Path <> CShItem.MyComputerItem AndAlso CShItem.PidlCount(parentItem.PIDL) > 0 Then rels.Sort(Function(a, b) BitConverter.ToInt16(BitConverter.GetBytes(folder.CompareIDs(IntPtr.Zero, a, b)), 0))
         For Each rel In rels
             Dim csi As CShItem = CShItem.FromPidl(CShItem.concatPidls(parentItem.PIDL, rel))
             mDrawPicture.FreePIDL(rel)
