@@ -50,17 +50,17 @@ Partial Public Class frmInstall
 
 			CallByName(ReturnFolder, "CopyHere", CallType.Method, objDownload, intPosition)
 			If Not ReturnFolder Is Nothing Then
-				Marshal.ReleaseComObject(ReturnFolder)
+				mDrawPicture.MRComObject(ReturnFolder)
 				ReturnFolder = Nothing
 			End If
 
 			If Not ReturnItem Is Nothing Then
-				Marshal.ReleaseComObject(ReturnItem)
+				mDrawPicture.MRComObject(ReturnItem)
 				ReturnItem = Nothing
 			End If
 
 			If Not objDownload Is Nothing Then
-				Marshal.ReleaseComObject(objDownload)
+				mDrawPicture.MRComObject(objDownload)
 				objDownload = Nothing
 			End If
 

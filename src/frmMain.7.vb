@@ -176,6 +176,7 @@ Partial Public Class frmMain
     ''' Every Win32_Printer whose name matches exactly is made the default through WMI.
     ''' </summary>
     Public Sub SetDefaultPrinter(ByVal printerName As String)
+        If printerName = New System.Drawing.Printing.PrinterSettings().PrinterName Then Exit Sub ' already the default (Mono has no WMI)
         Dim query As New System.Management.ManagementObjectSearcher("Select * from Win32_Printer")
         Dim printers As System.Management.ManagementObjectCollection = query.[Get]()
         Dim printer As System.Management.ManagementObject

@@ -323,10 +323,10 @@ Module mGPSThumbNail
 
     Public Function GetShell32NameSpace(folder As Object) As Shell32.Folder
         Dim StrProgID As String = "Shell.Application"
-        Dim Type As System.Type = System.Type.GetTypeFromProgID(StrProgID)
+        Dim Type As System.Type = CreateObject(StrProgID).GetType()
         Dim retval As Object = Activator.CreateInstance(Type)
         GetShell32NameSpace = CType(Type.InvokeMember("NameSpace", System.Reflection.BindingFlags.InvokeMethod, Nothing, retval, New Object() {folder}), Shell32.Folder)
-        Marshal.ReleaseComObject(retval)
+        mDrawPicture.MRComObject(retval)
     End Function
 
     ''' <summary>
