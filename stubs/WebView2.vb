@@ -2,7 +2,7 @@
 ' that frmGoogleMap shows its map page in. Its engine exists only on Windows, so this control runs no
 ' page: it shows the source of the page it is given as plain text in a read-only text box, raises the
 ' events the code waits for, answers every script with JSON null (a script that posts a message gets
-' a null message back), and answers Page.captureScreenshot with a PNG of the control as drawn.
+' a null message back), and answers Page.captureScreenshot with a PNG of the control as it is drawn.
 
 Imports System.ComponentModel
 Imports System.IO
@@ -108,7 +108,7 @@ Namespace Global.Microsoft.Web.WebView2.Core
         Public Function CallDevToolsProtocolMethodAsync(methodName As String, parametersAsJson As String) As Task(Of String)
             If methodName <> "Page.captureScreenshot" Then Return Task.FromResult("{}")
             Using bmp As New Bitmap(Math.Max(1, m_View.Width), Math.Max(1, m_View.Height))
-                m_View.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+                m_View.DrawPage(bmp)
                 Using ms As New MemoryStream
                     bmp.Save(ms, Imaging.ImageFormat.Png)
                     Return Task.FromResult("{""data"":""" & Convert.ToBase64String(ms.ToArray()) & """}")
@@ -126,7 +126,7 @@ Namespace Global.Microsoft.Web.WebView2.WinForms
         Implements ISupportInitialize
 
         Private ReadOnly m_Text As New TextBox With {.Multiline = True, .ReadOnly = True, .WordWrap = False,
-            .ScrollBars = ScrollBars.Both, .Dock = DockStyle.Fill, .BackColor = Color.White}
+            .ScrollBars = ScrollBars.Both, .BackColor = Color.White}
         Private ReadOnly m_Context As SynchronizationContext = SynchronizationContext.Current
 
         Public Sub New()
@@ -157,8 +157,24 @@ Namespace Global.Microsoft.Web.WebView2.WinForms
             Return CoreWebView2.ExecuteScriptAsync(script)
         End Function
 
+        Protected Overrides Sub OnLayout(levent As LayoutEventArgs)
+            MyBase.OnLayout(levent)
+            m_Text.Bounds = ClientRectangle
+        End Sub
+
         Friend Sub ShowPageText(text As String)
             m_Text.Text = text.Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf)
+        End Sub
+
+        ' The control as it is drawn: from the screen while it is shown, else through DrawToBitmap.
+        Friend Sub DrawPage(bmp As Bitmap)
+            If Visible AndAlso IsHandleCreated Then
+                Using g = Graphics.FromImage(bmp)
+                    g.CopyFromScreen(PointToScreen(Point.Empty), Point.Empty, bmp.Size)
+                End Using
+            Else
+                m_Text.DrawToBitmap(bmp, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            End If
         End Sub
 
         Friend Sub RaiseNavigationCompleted(e As Microsoft.Web.WebView2.Core.CoreWebView2NavigationCompletedEventArgs)
