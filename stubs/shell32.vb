@@ -12,8 +12,8 @@ Partial Class ShellInterop
     ' clsThumbnail.vb:7
     ''' <summary>There is no shell namespace with thumbnail extractors here: E_NOTIMPL.</summary>
     Public Shared Function SHGetDesktopFolder(<Runtime.InteropServices.Out()> ByRef ppshf As IShellFolder) As Integer
-        ppshf = Nothing
-        Return &H80004001
+        ppshf = New Shell32.ThumbnailShellFolder()
+        Return 0
     End Function
 End Class
 End Class
