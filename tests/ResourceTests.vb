@@ -6,7 +6,6 @@ Public Class ResourceTests
 
     ' Forms whose stand-in controls (browser, report) do not yet take BeginInit; their resources are
     ' still read below. Empty this list when those stand-ins are in.
-    Private Shared ReadOnly WaitForStandIns As String() = {"frmGoogleMap", "frmPreview"}
 
     ' Every form whose designer reads its embedded resources opens without a missing-resource error;
     ' the images, icons and image lists come back as the types the designers and My.Resources cast to.
@@ -21,7 +20,6 @@ Public Class ResourceTests
                 For Each entry As DictionaryEntry In New ResourceManager(t).GetResourceSet(Globalization.CultureInfo.InvariantCulture, True, True)
                     Assert.True(entry.Value IsNot Nothing OrElse CStr(entry.Key).EndsWith(".OcxState"), t.Name & " " & CStr(entry.Key))
                 Next
-                If WaitForStandIns.Contains(t.Name) Then Continue For
                 Using f As Form = CType(Activator.CreateInstance(t), Form)
                     If TypeOf f Is frmGPXSetting Then
                         Assert.Equal(9, CType(f, frmGPXSetting).ImageListPinMarker.Images.Count)
