@@ -12,6 +12,16 @@ Friend Module ImagingCommon
         Return TryCast(GdiHandles.GetHandleObject(hBitmap), Bitmap)
     End Function
 
+    ''' <summary>A 24-bit copy of bmp.</summary>
+    Friend Function Copy24(ByVal bmp As Image) As Bitmap
+        Dim copy As New Bitmap(bmp.Width, bmp.Height, Imaging.PixelFormat.Format24bppRgb)
+        If bmp.HorizontalResolution > 0 AndAlso bmp.VerticalResolution > 0 Then copy.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+        Using g As Graphics = Graphics.FromImage(copy)
+            g.DrawImageUnscaled(bmp, 0, 0)
+        End Using
+        Return copy
+    End Function
+
     Friend Function ToBitmap(ByVal img As IMagickImage(Of Byte)) As Bitmap
         Dim w As Integer = CInt(img.Width), h As Integer = CInt(img.Height)
         Dim px As Byte() = img.GetPixels().ToByteArray(PixelMapping.BGR)

@@ -239,7 +239,7 @@ Partial Module mDrawPicture
         Dim photo As String = Path.Combine(OpenCatalogFolder, lpFileName)
         If File.Exists(photo) AndAlso (e.DateText <> FileDate(photo) OrElse e.Size <> New FileInfo(photo).Length) Then Return -1
         Using ms As New MemoryStream(e.Png), b As New Bitmap(ms)
-            hBitmap = GdiHandles.AddHandle(b.Clone(New Rectangle(0, 0, b.Width, b.Height), Imaging.PixelFormat.Format24bppRgb))
+            hBitmap = GdiHandles.AddHandle(ImagingCommon.Copy24(b))
         End Using
         bW = e.Width
         bH = e.Height
@@ -454,7 +454,7 @@ Partial Module mDrawPicture
     Public Function AddExifGPS(ByVal srcFileSTR As String, ByVal outFileSTR As String, ByRef gpsdata As cGPS.GPSDATA) As Integer
         Try
             Dim exif As IExifProfile = If(ImagingCommon.ReadExif(srcFileSTR), New ExifProfile())
-            Dim R = Function(n As Integer, d As Integer) New Rational(CUInt(Math.Abs(n)), CUInt(If(d = 0, 1, d)))
+            Dim R = Function(n As Integer, d As Integer) New Rational(CUInt(Math.Abs(n)), CUInt(If(d = 0, 1, d)), False)
             With gpsdata
                 exif.SetValue(ExifTag.GPSVersionID, New Byte() {CByte(.version1), CByte(.version2), CByte(.version3), CByte(.version4)})
                 exif.SetValue(ExifTag.GPSLatitudeRef, ChrW(.piLatRef).ToString())

@@ -49,39 +49,33 @@ Partial Module mDrawPicture
         End Try
     End Function
 
+    ' The bitmap turned or flipped by Magick.NET (libgdiplus's RotateFlip is not safe beside it).
+    Private Function Transformed(ByVal bmp As Bitmap, ByVal how As Action(Of MagickImage)) As Bitmap
+        Using img As MagickImage = ImagingCommon.ToMagick(bmp)
+            img.BackgroundColor = MagickColors.White
+            how(img)
+            Return ImagingCommon.ToBitmap(img)
+        End Using
+    End Function
+
     ' In place: returns the same handle, or 0 when it is no bitmap.
-    Private Function FlipInPlace(ByVal hBitmap As Integer, ByVal how As RotateFlipType, ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
+    Private Function FlipInPlace(ByVal hBitmap As Integer, ByVal how As Action(Of MagickImage), ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
         Dim bmp As Bitmap = ImagingCommon.BitmapOf(hBitmap)
         If bmp Is Nothing Then Return 0
-        bmp.RotateFlip(how)
+        Using flipped As Bitmap = Transformed(bmp, how), g As Graphics = Graphics.FromImage(bmp)
+            g.CompositingMode = Drawing2D.CompositingMode.SourceCopy
+            g.DrawImage(flipped, 0, 0, bmp.Width, bmp.Height)
+        End Using
         iWidth = bmp.Width
         iHeight = bmp.Height
         Return hBitmap
     End Function
 
-    ' A new, turned bitmap (clockwise by the angle); the caller deletes the old one.
+    ' A new bitmap turned clockwise by the angle (corners white); the caller deletes the old one.
     Private Function Turned(ByVal hBitmap As Integer, ByVal angle As Single, ByRef iWidth As Integer, ByRef iHeight As Integer) As Integer
         Dim bmp As Bitmap = ImagingCommon.BitmapOf(hBitmap)
         If bmp Is Nothing Then Return 0
-        Dim a As Single = ((angle Mod 360) + 360) Mod 360
-        Dim result As Bitmap
-        If a Mod 90 = 0 Then
-            result = bmp.Clone(New Rectangle(0, 0, bmp.Width, bmp.Height), Imaging.PixelFormat.Format24bppRgb)
-            result.RotateFlip(CType(CInt(a) \ 90, RotateFlipType))
-        Else
-            Dim r As Double = a * Math.PI / 180
-            Dim w As Integer = CInt(Math.Ceiling(Math.Abs(bmp.Width * Math.Cos(r)) + Math.Abs(bmp.Height * Math.Sin(r))))
-            Dim h As Integer = CInt(Math.Ceiling(Math.Abs(bmp.Width * Math.Sin(r)) + Math.Abs(bmp.Height * Math.Cos(r))))
-            result = New Bitmap(w, h, Imaging.PixelFormat.Format24bppRgb)
-            Using g As Graphics = Graphics.FromImage(result)
-                g.Clear(Color.White)
-                g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-                g.TranslateTransform(w / 2.0F, h / 2.0F)
-                g.RotateTransform(a)
-                g.DrawImage(bmp, -bmp.Width / 2.0F, -bmp.Height / 2.0F, bmp.Width, bmp.Height)
-            End Using
-        End If
-        result.SetResolution(bmp.HorizontalResolution, bmp.VerticalResolution)
+        Dim result As Bitmap = Transformed(bmp, Sub(img) img.Rotate(angle))
         iWidth = result.Width
         iHeight = result.Height
         Return GdiHandles.AddHandle(result)
@@ -89,12 +83,12 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:275
     Public Function FlipHorizontal(ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
-        Return FlipInPlace(hBitmap, RotateFlipType.RotateNoneFlipX, iWidth, iHight)
+        Return FlipInPlace(hBitmap, Sub(img) img.Flop(), iWidth, iHight)
     End Function
 
     ' mDrawPicture.vb:276
     Public Function FlipVertical(ByVal hBitmap As Integer, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
-        Return FlipInPlace(hBitmap, RotateFlipType.RotateNoneFlipY, iWidth, iHight)
+        Return FlipInPlace(hBitmap, Sub(img) img.Flip(), iWidth, iHight)
     End Function
 
     ' mDrawPicture.vb:277
