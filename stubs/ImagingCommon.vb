@@ -272,6 +272,31 @@ Friend Module ImagingCommon
     End Function
 #End Region
 
+#Region "Loading Magick.NET's native part"
+    ' Magick.NET's native library carries its own GLib and Fontconfig, which clash with libgdiplus's
+    ' in one process. GDI+ is started first, so that its libraries bind to the system's copies; then
+    ' the native part is loaded with RTLD_DEEPBIND (and RTLD_LAZY), so that it keeps to its own, and
+    ' Magick.NET's later load of the same file gets this one. GDI+ is told where the system's font
+    ' configuration is, as Magick.NET's own points elsewhere.
+    <DllImport("libdl.so.2")>
+    Private Function dlopen(ByVal file As String, ByVal mode As Integer) As IntPtr
+    End Function
+
+    Private MagickNativeLoaded As Boolean
+
+    Friend Sub LoadMagickNative()
+        If MagickNativeLoaded Then Return
+        MagickNativeLoaded = True
+        Environment.SetEnvironmentVariable("FONTCONFIG_FILE", "/etc/fonts/fonts.conf")
+        Using bmp As New Bitmap(1, 1), g As Graphics = Graphics.FromImage(bmp)
+            g.DrawString("A", SystemFonts.DefaultFont, Brushes.Black, 0, 0)
+        End Using
+        Dim arch As String = If(RuntimeInformation.OSArchitecture = Architecture.Arm64, "arm64", "x64")
+        Dim file As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Magick.Native-Q8-" & arch & ".dll")
+        If IO.File.Exists(file) Then dlopen(file, 1 Or 8)
+    End Sub
+#End Region
+
 #Region "Memory below 2 GB"
     ' The program keeps addresses in Integer; on 64-bit Linux only a mapping asked for below 2 GB fits.
     <DllImport("libc", SetLastError:=True)>

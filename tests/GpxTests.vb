@@ -1,4 +1,5 @@
 Public Class GpxTests
+    Inherits ProgramTest
 
     Private Const Gpx11Text As String =
         "<?xml version=""1.0"" encoding=""UTF-8""?>" &

@@ -2,17 +2,10 @@ Imports ImageMagick
 
 ' The imaging stand-ins (stubs/View2.vb, View3.vb, albumtif.vb) through the program's own callers.
 Public Class ImagingTests
+    Inherits ProgramTest
     Implements IDisposable
 
     Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "imgtest" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
-
-    ' Magick.NET's native part carries its own GLib and Fontconfig: it must load before GDI+ starts
-    ' (else GLib aborts the process), and GDI+ then needs the system's font configuration named.
-    Shared Sub New()
-        Environment.SetEnvironmentVariable("FONTCONFIG_FILE", "/etc/fonts/fonts.conf")
-        Using New MagickImage(MagickColors.White, 1, 1)
-        End Using
-    End Sub
 
     Public Sub New()
         Directory.CreateDirectory(Folder)

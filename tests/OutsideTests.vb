@@ -1,6 +1,7 @@
 Imports System.IO.Compression
 
 Public Class OutsideTests
+    Inherits ProgramTest
 
     Private Shared Function NewTempFolder() As String
         Dim folder = Path.Combine(Path.GetTempPath(), "skyeye-outside-" & Guid.NewGuid().ToString("N"))

@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports System.Resources
 
 Public Class ResourceTests
+    Inherits ProgramTest
 
     ' Forms whose stand-in controls (browser, report) do not yet take BeginInit; their resources are
     ' still read below. Empty this list when those stand-ins are in.

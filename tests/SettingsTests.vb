@@ -1,6 +1,7 @@
 Imports System.Text
 
 Public Class SettingsTests
+    Inherits ProgramTest
 
     ' The settings folder lives under the application-data folder, which Mono takes from XDG_CONFIG_HOME.
     Private Shared Function UseTempSettingsFolder() As String

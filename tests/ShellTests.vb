@@ -2,6 +2,7 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 
 Public Class ShellTests
+    Inherits ProgramTest
 
     Private Shared Function Names(ByVal folder As ShellDll.IShellFolder, ByVal flags As ShellDll.SHCONTF) As List(Of String)
         Dim penum As ShellDll.IEnumIDList = Nothing

@@ -1,4 +1,5 @@
 Public Class ShiftJISTests
+    Inherits ProgramTest
 
     ' File names go into the Shift-JIS settings and selection files only when CP932 can hold them.
     <Fact>

@@ -3,6 +3,7 @@ Imports System.Runtime.Serialization
 Imports System.Xml.Linq
 
 Public Class TemplateTests
+    Inherits ProgramTest
 
     ' Google Earth: frmMain's KML writer joins PreText, Icon, PreFolder, PlaceMark and EndFolder,
     ' editing fixed lines of each; doc.kml must parse with one placemark per photo at its position.

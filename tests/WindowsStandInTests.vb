@@ -2,6 +2,7 @@ Imports System.Drawing.Imaging
 
 ' The program's own routines over the stand-ins for the Windows DLLs (stubs/).
 Public Class WindowsStandInTests
+    Inherits ProgramTest
 
     ' CopyhBitmap draws a bitmap into a new DIB section through CreateCompatibleDC, SelectObject,
     ' FillRect and BitBlt; the copy read back through the handle table holds the same pixels.

@@ -7,6 +7,7 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThrough()>
         Public Sub New()
             MyBase.New(Global.Microsoft.VisualBasic.ApplicationServices.AuthenticationMode.Windows)
+            Global.Sky_eye.ImagingCommon.LoadMagickNative()
             Me.IsSingleInstance = False
             Me.EnableVisualStyles = True
             Me.SaveMySettingsOnExit = True
