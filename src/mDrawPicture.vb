@@ -1,4 +1,4 @@
-Module mDrawPicture
+﻿Module mDrawPicture
 #Region "WINAPI定数"
     Public Const HWND_TOPMOST As Integer = -1
     Public Const HWND_TOP As Integer = 0
@@ -1341,7 +1341,8 @@ Module mDrawPicture
                 Exit Function
             End If
 
-            If sPath.Substring(sPath.Length - 1, 1) = strPathSeparatorChar Then
+            ' The root "/" keeps its separator (Windows' "C:\" keeps "C:").
+            If sPath.Length > 1 AndAlso sPath.Substring(sPath.Length - 1, 1) = strPathSeparatorChar Then
                 sPath = sPath.Substring(0, sPath.Length - 1)
             End If
 

@@ -83,6 +83,8 @@ Public Module GdiHandles
     Public Sub ReleaseHdcOf(ByVal g As Graphics, ByVal hdc As Integer)
         Dim dc = TryCast(RemoveHandle(hdc), DeviceContext)
         If dc IsNot Nothing Then dc.Dispose()
+        ' Under Mono a window's Graphics shows its drawing only once flushed (the callers keep it).
+        g.Flush()
     End Sub
 
     ''' <summary>An HBITMAP holding a copy of the bitmap (in place of Bitmap.GetHbitmap).</summary>
