@@ -1348,7 +1348,7 @@
 
             strHostName = String.Empty
             ' Anything that is not a bare host path is checked with FileSystem.DirectoryExists.
-            If Not (IsHostNetWorkDrivePath(sPath, strHostName)) Then
+            If sPath.Length < 3 OrElse Not (IsHostNetWorkDrivePath(sPath, strHostName)) Then
                 Try
                     DirectoryExists = My.Computer.FileSystem.DirectoryExists(sPath)
                 Catch
