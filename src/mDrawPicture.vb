@@ -1341,13 +1341,14 @@ Module mDrawPicture
                 Exit Function
             End If
 
-            If sPath.Substring(sPath.Length - 1, 1) = strPathSeparatorChar Then
+            ' The root "/" keeps its separator (Windows' "C:\" keeps "C:").
+            If sPath.Length > 1 AndAlso sPath.Substring(sPath.Length - 1, 1) = strPathSeparatorChar Then
                 sPath = sPath.Substring(0, sPath.Length - 1)
             End If
 
             strHostName = String.Empty
             ' Anything that is not a bare host path is checked with FileSystem.DirectoryExists.
-            If Not (IsHostNetWorkDrivePath(sPath, strHostName)) Then
+            If sPath.Length < 3 OrElse Not (IsHostNetWorkDrivePath(sPath, strHostName)) Then
                 Try
                     DirectoryExists = My.Computer.FileSystem.DirectoryExists(sPath)
                 Catch
