@@ -235,7 +235,7 @@ Friend Class frmRegFavorite
 	End Sub
 	
 	Private Sub cmdRef_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdRef.Click
-		Dim idlist As Integer
+		Dim idlist As IntPtr
 		Dim TmpPath As String
 		Dim targetdir As String
 		Dim targetdirSepTT As String

@@ -12,8 +12,8 @@ End Class
 Partial Module mDrawPicture
 
     ' mDrawPicture.vb:434
-    ''' <summary>Frees an item ID list of SHBrowseForFolder (a handle of GdiHandles).</summary>
-    Public Sub CoTaskMemFree(ByVal pv_Renamed As Integer)
-        GdiHandles.RemoveHandle(pv_Renamed)
+    ''' <summary>Frees the PIDL of SHBrowseForFolder.</summary>
+    Public Sub CoTaskMemFree(ByVal pv_Renamed As IntPtr)
+        Runtime.InteropServices.Marshal.FreeCoTaskMem(pv_Renamed)
     End Sub
 End Module

@@ -18,11 +18,6 @@ Partial Class ShellInterop
 End Class
 End Class
 
-' What an item ID list from SHBrowseForFolder stands for: the chosen folder.
-Friend Class FolderIDList
-    Public Path As String
-End Class
-
 Partial Module mDrawPicture
 
     ' mDrawPicture.vb:267
@@ -31,14 +26,6 @@ Partial Module mDrawPicture
         Dim p = Environment.GetFolderPath(CType(nFolder, Environment.SpecialFolder), If(fCreate <> 0, Environment.SpecialFolderOption.Create, Environment.SpecialFolderOption.None))
         If p = "" Then Return 0
         lpszPath = p & vbNullChar
-        Return 1
-    End Function
-
-    ' mDrawPicture.vb:319
-    Public Function SHGetPathFromIDList(ByVal pidl As Integer, ByRef lpszPath As String) As Integer
-        Dim f = TryCast(GdiHandles.GetHandleObject(pidl), FolderIDList)
-        If f Is Nothing Then Return 0
-        lpszPath = f.Path & vbNullChar
         Return 1
     End Function
 
@@ -119,17 +106,21 @@ Partial Module mDrawPicture
     ' mDrawPicture.vb:436
     ''' <summary>
     ''' The folder picker: FolderBrowserDialog, starting at the folder in lParam (what the callback
-    ''' would have selected). Returns an item ID list for SHGetPathFromIDList, or 0 when cancelled.
+    ''' would have selected). Returns the chosen folder's PIDL (CShItem's layout, freed with
+    ''' CoTaskMemFree), or zero when cancelled.
     ''' </summary>
-    Public Function SHBrowseForFolder(ByRef lpbi As BROWSEINFO) As Integer
+    Public Function SHBrowseForFolder(ByRef lpbi As BROWSEINFO) As IntPtr
         Using dlg As New FolderBrowserDialog
             dlg.Description = lpbi.lpszTitle
             dlg.ShowNewFolderButton = (lpbi.ulFlags And &H40) <> 0
             If lpbi.lParam IsNot Nothing Then dlg.SelectedPath = lpbi.lParam.TrimEnd(ControlChars.NullChar)
             Dim owner = Control.FromHandle(New IntPtr(lpbi.hwndOwner))
-            If dlg.ShowDialog(owner) <> DialogResult.OK Then Return 0
+            If dlg.ShowDialog(owner) <> DialogResult.OK Then Return IntPtr.Zero
             lpbi.pszDisplayName = Path.GetFileName(dlg.SelectedPath.TrimEnd(Path.DirectorySeparatorChar))
-            Return GdiHandles.AddHandle(New FolderIDList With {.Path = dlg.SelectedPath})
+            Dim desktop As ShellDll.IShellFolder = Nothing, pidl As IntPtr, eaten, attribs As Integer
+            ShellDll.SHGetDesktopFolder(desktop)
+            desktop.ParseDisplayName(0, IntPtr.Zero, dlg.SelectedPath, eaten, pidl, attribs)
+            Return pidl
         End Using
     End Function
 End Module
