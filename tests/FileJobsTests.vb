@@ -1,0 +1,150 @@
+Imports System.Reflection
+
+' The main window's file jobs (rename, copy / move with the overwrite dialog, new folder,
+' favourites) through the program's own forms and routines, on files the tests make.
+Public Class FileJobsTests
+    Inherits ProgramTest
+    Implements IDisposable
+
+    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "filejobs" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Messages As New List(Of String)
+    Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
+
+    Public Sub New()
+        Directory.CreateDirectory(Folder)
+        mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar
+        Closer.Start()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Closer.Dispose()
+        Directory.Delete(Folder, True)
+    End Sub
+
+    Private Pending As New Queue(Of String)
+
+    ' Answers every message box the code shows with Yes / OK and keeps its text; frmPicOverWrite
+    ' gets the next button of Pending.
+    Private Sub Closer_Tick(sender As Object, e As EventArgs) Handles Closer.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If TypeOf f Is frmPicOverWrite AndAlso f.Visible AndAlso Pending.Count > 0 Then
+                DirectCast(f.Controls.Find(Pending.Dequeue(), True)(0), Button).PerformClick()
+            End If
+            If f.GetType.Name.Contains("MessageBox") Then
+                Messages.Add(String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)) & f.Text)
+                f.DialogResult = If(f.AcceptButton IsNot Nothing AndAlso f.AcceptButton.DialogResult = DialogResult.OK, DialogResult.OK, DialogResult.Yes)
+            End If
+        Next
+    End Sub
+
+    Private Function MakeFile(ByVal name As String, ByVal text As String) As String
+        File.WriteAllText(Folder & name, text)
+        Return Folder & name
+    End Function
+
+    ' M13: frmRename refuses a name that another file has, then renames to a free one.
+    <Fact>
+    Public Sub Rename_RefusesAnExistingName_ThenRenames()
+        MakeFile("a.jpg", "a")
+        MakeFile("b.jpg", "b")
+        mDrawPicture.mstrPath = Folder
+        mDrawPicture.strMyFile = {"", "a.jpg"}
+        mDrawPicture.PicNumStorage = {0, 0}
+        Using dlg As New frmRename
+            dlg.Show()
+            dlg.txtFileName.Text = "b"
+            dlg.OK.PerformClick()
+            Assert.Single(Messages)
+            Assert.Equal("a", File.ReadAllText(Folder & "a.jpg"))
+            Assert.Equal("b", File.ReadAllText(Folder & "b.jpg"))
+            dlg.txtFileName.Text = "e"
+            dlg.OK.PerformClick()
+        End Using
+        Assert.False(File.Exists(Folder & "a.jpg"))
+        Assert.Equal("a", File.ReadAllText(Folder & "e.jpg"))
+        Assert.Equal("e.jpg", mDrawPicture.strMyFile(1))
+    End Sub
+
+    ' Paste and drop copy or move through FileCopyWithOverWrite, which asks frmPicOverWrite for each
+    ' clash until an "all" answer is given.
+    Private Sub CopyWithAnswers(ByVal sources() As String, ByVal target As String, ByVal effect As DragDropEffects, ByVal ParamArray answers() As String)
+        Pending = New Queue(Of String)(answers)
+        Dim files = {""}.Concat(sources).ToArray()
+        Dim m = GetType(frmMain).GetMethod("FileCopyWithOverWrite", BindingFlags.NonPublic Or BindingFlags.Instance)
+        m.Invoke(Sky_eye.My.MyProject.Forms.frmMain, {files, Nothing, Nothing, target, 0, effect})
+        Assert.Empty(Pending)
+    End Sub
+
+    ' M15 / M16: a file that clashes is kept (No) or overwritten; one without a clash is copied.
+    <Fact>
+    Public Sub Paste_AsksForEachClash_NoKeepsTheTarget_OverWriteReplacesIt()
+        Dim dest As String = Folder & "dest" & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dest)
+        File.WriteAllText(dest & "a.jpg", "old a")
+        File.WriteAllText(dest & "b.jpg", "old b")
+        CopyWithAnswers({MakeFile("a.jpg", "new a"), MakeFile("b.jpg", "new b"), MakeFile("c.jpg", "new c")}, dest, DragDropEffects.Copy, "btnNo", "btnOverWrite")
+        Assert.Equal("old a", File.ReadAllText(dest & "a.jpg"))
+        Assert.Equal("new b", File.ReadAllText(dest & "b.jpg"))
+        Assert.Equal("new c", File.ReadAllText(dest & "c.jpg"))
+        Assert.True(File.Exists(Folder & "c.jpg"))
+    End Sub
+
+    ' "All other name" is asked once and gives every clashing file a new name; a move takes the
+    ' sources away, where a copy leaves them.
+    <Fact>
+    Public Sub Drop_MoveWithAllOtherName_KeepsBothAndRemovesTheSources()
+        Dim dest As String = Folder & "dest" & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dest)
+        File.WriteAllText(dest & "a.jpg", "old a")
+        File.WriteAllText(dest & "b.jpg", "old b")
+        CopyWithAnswers({MakeFile("a.jpg", "new a"), MakeFile("b.jpg", "new b")}, dest, DragDropEffects.Move, "btnAllOtherName")
+        Assert.Equal(4, Directory.GetFiles(dest).Length)
+        Assert.Equal("old a", File.ReadAllText(dest & "a.jpg"))
+        Assert.Contains("new b", Directory.GetFiles(dest).Select(Function(f) File.ReadAllText(f)))
+        Assert.Empty(Directory.GetFiles(Folder))
+    End Sub
+
+    ' M17: frmMessage's new folder refuses an empty name (OK stays off) and one that exists.
+    <Fact>
+    Public Sub NewFolder_RefusesAnEmptyOrExistingName()
+        Directory.CreateDirectory(Folder & "old")
+        cPublicVar.m_FlagMessagefrm = cPublicVar.MessageFrom.mm_TV1MakeNewFolder
+        mDrawPicture.m_strNodePath = Folder
+        Using dlg As New frmMessage
+            dlg.Show()
+            dlg.txtFolderName.Text = ""
+            Assert.False(dlg.btnOK.Enabled)
+            dlg.txtFolderName.Text = "old"
+            dlg.btnOK.PerformClick()
+            Assert.True(dlg.Visible)
+        End Using
+        Assert.Single(Messages)
+        Assert.Single(Directory.GetDirectories(Folder))
+    End Sub
+
+    ' M18: frmRegFavorite, opened from frmFavoriteFolderEdit, adds the folder at the top of a copy of
+    ' the favourites for that form, up to twenty.
+    <Theory>
+    <InlineData(19, True)>
+    <InlineData(20, False)>
+    Public Sub RegFavorite_AddsAtTheTop_UpToTwenty(ByVal stored As Integer, ByVal added As Boolean)
+        Dim edit = Sky_eye.My.MyProject.Forms.frmFavoriteFolderEdit
+        edit.tmpRegName = Nothing
+        mDrawPicture.m_FavoriteintKen = stored
+        mDrawPicture.m_FavoriteRealPath = Enumerable.Range(0, stored).Select(Function(i) Folder & i & "/").ToArray()
+        mDrawPicture.m_FavoriteVirtualPath = Enumerable.Range(0, stored).Select(Function(i) "v" & i).ToArray()
+        mDrawPicture.m_FavoriteRegName = Enumerable.Range(0, stored).Select(Function(i) "n" & i).ToArray()
+        Directory.CreateDirectory(Folder & "new")
+        edit.FavoriteRegFolderPath = Folder & "new/"
+        edit.FavoriteRegFolderVirtualPath = "vnew"
+        Using dlg As New frmRegFavorite
+            dlg.Owner = edit
+            dlg.Show()
+            dlg.txtRegName.Text = "新しい"
+            dlg.btnOK.PerformClick()
+        End Using
+        Assert.Equal(If(added, DialogResult.OK, DialogResult.Cancel), mDrawPicture.m_ReturnDialog)
+        Assert.Equal(If(added, 0, 1), Messages.Count)
+        If added Then Assert.Equal({"新しい", "n0"}, edit.tmpRegName.Take(2)) : Assert.Equal(20, edit.tmpRegName.Length) Else Assert.Null(edit.tmpRegName)
+    End Sub
+End Class
