@@ -210,9 +210,12 @@ Module mGPSThumbNail
 
             ' Only the value count is requested, written through the address of numValues. Zero
             ' arguments ask for nothing.
+            ' The pointer of the stand-in points at a copy of numValues: the count is read back from it.
+            Dim pNumValues As Integer = mDrawPicture.PointerOfInteger(numValues)
             retval = RegQueryInfoKeyV3(hKey, vbNullString, 0, 0, 0, 0, _
-                                 0, mDrawPicture.PointerOfInteger(numValues), _
+                                 0, pNumValues, _
                                 0, 0, 0, 0)
+            numValues = Marshal.ReadInt32(New IntPtr(pNumValues))
 
             cbData = 256
 

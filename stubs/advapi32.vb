@@ -18,12 +18,11 @@ Partial Module mGPSThumbNail
     End Function
 
     ' mGPSThumbNail.vb:379
-    ''' <summary>Of what is asked, the value count (lpcValues, an address of GdiHandles) is given.</summary>
+    ''' <summary>Of what is asked, the value count (lpcValues, an address as View2's PointerOfInteger gives) is given.</summary>
     Private Function RegQueryInfoKeyV3(ByVal hKey As Integer, ByVal lpClass As String, ByVal lpcbClass As Integer, ByVal lpReserved As Integer, ByVal lpcSubKeys As Integer, ByVal lpcbMaxSubKeyLen As Integer, ByVal lpcbMaxClassLen As Integer, ByVal lpcValues As Integer, ByVal lpcbMaxValueNameLen As Integer, ByVal lpcbMaxValueLen As Integer, ByVal lpcbSecurityDescriptor As Integer, ByVal lpftLastWriteTime As Integer) As Integer
         Dim key = RegKeyOf(hKey)
         If key Is Nothing Then Return 6   ' ERROR_INVALID_HANDLE
-        Dim p = GdiHandles.PointerFromHandle(lpcValues)
-        If p <> IntPtr.Zero Then Runtime.InteropServices.Marshal.WriteInt32(p, key.ValueCount)
+        If lpcValues <> 0 Then Runtime.InteropServices.Marshal.WriteInt32(New IntPtr(lpcValues), key.ValueCount)
         Return 0
     End Function
 
@@ -40,8 +39,7 @@ Partial Module mGPSThumbNail
     ' mGPSThumbNail.vb:402
     ''' <summary>
     ''' The name, type and data of the value at dwIndex. The caller passes the first byte of its
-    ''' data buffer ByRef, of which managed code sees that byte only, so of the data only the first
-    ''' byte arrives; lpcbData gives the whole length.
+    ''' data buffer ByRef; the data goes into the bytes from there on, up to lpcbData bytes.
     ''' </summary>
     Private Function RegEnumValue(ByVal hKey As Integer, ByVal dwIndex As Integer, ByRef lpValueName As String, ByRef lpcbValueName As Integer, ByVal lpReserved As Integer, ByRef lpType As Integer, ByRef lpData As Byte, ByRef lpcbData As Integer) As Integer
         Dim key = RegKeyOf(hKey)
@@ -54,7 +52,10 @@ Partial Module mGPSThumbNail
         Dim kind = key.GetValueKind(name)
         lpType = If(kind = RegistryValueKind.String, 1, If(kind = RegistryValueKind.DWord, 4, 3))
         Dim data = If(kind = RegistryValueKind.String, Text.Encoding.GetEncoding("Shift_JIS").GetBytes(CStr(key.GetValue(name)) & vbNullChar), New Byte() {})
-        If data.Length > 0 Then lpData = data(0)
+        If data.Length > lpcbData Then Return 234   ' ERROR_MORE_DATA
+        For i = 0 To data.Length - 1
+            Runtime.CompilerServices.Unsafe.Add(lpData, i) = data(i)
+        Next
         lpcbData = data.Length
         Return 0
     End Function
