@@ -66,6 +66,7 @@ Public Class TV
 
     Private Sub AddChildren(ByVal parent As TreeNode)
         Dim parentItem As CShItem = CType(parent.Tag, CShItem)
+        If parentItem.WPDFolderID <> String.Empty Then AddWPDChildren(parent) : Exit Sub
         Dim desktop As ShellDll.IShellFolder = Nothing
         Dim folder As ShellDll.IShellFolder = Nothing
         ShellDll.SHGetDesktopFolder(desktop)
@@ -93,6 +94,54 @@ Public Class TV
             folder.GetAttributesOf(1, {csi.relPIDL}, attr)
             If (attr And ShellDll.SFGAO.HASSUBFOLDER) <> 0 Then node.Nodes.Add(String.Empty)
         Next
+        If parentItem.Path = CShItem.MyComputerItem Then AddWPDChildren(parent)
+    End Sub
+
+    ''' <summary>
+    ''' The portable devices under the computer ("::{computer}\&lt;device ID&gt;", object "DEVICE"), and
+    ''' under a device or its folder the folders on it (the parent's path and the name, with the ID
+    ''' mWPD.GetWPDFolderID finds), as the shell listed them.
+    ''' </summary>
+    Private Sub AddWPDChildren(ByVal parent As TreeNode)
+        Dim parentItem As CShItem = CType(parent.Tag, CShItem)
+        Dim mgr As New PortableDeviceApiLib.PortableDeviceManagerClass()
+        Dim n As UInteger
+        mgr.GetDevices(Nothing, n)
+        Dim ids(CInt(n) - 1) As String
+        mgr.GetDevices(ids, n)
+        For Each id As String In ids
+            If parentItem.WPDFolderID <> String.Empty AndAlso Not parentItem.Path.Contains(id) Then Continue For
+            Dim device As New PortableDeviceApiLib.PortableDeviceClass()
+            device.Open(id, New PortableDeviceTypesLib.PortableDeviceValuesClass)
+            Dim content As PortableDeviceApiLib.IPortableDeviceContent = Nothing
+            device.Content(content)
+            Dim props As PortableDeviceApiLib.IPortableDeviceProperties = Nothing
+            content.Properties(props)
+            If parentItem.WPDFolderID = String.Empty Then
+                AddWPDNode(parent, CShItem.MyComputerItem & "\" & id, "DEVICE", mWPD.WrapObject(props, "DEVICE").Name)
+                Continue For
+            End If
+            Dim objects As PortableDeviceApiLib.IEnumPortableDeviceObjectIDs = Nothing
+            content.EnumObjects(0, parentItem.WPDFolderID, Nothing, objects)
+            Dim objectID As String = Nothing, fetched As UInteger
+            Do
+                objects.Next(1, objectID, fetched)
+                If fetched = 0 Then Exit Do
+                Dim po As PortableDeviceObject = mWPD.WrapObject(props, objectID)
+                If po.kind <> PortableDeviceObject.ObjectKind.FOLDER Then Continue Do
+                Dim folderPath As String = parentItem.Path & "\" & po.Name
+                AddWPDNode(parent, folderPath, mWPD.GetWPDFolderID(po.Name, parentItem.WPDFolderID, folderPath), po.Name)
+            Loop
+        Next
+    End Sub
+
+    Private Sub AddWPDNode(ByVal parent As TreeNode, ByVal wpdPath As String, ByVal folderID As String, ByVal name As String)
+        Dim csi As CShItem = CShItem.FromPidl(CShItem.MakePidl({wpdPath}))
+        csi.WPDFolderID = folderID
+        csi.DisplayName = name
+        Dim node As TreeNode = parent.Nodes.Add(parent.Name & PathSeparator & name, name)
+        node.Tag = csi
+        node.Nodes.Add(String.Empty)
     End Sub
 
     Protected Overrides Sub OnBeforeSelect(ByVal e As TreeViewCancelEventArgs)
