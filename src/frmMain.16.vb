@@ -901,6 +901,8 @@ gc:
     'VistaではWPDのPCへの接続時にさえデバイスチェンジメッセージが発生しない
     'Vistaに限らず新バージョンのWPDの場合そもそもデバイスチェンジメッセージを発していないかもしれない
     '
+    Private m_WPDWatcher As IO.FileSystemWatcher
+
     <System.Security.Permissions.SecurityPermission(System.Security.Permissions.SecurityAction.LinkDemand, Flags:=System.Security.Permissions.SecurityPermissionFlag.UnmanagedCode)>
     Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
         Const DBT_DEVICEARRIVAL = 32768 '(&H8000) * An appliance has been inserted and is now available.

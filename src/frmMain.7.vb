@@ -708,6 +708,15 @@ ExitFunction:
         End If
 
         m_WPDNum = RefreshWPDNum()
+        ' Under Mono no WM_DEVICECHANGE comes: a device folder that appears or goes under
+        ' SKYEYE_WPD_ROOT reaches WndProc as the message a portable device sends.
+        If Directory.Exists(Environment.GetEnvironmentVariable("SKYEYE_WPD_ROOT")) Then
+            m_WPDWatcher = New FileSystemWatcher(Environment.GetEnvironmentVariable("SKYEYE_WPD_ROOT")) With {.NotifyFilter = NotifyFilters.DirectoryName}
+            Dim onDeviceChange As FileSystemEventHandler = Sub(s, ev) BeginInvoke(Sub() WndProc(Message.Create(Handle, 537, New IntPtr(&H8000), IntPtr.Zero)))
+            AddHandler m_WPDWatcher.Created, onDeviceChange
+            AddHandler m_WPDWatcher.Deleted, onDeviceChange
+            m_WPDWatcher.EnableRaisingEvents = True
+        End If
 
         ' These flags are set last, so resize handling only starts after the initial tree and
         ' thumbnail load.
