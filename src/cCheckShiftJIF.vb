@@ -36,7 +36,7 @@ Module cCheckShiftJIF
         encCP932 = System.Text.Encoding.GetEncoding(932, eee, ddd)
 
         Try
-            encCP932.GetByteCount(strText)
+            encCP932.GetBytes(strText)   ' Mono's GetByteCount does not call the fallback
         Catch ex As System.Text.EncoderFallbackException
             CheckShiftJIS = False
             Exit Function
