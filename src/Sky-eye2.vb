@@ -135,7 +135,8 @@ Partial Public Class frmMain
                 g = Nothing
 
                 My.Computer.Clipboard.Clear()
-                My.Computer.Clipboard.SetImage(TmpImage)
+                ' Mono's clipboard keeps the image itself rather than a copy, so it gets its own.
+                My.Computer.Clipboard.SetImage(CType(TmpImage.Clone(), Image))
                 TmpImage.Dispose()
 
                 Me.Cursor = Cursors.Default

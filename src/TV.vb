@@ -13,8 +13,18 @@ Public Class TV
     Public Property ShowPicNum As Boolean
     ''' <summary>With TVSelectedCancel on, the tree refuses every change of selection.</summary>
     Public Property TVSelectedCancel As Boolean
-    ''' <summary>False while the program rebuilds the tree: nodes are then drawn by the system.</summary>
-    Public m_TVUpdate As Boolean = True
+    ''' <summary>False while the program rebuilds the tree: nodes are then drawn by the system,
+    ''' and drawn again by the program once it is set back to True.</summary>
+    Public Property m_TVUpdate As Boolean
+        Get
+            Return m_Update
+        End Get
+        Set(ByVal value As Boolean)
+            m_Update = value
+            If value Then Invalidate()
+        End Set
+    End Property
+    Private m_Update As Boolean = True
 
     Public Property PropShowRootLines As Boolean
         Get

@@ -159,7 +159,7 @@ Partial Public Class frmMain
             Try
                 If My.Computer.FileSystem.FileExists(strPath) Then
                     ' The cache file goes to the Recycle Bin, not straight to deletion.
-                    My.Computer.FileSystem.DeleteFile(strPath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
+                    Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(strPath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
                     If FlagShowMessage Then
                         MessageBox.Show("このフォルダの一時ファイルを削除しました。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
