@@ -684,6 +684,8 @@ ExitFunction:
 
     End Sub
     Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        ' Load closed the form (started by another program); Mono still shows it, Windows does not.
+        If m_FlagBootFromPhotomaster Then Exit Sub
 
         Me.Refresh()
 

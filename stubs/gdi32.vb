@@ -121,7 +121,8 @@ Partial Module mDrawPicture
         Dim g = dst.Surface()
         If g Is Nothing Then Return 0
         Dim stretched = (w <> ws OrElse h <> hs)
-        g.CompositingMode = CompositingMode.SourceCopy
+        ' Onto a window's Graphics, libgdiplus draws nothing with SourceCopy; the sources there are opaque.
+        If dst.SelectedBitmap IsNot Nothing Then g.CompositingMode = CompositingMode.SourceCopy
         g.PixelOffsetMode = PixelOffsetMode.Half
         If stretched AndAlso src.StretchMode <> 3 AndAlso dst.StretchMode = 4 Then
             g.InterpolationMode = InterpolationMode.HighQualityBicubic
