@@ -698,12 +698,13 @@ Partial Public Class frmMain
         'フォーカスがある場合（選択の場合）
         If e.Item.Selected = True Then
             'Itemの背景色と前景色を置き換える
-            e.Item.ForeColor = Color.White
-            e.Item.BackColor = ToColor(tmpGroupColor)
+            ' Set only on a change: under Mono each set repaints the item, which draws it again.
+            If e.Item.ForeColor <> Color.White Then e.Item.ForeColor = Color.White
+            If e.Item.BackColor <> ToColor(tmpGroupColor) Then e.Item.BackColor = ToColor(tmpGroupColor)
         Else
             'Itemの背景色と前景色をそのままにする
-            e.Item.ForeColor = SystemColors.WindowText
-            e.Item.BackColor = SystemColors.Window
+            If e.Item.ForeColor <> SystemColors.WindowText Then e.Item.ForeColor = SystemColors.WindowText
+            If e.Item.BackColor <> SystemColors.Window Then e.Item.BackColor = SystemColors.Window
         End If
 
         e.DrawBackground()
