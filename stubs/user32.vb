@@ -91,7 +91,8 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:392
     Public Function MessageBeep(ByVal uType As Integer) As Integer
-        Media.SystemSounds.Beep.Play()
+        ' The sound device is not driven here: Mono's system sound player loops on a worker thread
+        ' for ever when there is none, so the beep is left silent.
         Return 1
     End Function
 
