@@ -2941,6 +2941,8 @@ noexif:
                             strData = TimeSeparatorChange(strData)
                         ElseIf strTitle = "ファイル変更日時" Then
                             strData = TimeSeparatorChange(strData)
+                        ElseIf (strTitle = "緯度" Or strTitle = "経度") And m_DegUnit = EnumDegUnit.MM_D Then
+                            strData = GetDegree(strData) & "度"
                         End If
 
                         lvitem = New ListViewItem()
