@@ -15,7 +15,7 @@ Partial Public Class frmGoogleMap
     Private Sub DeletemapFile()
         If My.Computer.FileSystem.FileExists(mapFilePath) Then
             Try
-                My.Computer.FileSystem.DeleteFile(mapFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+                Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(mapFilePath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
             Catch
             End Try
         End If

@@ -124,7 +124,7 @@ Module mGPSThumbNail
         ' for a selection. A failed delete is ignored.
         If My.Computer.FileSystem.FileExists(strSelectedPicFilePath) Then
             Try
-                My.Computer.FileSystem.DeleteFile(strSelectedPicFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+                Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(strSelectedPicFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
             Catch
             End Try
         End If
@@ -181,7 +181,7 @@ Module mGPSThumbNail
                 mySW.Close()
                 mySW = Nothing
             End If
-            My.Computer.FileSystem.DeleteFile(tmpFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
+            Microsoft.VisualBasic.FileIO.FileSystem.DeleteFile(tmpFilePath, Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.DeletePermanently)
         End Try
     End Sub
     Public Function GetOtherApplicationInstalledPath(SUBKEY As String, FileName As String) As String
