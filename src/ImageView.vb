@@ -1060,6 +1060,8 @@ Friend Class ImageView
 
         System.Windows.Forms.Application.DoEvents()
         Call FixChangeSizeRate()
+        ' Under Mono, Visible = True above already raised Shown, which read the picture before this layout.
+        Call 縮小描画(True)
 
         Call ShowlblHEICMessage(strFilePath)
 
