@@ -723,7 +723,7 @@ Friend Class ImageView
         End If
     End Sub
     Public Function GetstrFilePathEx() As Object
-        Return GetstrFilePath()(PicNumIndex)
+        Return GetstrFilePath()
     End Function
     ''' <summary>
     ''' Returns False only when the user cancels, and the caller must then keep the current photo or

@@ -181,6 +181,7 @@ Friend Module ImagingCommon
         If TypeOf v Is Rational Then Return DirectCast(v, Rational).Numerator & "/" & DirectCast(v, Rational).Denominator
         If TypeOf v Is SignedRational Then Return DirectCast(v, SignedRational).Numerator & "/" & DirectCast(v, SignedRational).Denominator
         If TypeOf v Is Array Then Return String.Join(" ", DirectCast(v, Array).Cast(Of Object).Select(Function(o) Num(o)))
+        If TypeOf v Is Number Then Return CUInt(DirectCast(v, Number)).ToString()
         Return Convert.ToString(v, Globalization.CultureInfo.InvariantCulture).TrimEnd(ControlChars.NullChar)
     End Function
 
