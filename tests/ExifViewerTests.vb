@@ -154,7 +154,14 @@ Public Class ExifViewerTests
         ' The main window's thumbnail grid as it is laid out: 120 px cells, 5 to a row.
         GetType(frmMain).GetField("totalBT", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Global.Sky_eye.My.MyProject.Forms.frmMain, CShort(120))
         GetType(frmMain).GetField("m_colConst", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(Global.Sky_eye.My.MyProject.Forms.frmMain, 5)
-        Viewer.Show()
+        ' Shown from the message loop, as the main window's double-click does.
+        Dim opener As New Windows.Forms.Timer With {.Interval = 1}
+        AddHandler opener.Tick, Sub()
+                                    opener.Stop()
+                                    Viewer.Show()
+                                End Sub
+        opener.Start()
+        While Not Viewer.Visible : Application.DoEvents() : End While
         Application.DoEvents()
         Closer.Start()
     End Sub
