@@ -723,7 +723,7 @@ Friend Class ImageView
         End If
     End Sub
     Public Function GetstrFilePathEx() As Object
-        Return GetstrFilePath()(PicNumIndex)
+        Return GetstrFilePath()
     End Function
     ''' <summary>
     ''' Returns False only when the user cancels, and the caller must then keep the current photo or
@@ -1060,6 +1060,8 @@ Friend Class ImageView
 
         System.Windows.Forms.Application.DoEvents()
         Call FixChangeSizeRate()
+        ' Under Mono, Visible = True above already raised Shown, which read the picture before this layout.
+        Call 縮小描画(True)
 
         Call ShowlblHEICMessage(strFilePath)
 
