@@ -24,6 +24,7 @@ Public Class SettingsTests
         mDrawPicture.m_ImageViewLeft2 = 321
         cPublicVar.m_GoogleAPIKey = "key-123"
         cPublicVar.m_OldDensiMapKind = EnumMapKind.MM_Pale
+        Dim shownUnit As EnumDegUnit = cPublicVar.m_DegUnit
         cPublicVar.m_DegUnit = EnumDegUnit.MM_D
         cPublicVar.m_frmGPSAddLeft = 77
         cPublicVar.m_frmGPSAddTop = 88
@@ -45,6 +46,7 @@ Public Class SettingsTests
         Assert.Equal(EnumDegUnit.MM_D, CType(Val(lines(75)), EnumDegUnit))
         Assert.Equal({"77", "88"}, {lines(76), lines(77)})
         Assert.Equal(78, lines.Length)
+        cPublicVar.m_DegUnit = shownUnit
     End Sub
 
     <Fact>
