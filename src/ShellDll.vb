@@ -109,8 +109,7 @@ Public NotInheritable Class ShellDll
             Dim path As String = CShItem.PathOf(Items)
             If Not Directory.Exists(path) Then Return If(Items.Count = 0, kids, Nothing)
             Try
-                ' In name order, as the Windows shell lists an NTFS folder (the photo order by name rests on it).
-                For Each info As FileSystemInfo In New DirectoryInfo(path).GetFileSystemInfos().OrderBy(Function(i) i.Name, StringComparer.OrdinalIgnoreCase)
+                For Each info As FileSystemInfo In New DirectoryInfo(path).GetFileSystemInfos()
                     Dim isDir As Boolean = (info.Attributes And FileAttributes.Directory) <> 0
                     If (flags And If(isDir, SHCONTF.FOLDERS, SHCONTF.NONFOLDERS)) = 0 Then Continue For
                     If IsHidden(info) AndAlso (flags And SHCONTF.INCLUDEHIDDEN) = 0 Then Continue For

@@ -748,7 +748,7 @@ JUMP_MakeGoogleMapThumbNail:
             End If
             RefreshGoogle_Map(lat, lon, emMapScale)
 
-        Catch dbgex As Exception : Console.WriteLine("DBG " & dbgex.ToString())
+        Catch
 
         End Try
     End Sub

@@ -202,6 +202,8 @@ Partial Public Class frmMain
                 WKI = 0
                 If FileName <> String.Empty Then
                     File = IO.Directory.GetFiles(FileName, "*", System.IO.SearchOption.TopDirectoryOnly)
+                    ' In name order, as Windows lists an NTFS folder (the map's sort by name rests on it).
+                    Array.Sort(File, StringComparer.OrdinalIgnoreCase)
                     If File Is Nothing = False Then
                         For i = 0 To File.Length - 1
                             ' ファイル拡張子で選別
