@@ -36,6 +36,7 @@ Public Class MapTests
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                         If TypeOf f Is frmExclamation Then CType(f, frmExclamation).btnYes.PerformClick()
                                         If TypeOf f Is frmWarning OrElse TypeOf f Is frmNotice Then f.Close()
+                                        If TypeOf f Is frmGPXSetting AndAlso f.Visible Then CType(f, frmGPXSetting).OptGPSLine.Checked = True : CType(f, frmGPXSetting).btnOK.PerformClick()
                                         If f.GetType().Name = "MessageBoxForm" Then Messages.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f))) : f.Close()
                                     Next
                                 End Sub
@@ -178,6 +179,18 @@ Public Class MapTests
     Public Sub GpsLine_JoinsThePhotosInDateOrder()
         cPublicVar.m_FlagGPSLineShow = True
         Assert.Matches("OV\.push\(\{ no: \d+, pts: \[\s*\[141\.35, 43\.06\],\s*\[139\.76, 35\.68\],\s*\[135\.5, 34\.7\]\s*\]", OpenMap())
+    End Sub
+
+    ' M22: the line through the photos from the main window needs two photos; with one the code
+    ' refuses and the map does not open.
+    <Fact>
+    Public Sub GpsLineFromMainWindow_OnePhoto_IsRefused()
+        Select3("a.jpg")
+        Dim main = Sky_eye.My.MyProject.Forms.frmMain
+        main.GPXデータの表示ToolStripButton1.PerformClick()
+        Assert.Equal({"2個以上の写真を選択して下さい。"}, Messages)
+        Assert.Equal(cPublicVar.EnumTrackKind.MM_GPSLIne, cPublicVar.m_TrackKind)
+        Assert.False(Application.OpenForms.OfType(Of frmGoogleMap).Any())
     End Sub
 
     ' M19: with nothing selected the program asks (answered Yes: all photos), writes doc.kml with
