@@ -87,8 +87,9 @@ Public Class MapTests
         Return Page()
     End Function
 
-    Private Shared Function Page() As String
-        Return File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sky-eye", "Google_Map", "map.html"))
+    ' The page as the browser shows it (the program deletes map.html once the page has loaded).
+    Private Function Page() As String
+        Return Map.WebBrowser1.Controls(0).Text
     End Function
 
     Private Shared Function Lats(page As String) As String()
