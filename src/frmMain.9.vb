@@ -389,8 +389,9 @@ Partial Public Class frmMain
 
 
     Private Sub PicPanel_Click(sender As Object, e As EventArgs) Handles PicPanel.Click
-        ' A click away from any thumbnail clears the selection.
-        If FlagThumbNailMouseDown = False Then
+        ' A click away from any thumbnail clears the selection. Mono raises Click for a right
+        ' click before its menu opens (Windows raises none under the menu): that keeps the selection.
+        If FlagThumbNailMouseDown = False AndAlso Not (TypeOf e Is MouseEventArgs AndAlso CType(e, MouseEventArgs).Button = MouseButtons.Right) Then
             ThumbNailPictDeselect()
         End If
     End Sub
