@@ -65,6 +65,8 @@ Partial Module mDrawPicture
     ' mDrawPicture.vb:321
     Public Function lstrlenA(ByVal lpString As Integer) As Integer
         Dim p = GdiHandles.PointerFromHandle(lpString)
+        ' Not a handle: an address below 2 GB that the imaging stand-ins hand out (ImagingCommon.LowAlloc).
+        If p = IntPtr.Zero Then p = New IntPtr(lpString)
         If p = IntPtr.Zero Then Return 0
         Dim n = 0
         Do While Marshal.ReadByte(p, n) <> 0
@@ -76,8 +78,12 @@ Partial Module mDrawPicture
     ' mDrawPicture.vb:322
     Public Function lstrcpyA(ByRef lpString1 As String, ByVal lpString2 As IntPtr) As Integer
         Dim p = GdiHandles.PointerFromHandle(lpString2.ToInt32)
+        If p = IntPtr.Zero Then p = lpString2
         If p = IntPtr.Zero Then Return 0
-        lpString1 = Marshal.PtrToStringAnsi(p) & vbNullChar
+        ' ANSI is the Japanese code page the imaging stand-ins write (Mono's PtrToStringAnsi reads UTF-8).
+        Dim bytes(lstrlenA(lpString2.ToInt32) - 1) As Byte
+        Marshal.Copy(p, bytes, 0, bytes.Length)
+        lpString1 = System.Text.Encoding.GetEncoding(932).GetString(bytes) & vbNullChar
         Return lpString2.ToInt32
     End Function
 
