@@ -147,4 +147,136 @@ Public Class FileJobsTests
         Assert.Equal(If(added, 0, 1), Messages.Count)
         If added Then Assert.Equal({"新しい", "n0"}, edit.tmpRegName.Take(2)) : Assert.Equal(20, edit.tmpRegName.Length) Else Assert.Null(edit.tmpRegName)
     End Sub
+
+    Private Shared Sub SetMain(ByVal name As String, ByVal value As Object)
+        GetType(frmMain).GetField(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).SetValue(Sky_eye.My.MyProject.Forms.frmMain, value)
+    End Sub
+
+    Private Shared Sub CallMain(ByVal name As String, ByVal ParamArray args() As Object)
+        GetType(frmMain).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).Invoke(Sky_eye.My.MyProject.Forms.frmMain, args)
+    End Sub
+
+    ' M14: a right click (Mono raises Click for it before the popup) keeps the selection, and the
+    ' popup's delete asks, removes the selected photo and closes the gap in the file list.
+    <Fact>
+    Public Sub Delete_FromThePopup_RemovesTheSelectedPhoto()
+        MakeFile("a.jpg", "a")
+        MakeFile("b.jpg", "b")
+        mDrawPicture.mstrPath = Folder
+        mDrawPicture.strMyFile = {"", "a.jpg", "b.jpg"}
+        mDrawPicture.PicNumStorage = {0, 0, 0}
+        mDrawPicture.SelectedTotalNum = 1
+        SetMain("intFolderKen", 0) : SetMain("intFileKen", 2) : SetMain("intTotalKen", 2)
+        SetMain("Q", New Integer() {0, 1}) : SetMain("ThumbBitmap", New Integer() {0, 0}) : SetMain("ThumbFileName", New String() {"a.jpg", "b.jpg"})
+        CallMain("PicPanel_Click", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 5, 5, 0))
+        Assert.Equal(1, mDrawPicture.SelectedTotalNum)
+        Assert.True(Sky_eye.My.MyProject.Forms.frmMain.ThumbnailPicDelete(Sky_eye.My.MyProject.Forms.frmMain))
+        Assert.Single(Messages)
+        Assert.False(File.Exists(Folder & "a.jpg"))
+        Assert.Equal("b.jpg", mDrawPicture.strMyFile(1))
+        Assert.Equal(1, Sky_eye.My.MyProject.Forms.frmMain.intFileKen)
+    End Sub
+
+    ' M17: the tree's rename (frmMessage) renames the folder on disk; Del_Fold asks and deletes it.
+    <Fact>
+    Public Sub FolderRename_ThenDelete()
+        Directory.CreateDirectory(Folder & "old")
+        MakeFile("old/x.jpg", "x")
+        cPublicVar.m_FlagMessagefrm = cPublicVar.MessageFrom.mm_TV1FolderReName
+        mDrawPicture.m_strNodePath = Folder & "old"
+        Using dlg As New frmMessage
+            dlg.Show()
+            dlg.txtFolderName.Text = "new"
+            dlg.btnOK.PerformClick()
+        End Using
+        Assert.False(Directory.Exists(Folder & "old"))
+        Assert.Equal("x", File.ReadAllText(Folder & "new/x.jpg"))
+        Messages.Clear()
+        mDrawPicture.Del_Fold(Folder & "new", True)
+        Assert.Single(Messages)
+        Assert.False(Directory.Exists(Folder & "new"))
+    End Sub
+
+    ' M17: a folder copied to the clipboard is pasted, with its photos, into another folder.
+    <Fact>
+    Public Sub FolderPaste_CopiesTheFolderWithItsPhotos()
+        Directory.CreateDirectory(Folder & "src")
+        Directory.CreateDirectory(Folder & "dest")
+        MakeFile("src/x.jpg", "x")
+        CallMain("SetClipBoard", New String() {Folder & "src"}, DragDropEffects.Copy)
+        CallMain("FileFolderPaste", Folder & "dest" & Path.DirectorySeparatorChar)
+        Assert.Equal("x", File.ReadAllText(Folder & "dest/src/x.jpg"))
+        Assert.True(File.Exists(Folder & "src/x.jpg"))
+    End Sub
+
+    ' M18: frmFavoriteFolderEdit moves an entry up and removes one; closing writes the list back.
+    <Fact>
+    Public Sub FavoriteEdit_MovesUpAndRemoves()
+        mDrawPicture.m_FavoriteintKen = 3
+        mDrawPicture.m_FavoriteRealPath = {Folder, Folder, Folder}
+        mDrawPicture.m_FavoriteVirtualPath = {"v0", "v1", "v2"}
+        mDrawPicture.m_FavoriteRegName = {"n0", "n1", "n2"}
+        Using dlg As New frmFavoriteFolderEdit
+            dlg.Show()
+            dlg.ListView1.Items(2).Selected = True
+            dlg.cmdUpper.PerformClick()
+            dlg.ListView1.Items(0).Selected = True
+            dlg.cmdDelete.PerformClick()
+            dlg.btnClose.PerformClick()
+        End Using
+        Assert.Equal(2, mDrawPicture.m_FavoriteintKen)
+        Assert.Equal({"n2", "n1"}, mDrawPicture.m_FavoriteRegName)
+        Assert.Equal({"v2", "v1"}, mDrawPicture.m_FavoriteVirtualPath)
+    End Sub
+
+    ' M24: the details list names each photo of a catalog with its date (read back through the
+    ' callback), and deleting the selected row takes it out of the catalog.
+    <Fact>
+    Public Sub CatalogInfo_ListsNameAndDate_DeletesTheSelected()
+        Dim catalog As String = Folder & "0000001.phm"
+        Dim handle As Integer
+        mDrawPicture.WriteOpenCatalogFile(catalog, Folder, 1, 40, 30, handle)
+        Using bmp As New Bitmap(64, 48)
+            bmp.Save(Folder & "写真.jpg", Imaging.ImageFormat.Jpeg)
+        End Using
+        mDrawPicture.SaveCatalogThumbnail("写真.jpg", 0, GdiHandles.AddHandle(New Bitmap(40, 30)), 64, 48, 24, 40, 30, handle)
+        mDrawPicture.WriteCloseCatalogFile(handle)
+        mDrawPicture.CatalogInfoCallFrom = mDrawPicture.CallFromWhere.From_CatalogTable
+        Sky_eye.My.MyProject.Forms.frmCatalogTable.emCatalogFilePath = catalog
+        Sky_eye.My.MyProject.Forms.frmCatalogTable.emstrFolderPath = Folder
+        Dim dlg = Sky_eye.My.MyProject.Forms.frmCatalogInfo
+        dlg.Show()
+        Application.DoEvents()
+        Dim row = dlg.ListView1.Items(0)
+        Assert.Equal("写真.jpg", row.Text)
+        Assert.StartsWith(File.GetLastWriteTime(Folder & "写真.jpg").ToString("yyyy"), row.SubItems(2).Text)
+        dlg.cmdDelete.PerformClick()
+        Assert.Empty(dlg.ListView1.Items)
+        dlg.Close()
+        Dim n, w, h As Integer
+        mDrawPicture.GetCatalogThumbInfo(catalog, n, w, h)
+        Assert.Equal(0, n)
+    End Sub
+
+    ' M26: the reset deletes Map.ini and FavoriteFolderFile.ini and marks the settings as deleted,
+    ' so closing the main window writes nothing back.
+    <Fact>
+    Public Sub SettingFileDelete_DeletesBothFiles()
+        Dim old As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
+        Try
+            Dim settings As String = mDrawPicture.GetSettingFileFolderPath() & Path.DirectorySeparatorChar
+            File.WriteAllText(settings & "Map.ini", "x")
+            File.WriteAllText(settings & "FavoriteFolderFile.ini", "0")
+            Using dlg As New SettingFileDelete
+                dlg.Show()
+                dlg.btnSettingFileDelete.PerformClick()
+            End Using
+            Assert.Empty(Directory.GetFiles(settings))
+            Assert.True(cPublicVar.m_FlagSettingFileDeleted)
+        Finally
+            cPublicVar.m_FlagSettingFileDeleted = False
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", old)
+        End Try
+    End Sub
 End Class
