@@ -293,7 +293,7 @@ Friend Module ImagingCommon
             g.DrawString("A", SystemFonts.DefaultFont, Brushes.Black, 0, 0)
         End Using
         Dim arch As String = If(RuntimeInformation.OSArchitecture = Architecture.Arm64, "arm64", "x64")
-        Dim file As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Magick.Native-Q8-" & arch & ".dll")
+        Dim file As String = Path.Combine(Path.GetDirectoryName(GetType(MagickImage).Assembly.Location), "Magick.Native-Q8-" & arch & ".dll")
         If IO.File.Exists(file) Then dlopen(file, 1 Or 8)
     End Sub
 #End Region

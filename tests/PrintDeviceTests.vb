@@ -137,10 +137,10 @@ Public Class PrintDeviceTests
     <Fact>
     Public Sub CompanionLookup_RegistryPathAndVersion()
         Dim subKey = "Software\Sky-eye tests\" & Guid.NewGuid().ToString("N")
-        Dim companion = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "src", "bin", "Debug", "net48", "companion"))
+        Dim companion = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "..", "..", "..", "..", "src", "bin", "Debug", "net48", "companion"))
         Dim old = NewTempFolder()
         mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar
-        IO.File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Skyeye.exe"), old & "Mapget Pro.exe")
+        IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "Skyeye.exe"), old & "Mapget Pro.exe")
         Try
             Using key = Registry.LocalMachine.CreateSubKey(subKey)
                 key.SetValue("Other", "x")
