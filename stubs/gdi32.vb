@@ -13,11 +13,6 @@ Partial Module mDrawPicture
         Return TryCast(GdiHandles.GetHandleObject(hdc), DeviceContext)
     End Function
 
-    ''' <summary>A COLORREF (&amp;H00BBGGRR) as a Color.</summary>
-    Friend Function ColorOfRef(ByVal crColor As Integer) As Color
-        Return Color.FromArgb(crColor And &HFF, (crColor >> 8) And &HFF, (crColor >> 16) And &HFF)
-    End Function
-
     ' mDrawPicture.vb:271
     Public Function GetBitmapObject(ByVal hObject As Integer, ByVal nCount As Integer, ByRef lpObject As BitmapEx) As Integer
         Return GetObject(hObject, nCount, lpObject)
@@ -165,7 +160,7 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:345
     Public Function CreatePen(ByVal fnPenStyle As Integer, ByVal nWidth As Integer, ByVal crColor As Integer) As Integer
-        Dim p As New Pen(ColorOfRef(crColor), Math.Max(1, nWidth))
+        Dim p As New Pen(cPublicVar.ToColor(crColor), Math.Max(1, nWidth))
         Select Case fnPenStyle
             Case 1 : p.DashStyle = DashStyle.Dash
             Case 2 : p.DashStyle = DashStyle.Dot
@@ -197,7 +192,7 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:348
     Public Function CreateSolidBrush(ByVal crColor As Integer) As Integer
-        Return GdiHandles.AddHandle(New SolidBrush(ColorOfRef(crColor)))
+        Return GdiHandles.AddHandle(New SolidBrush(cPublicVar.ToColor(crColor)))
     End Function
 
     ' mDrawPicture.vb:349
@@ -236,7 +231,7 @@ Partial Module mDrawPicture
         Dim dc = DCOf(hdc)
         If dc Is Nothing Then Return &HFFFFFFFF
         Dim old = ColorTranslator.ToWin32(dc.TextColor)
-        dc.TextColor = ColorOfRef(crColor)
+        dc.TextColor = cPublicVar.ToColor(crColor)
         Return old
     End Function
 
@@ -254,7 +249,7 @@ Partial Module mDrawPicture
         Dim dc = DCOf(hdc)
         If dc Is Nothing Then Return &HFFFFFFFF
         Dim old = ColorTranslator.ToWin32(dc.BackColor)
-        dc.BackColor = ColorOfRef(crColor)
+        dc.BackColor = cPublicVar.ToColor(crColor)
         Return old
     End Function
 
