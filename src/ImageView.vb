@@ -2546,7 +2546,7 @@ Friend Class ImageView
             GdiHandles.ReleaseHdcOf(g, hdc)
 
             My.Computer.Clipboard.Clear()
-            My.Computer.Clipboard.SetImage(PictBmp)
+            My.Computer.Clipboard.SetImage(CType(PictBmp.Clone(), Image))
 
             PictBmp.Dispose()
         End If

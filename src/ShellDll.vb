@@ -109,7 +109,8 @@ Public NotInheritable Class ShellDll
             Dim path As String = CShItem.PathOf(Items)
             If Not Directory.Exists(path) Then Return If(Items.Count = 0, kids, Nothing)
             Try
-                For Each info As FileSystemInfo In New DirectoryInfo(path).GetFileSystemInfos()
+                ' In name order, as the Windows shell lists an NTFS folder (the folder tiles rest on it).
+                For Each info As FileSystemInfo In New DirectoryInfo(path).GetFileSystemInfos().OrderBy(Function(i) i.Name, StringComparer.OrdinalIgnoreCase)
                     Dim isDir As Boolean = (info.Attributes And FileAttributes.Directory) <> 0
                     If (flags And If(isDir, SHCONTF.FOLDERS, SHCONTF.NONFOLDERS)) = 0 Then Continue For
                     If IsHidden(info) AndAlso (flags And SHCONTF.INCLUDEHIDDEN) = 0 Then Continue For

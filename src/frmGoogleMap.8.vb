@@ -674,7 +674,7 @@ Partial Public Class frmGoogleMap
         Dim myProcess As New Process()
         Application.DoEvents()
         myProcess.StartInfo.FileName = "http://www.vendor.example/"
-        myProcess.Start()
+        StartDocument(myProcess)
     End Sub
 
     Private Sub ヘルプToolStripMenuItem2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ヘルプToolStripMenuItem2.Click
@@ -701,7 +701,7 @@ Partial Public Class frmGoogleMap
         myProcess = New System.Diagnostics.Process
         myProcess.StartInfo.FileName = tmpFullPath
         Try
-            myProcess.Start()
+            StartDocument(myProcess)
         Catch ex
             MessageBox.Show(ex.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try

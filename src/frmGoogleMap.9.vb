@@ -730,7 +730,7 @@ Partial Public Class frmGoogleMap
         End Using
 
         System.Windows.Forms.Clipboard.Clear()
-        System.Windows.Forms.Clipboard.SetData(System.Windows.Forms.DataFormats.Bitmap, img64x)
+        System.Windows.Forms.Clipboard.SetData(System.Windows.Forms.DataFormats.Bitmap, img64x.Clone())
         img64x.Dispose()
 
         Me.Cursor = Cursors.Default

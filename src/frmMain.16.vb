@@ -656,7 +656,7 @@ gc:
         Process.StartInfo.FileName = "http://www.vendor-site.example/"
         ' On .NET Framework, UseShellExecute defaults to True, so the address opens in the
         ' associated program.
-        Process.Start()                             'プロセスを起動.
+        StartDocument(Process)                      'プロセスを起動.
     End Sub
 
     Private Sub ヘルプToolStripMenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ヘルプToolStripMenuItem2.Click
@@ -681,7 +681,7 @@ gc:
         Try
             ' The .chm file is opened through its shell association. A failure to start is
             ' reported and ends the click.
-            p.Start()                           'プロセスを起動.
+            StartDocument(p)                    'プロセスを起動.
         Catch exp As Exception
             MessageBox.Show(exp.Message, "エラー", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub

@@ -528,7 +528,7 @@ Partial Public Class frmMain
                 Dim ps1 As New System.Diagnostics.Process
                 Try
                     ps1.StartInfo.FileName = klmFilePath
-                    ps1.Start()
+                    StartDocument(ps1)
                 Catch ex As Exception
                     System.Media.SystemSounds.Exclamation.Play()
                     frmWarning.ShowDialog()

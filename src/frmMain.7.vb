@@ -427,7 +427,7 @@ LoopNext:
             Try
 
                 ps.StartInfo.FileName = klmFilePath
-                ps.Start()
+                StartDocument(ps)
                 frmNotice.Close()
             Catch exp As Exception
                 frmNotice.Close()

@@ -181,7 +181,7 @@ Public Class frmMakeGPSThumbNail
         Try
             Dim proc As New Diagnostics.Process()
             proc.StartInfo.FileName = "http://www.vendor.example/software/mapget/mapget.html"
-            proc.Start()
+            StartDocument(proc)
         Catch ex As Exception
         End Try
     End Sub
@@ -190,7 +190,7 @@ Public Class frmMakeGPSThumbNail
         Try
             Dim proc As New Diagnostics.Process()
             proc.StartInfo.FileName = "http://www.vendor.example/license/license.htm"
-            proc.Start()
+            StartDocument(proc)
         Catch ex As Exception
         End Try
     End Sub
@@ -310,7 +310,7 @@ Public Class frmMakeGPSThumbNail
         Try
             Dim proc As New Diagnostics.Process()
             proc.StartInfo.FileName = "http://www.vendor.example/software/mapget/mapgetpro_movie/mapgetpro_movie.html"
-            proc.Start()
+            StartDocument(proc)
         Catch ex As Exception
         End Try
     End Sub

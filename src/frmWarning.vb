@@ -32,7 +32,7 @@ Public Class frmWarning
         Dim p As System.Diagnostics.Process
         p = New System.Diagnostics.Process()
         p.StartInfo.FileName = "http://www.google.co.jp/intl/ja/earth/download/ge/"
-        p.Start()
+        StartDocument(p)
         Me.Close()
     End Sub
 

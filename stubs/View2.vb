@@ -384,7 +384,7 @@ Partial Module mDrawPicture
         If bmp Is Nothing Then Return 0
         Using img As MagickImage = ImagingCommon.ToMagick(bmp)
             If Quality > 0 Then img.Quality = CUInt(Quality)
-            img.Settings.SetDefine(MagickFormat.Jpeg, "sampling-factor", If(SubSampling = cPublicVar.EnumSubSampling.MM_444, "1x1", "2x1"))
+            img.Settings.SetDefine(MagickFormat.Jpeg, "sampling-factor", {"2x2", "2x1", "1x1"}(SubSampling))
             If Progression <> 0 Then img.Settings.Interlace = Interlace.Jpeg
             If ResX > 0 Then img.Density = New Density(ResX, If(ResY > 0, ResY, ResX), DensityUnit.PixelsPerInch)
             img.Write(path, MagickFormat.Jpeg)

@@ -23,10 +23,11 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:273 — copies height rows of length bytes, the last row first.
     Public Function CopyMemoryUpSideDown(ByVal lpDest As Integer, ByVal lpSrc As Integer, ByVal length As Integer, ByVal height As Integer) As Integer
+        Dim src = GdiHandles.PointerFromHandle(lpSrc), dest = GdiHandles.PointerFromHandle(lpDest)
         Dim row(length - 1) As Byte
         For y As Integer = 0 To height - 1
-            Runtime.InteropServices.Marshal.Copy(New IntPtr(CLng(lpSrc) + CLng(y) * length), row, 0, length)
-            Runtime.InteropServices.Marshal.Copy(row, 0, New IntPtr(CLng(lpDest) + CLng(height - 1 - y) * length), length)
+            Runtime.InteropServices.Marshal.Copy(New IntPtr(src.ToInt64() + CLng(y) * length), row, 0, length)
+            Runtime.InteropServices.Marshal.Copy(row, 0, New IntPtr(dest.ToInt64() + CLng(height - 1 - y) * length), length)
         Next
         Return 1
     End Function

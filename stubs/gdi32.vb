@@ -266,11 +266,15 @@ Partial Module mDrawPicture
 
     ' mDrawPicture.vb:395
     Public Function SetDIBColorTable(ByVal hdc As Integer, ByVal uStartIndex As Integer, ByVal cEntries As Integer, ByRef pColors As RGBQUAD) As Integer
-        ' The caller passes the first element of its palette array ByRef; managed code sees that
-        ' element only, so the colours that follow it cannot be read from here.
+        ' The caller passes the first element of its palette array ByRef; the colours that follow
+        ' it are read from the same reference.
         Dim dc = DCOf(hdc)
         If dc Is Nothing OrElse dc.SelectedBitmap Is Nothing OrElse Image.GetPixelFormatSize(dc.SelectedBitmap.PixelFormat) > 8 Then Return 0
-        SetPalette(dc.SelectedBitmap, uStartIndex, {pColors})
+        Dim colors(cEntries - 1) As RGBQUAD
+        For i = 0 To cEntries - 1
+            colors(i) = Runtime.CompilerServices.Unsafe.Add(pColors, i)
+        Next
+        SetPalette(dc.SelectedBitmap, uStartIndex, colors)
         Return 1
     End Function
 End Module

@@ -176,3 +176,14 @@ Partial Module mWPD
         Return 42
     End Function
 End Module
+
+''' <summary>
+''' Stand-in for the shell's open of a document or an address, what Process.Start of one does on
+''' Windows (Mono 6 cannot run it through shell execution): the file or address goes to the
+''' desktop's xdg-open, without waiting.
+''' </summary>
+Public Module ShellOpen
+    Public Sub StartDocument(ByVal p As Process)
+        Process.Start(New ProcessStartInfo("xdg-open", """" & p.StartInfo.FileName & """") With {.UseShellExecute = False})
+    End Sub
+End Module

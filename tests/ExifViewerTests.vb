@@ -227,10 +227,13 @@ Public Class ExifViewerTests
         Assert.Contains("メーカー名" & vbTab & "TestCam", Clipboard.GetText())
     End Sub
 
-    ' V4: delete asks, removes the file and shows the photo that follows.
+    ' V4: the copied image stays readable for the program that pastes it; delete asks, removes the
+    ' file and shows the photo that follows.
     <Fact>
-    Public Sub Viewer_DeletesThePhotoAndShowsTheNext()
+    Public Sub Viewer_CopiesTheImage_DeletesThePhotoAndShowsTheNext()
         OpenViewer(64, 48, "a.jpg", "b.jpg")
+        Viewer.btnCopy.PerformClick()
+        Assert.True(HeldClipboardImage().Width > 0)
         Viewer.mnuPicDelete.PerformClick()
         Assert.False(File.Exists(Folder & "a.jpg"))
         Assert.EndsWith("[b.jpg]", Viewer.Text)
@@ -273,7 +276,7 @@ Public Class ExifViewerTests
         End Using
     End Sub
 
-    ' V6: frmJPEGOption offers Exif for a photo that has it; its quality, subsampling, Exif and progressive choices reach the saved JPEG.
+    ' V6: frmJPEGOption offers Exif for a photo that has it; its quality, subsampling (4:2:0), Exif and progressive choices reach the saved JPEG.
     <Fact>
     Public Sub Viewer_SavesAJpegWithTheChosenOptions()
         OpenViewer(64, 48, "a.jpg")
@@ -282,7 +285,7 @@ Public Class ExifViewerTests
         AddHandler opt.Shown, Sub()
                                   offered = opt.CheckExif.Enabled
                                   opt.SaveQualityUpDown.Value = 70
-                                  opt.ComboSubSampling.SelectedIndex = 2
+                                  opt.ComboSubSampling.SelectedIndex = cPublicVar.EnumSubSampling.MM_420
                                   opt.CheckExifThumbnail.Checked = False
                                   opt.CheckJPEGProgressive.Checked = True
                                   opt.btnOK.PerformClick()
@@ -293,6 +296,7 @@ Public Class ExifViewerTests
         Using img As New MagickImage(Folder & "s.jpg")
             Assert.Equal(70, CInt(img.Quality))
             Assert.Equal(Interlace.Jpeg, img.Interlace)
+            Assert.StartsWith("2x2,", img.GetAttribute("jpeg:sampling-factor"))
             Assert.Equal("TestCam", img.GetExifProfile().GetValue(ExifTag.Make).Value)
         End Using
     End Sub

@@ -74,6 +74,26 @@ Public Class ImagingTests
         Assert.True(bmp.GetPixel(24, 5).R > 200 AndAlso bmp.GetPixel(24, 60).B > 200)
     End Sub
 
+    ' The GDI+ decoder DrawPic falls back on: an 8-bit image keeps its rows upright and every palette colour.
+    <Fact>
+    Public Sub FallbackDecoder_KeepsAnEightBitImageUprightWithItsPalette()
+        Using img As New MagickImage(MagickColors.Blue, 40, 30)
+            img.Draw(New Drawing.Drawables().FillColor(MagickColors.Red).Rectangle(0, 0, 39, 9))
+            ' A grey scale in the last row takes the palette past 16 colours.
+            Dim pixels = img.GetPixels()
+            For x = 0 To 39
+                pixels.SetPixel(x, 29, {CByte(x * 6), CByte(x * 6), CByte(x * 6)})
+            Next
+            img.ColorType = ColorType.Palette
+            img.Write(Folder & "p.bmp", MagickFormat.Bmp3)
+        End Using
+        Dim bW As Integer, bH As Integer, bits As Integer
+        Dim bmp As Bitmap = GdiHandles.BitmapFromHBitmap(mDrawPicture.GethBitmapFromVBNET(Folder & "p.bmp", bW, bH, bits))
+        Assert.Equal({40, 30, 8}, {bW, bH, bits})
+        Assert.Equal(Color.FromArgb(255, 0, 0).ToArgb(), bmp.GetPixel(20, 3).ToArgb())
+        Assert.Equal(Color.FromArgb(0, 0, 255).ToArgb(), bmp.GetPixel(20, 25).ToArgb())
+    End Sub
+
     <Fact>
     Public Sub ExifPane_ShowsCameraAndGpsFields_OrTheNoExifRow()
         Dim d = Rows(MakeJpeg("g.jpg", 1, True))

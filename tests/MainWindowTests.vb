@@ -226,6 +226,42 @@ Public Class MainWindowTests
         Assert.True(shown)
     End Sub
 
+    ' M28: the home page goes to the desktop's xdg-open (here a script first on PATH that notes its
+    ' argument), and the program goes on.
+    <Fact>
+    Public Sub HomePageGoesToXdgOpen()
+        Dim bin As String = Path.Combine(S.Root, "bin"), noted As String = Path.Combine(S.Root, "opened.txt")
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > '" & noted & "'" & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "xdg-open")).WaitForExit()
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & Path.PathSeparator & oldPath)
+        Try
+            S.Form.ホームページに移動ToolStripMenuItem.PerformClick()
+            Dim waited As Stopwatch = Stopwatch.StartNew()
+            While Not File.Exists(noted) AndAlso waited.ElapsedMilliseconds < 10000 : Threading.Thread.Sleep(50) : End While
+            Assert.Equal("http://www.vendor-site.example/", File.ReadAllText(noted).Trim())
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+    End Sub
+
+    ' M17: a folder tile's cut / copy / paste acts on the folder whose name the tile shows, with the
+    ' folders made in an order other than their names' order.
+    <Fact>
+    Public Sub FolderTileActsOnTheFolderItShows()
+        For Each name As String In {"m", "b", "x", "a", "q", "f", "k", "c"}
+            Directory.CreateDirectory(Path.Combine(S.Root, "c", name))
+        Next
+        S.Go(S.Dir("c"))
+        Dim names As String() = F("ThumbFileName"), shown As Integer() = F("Q")
+        For i = 0 To 7
+            GetType(frmMain).GetField("FolderLabelNameIndex", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(S.Form, i)
+            Dim target = GetType(frmMain).GetMethod("GetTargetFolderPath", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(S.Form, {frmMain.FolderEditFrom.FromThumbNail})
+            Assert.Equal(S.Dir("c") & names(shown(i)), target)
+        Next
+    End Sub
+
     ' M1: selecting a tree folder passes its path through DirectoryExists before thumbnails are
     ' listed; a trailing separator is dropped, but the root itself keeps it and still exists.
     <Fact>

@@ -144,6 +144,14 @@ Public Class MapTests
         Assert.DoesNotContain("label: ""1""", Page())
     End Sub
 
+    ' G3: the whole map copied to the clipboard stays readable for the program that pastes it.
+    <Fact>
+    Public Sub CopyMap_LeavesAReadableImage()
+        OpenMap()
+        Map.コピーToolStripButton1.PerformClick()
+        Assert.True(HeldClipboardImage().Width > 0)
+    End Sub
+
     ' G4: distance measuring turns the page's measuring on; the end of measuring turns it off.
     <Fact>
     Public Sub DistanceMeasuring_OnAndOff()
