@@ -42,16 +42,6 @@ Public Module GdiHandles
         Return obj
     End Function
 
-    ''' <summary>The handle of an object already in the table, or 0.</summary>
-    Public Function HandleOf(ByVal obj As Object) As Integer
-        SyncLock HandleObjects
-            For Each kv In HandleObjects
-                If kv.Value Is obj Then Return kv.Key
-            Next
-        End SyncLock
-        Return 0
-    End Function
-
     ''' <summary>
     ''' The real address behind an Integer that stands for memory: the bits of a DIB section (the
     ''' section's bitmap takes up what is written there when it is next read) or an address put in

@@ -74,11 +74,6 @@ Partial Module mDrawPicture
         Return 0
     End Function
 
-    ' mDrawPicture.vb:217
-    Public Function PointerOfIShellFolder(ByVal isf As ShellDll.IShellFolder) As Integer
-        Return 0
-    End Function
-
     ' mDrawPicture.vb:218 — the address of a copy of the value, in memory an Integer can hold.
     Public Function PointerOfInteger(ByRef intVal As Integer) As Integer
         Dim p As Integer = ImagingCommon.LowAlloc(4)
@@ -433,11 +428,6 @@ Partial Module mDrawPicture
         Catch
             Return 0
         End Try
-    End Function
-
-    ' mDrawPicture.vb:266 (no caller)
-    Public Function GetVer8LicenseVersion(ByVal srcPassWord As String, ByRef tmpLicenseVersion As cPublicVar.EnumLicenseVersion) As Boolean
-        Return False
     End Function
 
     ' Writes srcFileSTR to outFileSTR with its Exif replaced by exif, keeping the Exif thumbnail.

@@ -110,9 +110,4 @@ Partial Module mDrawPicture
     Public Function RotateAnyAngleEx(ByVal hBitmap As Integer, ByVal dAngle As Single, ByRef iWidth As Integer, ByRef iHight As Integer) As Integer
         Return Turned(hBitmap, dAngle, iWidth, iHight)
     End Function
-
-    ' mDrawPicture.vb:286 (no caller)
-    Public Function SetTreeViewlParamAndImage(ByVal hWnd As Integer, ByVal hParent As Integer, ByRef hChild As Integer, ByVal pidlfq As IntPtr, ByVal pidlrel As IntPtr, ByVal FlaglParam As Boolean, ByVal FlagImage As Boolean) As Integer
-        Return 0
-    End Function
 End Module

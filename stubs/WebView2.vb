@@ -13,14 +13,11 @@ Namespace Global.Microsoft.Web.WebView2.Core
     Public Class CoreWebView2InitializationCompletedEventArgs
         Inherits EventArgs
         Public Property IsSuccess As Boolean
-        Public Property InitializationException As Exception
     End Class
 
     Public Class CoreWebView2ScriptDialogOpeningEventArgs
         Inherits EventArgs
         Public Property Message As String
-        Public Sub Accept()
-        End Sub
     End Class
 
     Public Class CoreWebView2WebMessageReceivedEventArgs
@@ -44,21 +41,11 @@ Namespace Global.Microsoft.Web.WebView2.Core
 
     Public Class CoreWebView2Settings
         Public Property IsZoomControlEnabled As Boolean = True
-        Public Property AreDefaultContextMenusEnabled As Boolean = True
-        Public Property AreDevToolsEnabled As Boolean = True
-        Public Property IsStatusBarEnabled As Boolean = True
-        Public Property AreDefaultScriptDialogsEnabled As Boolean = True
-        Public Property IsWebMessageEnabled As Boolean = True
-        Public Property IsScriptEnabled As Boolean = True
     End Class
 
     Public Class CoreWebView2Environment
-        Public ReadOnly Property UserDataFolder As String
-        Private Sub New(folder As String)
-            UserDataFolder = folder
-        End Sub
         Public Shared Function CreateAsync(browserExecutableFolder As String, userDataFolder As String, options As Object) As Task(Of CoreWebView2Environment)
-            Return Task.FromResult(New CoreWebView2Environment(userDataFolder))
+            Return Task.FromResult(New CoreWebView2Environment)
         End Function
     End Class
 

@@ -104,11 +104,6 @@ Partial Module mDrawPicture
         Return 1
     End Function
 
-    ' mDrawPicture.vb:337
-    Public Function CreateDIBitmap(ByVal hdc As Integer, ByVal lpInfoHeader As Integer, ByVal dwUsage As Integer, ByVal lpInitBits As Integer, ByVal lpInitInfo As Integer, ByVal wUsage As Integer) As Integer
-        Return 0
-    End Function
-
     ''' <summary>Copies (or stretches) the source DC's bitmap onto the destination DC.</summary>
     Private Function BltCore(ByVal hDest As Integer, ByVal x As Integer, ByVal y As Integer, ByVal w As Integer, ByVal h As Integer, ByVal hSrc As Integer, ByVal xs As Integer, ByVal ys As Integer, ByVal ws As Integer, ByVal hs As Integer, ByVal dwRop As Integer) As Integer
         Dim dst = DCOf(hDest), src = DCOf(hSrc)
@@ -151,11 +146,6 @@ Partial Module mDrawPicture
         lpObject.bmBitsPixel = CShort(bpp)
         lpObject.bmBits = If(dib Is Nothing, 0, dib.BitsHandle)
         Return Runtime.InteropServices.Marshal.SizeOf(GetType(BitmapEx))
-    End Function
-
-    ' mDrawPicture.vb:344
-    Public Function myRectangle(ByVal hdc As Integer, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
-        Return 0
     End Function
 
     ' mDrawPicture.vb:345
@@ -244,24 +234,10 @@ Partial Module mDrawPicture
         Return old
     End Function
 
-    ' mDrawPicture.vb:358
-    Public Function SetBkColor(ByVal hdc As Integer, ByVal crColor As Integer) As Integer
-        Dim dc = DCOf(hdc)
-        If dc Is Nothing Then Return &HFFFFFFFF
-        Dim old = ColorTranslator.ToWin32(dc.BackColor)
-        dc.BackColor = cPublicVar.ToColor(crColor)
-        Return old
-    End Function
-
     ' mDrawPicture.vb:360
     Public Function SetMapMode(ByVal hdc As Integer, ByVal nMapMode As Integer) As Integer
         ' Only MM_TEXT (one unit a pixel) is asked for, which is what System.Drawing draws in.
         Return If(DCOf(hdc) Is Nothing, 0, 1)
-    End Function
-
-    ' mDrawPicture.vb:394
-    Public Function GetDIBColorTable(ByVal hdc As Integer, ByVal uStartIndex As Integer, ByVal cEntries As Integer, ByRef pColors As RGBQUAD) As Integer
-        Return 0
     End Function
 
     ' mDrawPicture.vb:395

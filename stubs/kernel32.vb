@@ -106,11 +106,6 @@ Partial Module mDrawPicture
         Return GdiHandles.AddHandle(New WaitableTimer With {.Name = lpName})
     End Function
 
-    ' mDrawPicture.vb:375
-    Public Function OpenWaitableTimer(ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-        Return 0
-    End Function
-
     ' mDrawPicture.vb:376
     ''' <summary>A negative due time is relative, in 100 ns units; a positive one is a UTC FILETIME.</summary>
     Public Function SetWaitableTimer(ByVal hTimer As Integer, ByVal lpDueTime As FILETIME, ByVal lPeriod As Integer, ByVal pfnCompletionRoutine As Integer, ByVal lpArgToCompletionRoutine As Integer, ByVal fResume As Integer) As Integer
@@ -118,14 +113,6 @@ Partial Module mDrawPicture
         If t Is Nothing Then Return 0
         Dim due As Long = (CLng(lpDueTime.dwHighDateTime) << 32) Or (CLng(lpDueTime.dwLowDateTime) And &HFFFFFFFFL)
         t.Due = If(due < 0, DateTime.Now.AddTicks(-due), DateTime.FromFileTimeUtc(due).ToLocalTime())
-        Return 1
-    End Function
-
-    ' mDrawPicture.vb:377
-    Public Function CancelWaitableTimer(ByVal hTimer As Integer)
-        Dim t = TryCast(GdiHandles.GetHandleObject(hTimer), WaitableTimer)
-        If t Is Nothing Then Return 0
-        t.Due = DateTime.MaxValue
         Return 1
     End Function
 
@@ -154,11 +141,6 @@ Partial Module mDrawPicture
 End Module
 
 Partial Module mListViewCompare
-
-    ' mListViewCompare.vb:142
-    Private Function lstrlenA(ByRef lpString As Byte) As Integer
-        Return 0
-    End Function
 
     ' mListViewCompare.vb:143
     ''' <summary>

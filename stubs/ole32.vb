@@ -1,14 +1,6 @@
 ' Stand-in for ole32.dll, which the program called through Declare on Windows: the functions it calls,
 ' under the names and parameter forms of its Declares (kept in the source inside #If WINDOWS_DLL).
 
-Partial Class frmGoogleMap
-
-    ' frmGoogleMap.vb:90 (not called)
-    Private Shared Function OleDraw(ByVal pUnk As IntPtr, ByVal dwAspect As Integer, ByVal hDCDraw As IntPtr, ByRef lprcBounds As Rectangle) As Integer
-        Return 0
-    End Function
-End Class
-
 Partial Module mDrawPicture
 
     ' mDrawPicture.vb:434

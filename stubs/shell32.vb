@@ -10,7 +10,7 @@ Partial Class clsThumbnail
 Partial Class ShellInterop
 
     ' clsThumbnail.vb:7
-    ''' <summary>There is no shell namespace with thumbnail extractors here: E_NOTIMPL.</summary>
+    ''' <summary>The desktop folder of the thumbnail stand-in (ThumbnailShellFolder, items are full paths): S_OK.</summary>
     Public Shared Function SHGetDesktopFolder(<Runtime.InteropServices.Out()> ByRef ppshf As IShellFolder) As Integer
         ppshf = New Shell32.ThumbnailShellFolder()
         Return 0

@@ -5,11 +5,6 @@
 
 Partial Module mDrawPicture
 
-    ' mDrawPicture.vb:268 (frmMain calls its own SetWindowPos)
-    Public Function SetWindowPos(ByVal hWnd As Integer, ByVal hWndInsertAfter As Integer, ByVal x As Integer, ByVal y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As Integer) As Integer
-        Return 0
-    End Function
-
     ' mDrawPicture.vb:318
     Public Function GetParent(ByVal hwnd As Integer) As Integer
         Dim c = Control.FromHandle(New IntPtr(hwnd))
@@ -102,22 +97,6 @@ Partial Module mDrawPicture
         Return 1
     End Function
 
-    ' mDrawPicture.vb:396
-    Public Function FindWindowEx(ByVal hWnd As IntPtr, ByVal hwndChildAfter As IntPtr, ByRef lpszClass As String, ByRef lpszWindow As String) As IntPtr
-        Return IntPtr.Zero
-    End Function
-
-    ' mDrawPicture.vb:397
-    Public Function IsRectEmpty(ByRef lpRect As RECTEx) As Integer
-        Return If(lpRect.intRight <= lpRect.intLeft OrElse lpRect.intBottom <= lpRect.intTop, 1, 0)
-    End Function
-
-    ' mDrawPicture.vb:398
-    Public Function SetRectEmpty(ByRef lpRect As RECTEx) As Integer
-        lpRect = New RECTEx
-        Return 1
-    End Function
-
     ' mDrawPicture.vb:399
     Public Function FillRect(ByVal hdc As IntPtr, ByRef lpRect As RECTEx, ByVal hBrush As Integer) As Integer
         Dim dc = DCOf(hdc.ToInt32)
@@ -132,11 +111,6 @@ Partial Module mDrawPicture
     Public Function SetRect(ByRef lpRect As RECTEx, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer) As Integer
         lpRect.intLeft = X1 : lpRect.intTop = Y1 : lpRect.intRight = X2 : lpRect.intBottom = Y2
         Return 1
-    End Function
-
-    ' mDrawPicture.vb:401
-    Public Function InflateRect(ByRef lpRect As RECTEx, ByVal X As Integer, ByVal Y As Integer) As Integer
-        Return SetRect(lpRect, lpRect.intLeft - X, lpRect.intTop - Y, lpRect.intRight + X, lpRect.intBottom + Y)
     End Function
 
     ' mDrawPicture.vb:402
@@ -155,11 +129,6 @@ Partial Module mDrawPicture
         Return If(X >= lpRect.intLeft AndAlso X < lpRect.intRight AndAlso Y >= lpRect.intTop AndAlso Y < lpRect.intBottom, 1, 0)
     End Function
 
-    ' mDrawPicture.vb:406
-    Public Function SendMessageInt(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, ByRef lParam As Integer) As Integer
-        Return 0
-    End Function
-
     ' mDrawPicture.vb:435 (BFFM_SETSELECTIONW: SHBrowseForFolder's dialog takes the folder itself)
     Public Function SendMessageUnicode(ByVal hwnd As Integer, ByVal wMsg As Integer, ByVal wParam As Integer, <Runtime.InteropServices.MarshalAs(Runtime.InteropServices.UnmanagedType.LPWStr)> ByVal lParam As String) As Integer
         Return 0
@@ -167,11 +136,6 @@ Partial Module mDrawPicture
 End Module
 
 Partial Module mPrintPreview
-
-    ' mPrintPreview.vb:53
-    Public Function FindWindow(ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
-        Return 0
-    End Function
 
     ' mPrintPreview.vb:54
     Public Function GetDesktopWindow() As Integer
