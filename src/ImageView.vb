@@ -597,11 +597,7 @@ Friend Class ImageView
         Dim hPalette As Integer
         Dim bmpImage As Bitmap
         GetBppPallet(hBitmap, cBitPerPixel, HasPallet, hPalette)
-        If hPalette <> 0 Then
-            bmpImage = GdiHandles.BitmapFromHBitmap(hBitmap)
-        Else
-            bmpImage = GdiHandles.BitmapFromHBitmap(hBitmap)
-        End If
+        bmpImage = GdiHandles.BitmapFromHBitmap(hBitmap)
         FreePallet(hPalette)
         Return bmpImage
     End Function

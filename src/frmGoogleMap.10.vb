@@ -29,7 +29,7 @@ Partial Public Class frmGoogleMap
     End Sub
 
     Private Async Sub Google_MapReturnBefore()
-        ' Going back to the previous view is skipped in real-time mode.
+        ' Going back to the previous view is skipped while a distance or an area is being measured.
         If emKeisokuMode <> KeisokuMode.mm_None Then Return
         Try
             Await ExecuteScriptFunctionAsync("ReturnBefore")
