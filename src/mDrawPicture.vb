@@ -3377,7 +3377,7 @@ noexif:
         isf = Nothing
         numItems = CShItem.PidlCount(pidlFQ)
 
-        relPidl = IntPtr.Zero
+        relPidl = PointerOfInteger(attribs)
         ShellDll.SHGetDesktopFolder(isf)
         Dim pidls() As IntPtr
         pidls = CShItem.DecomposePIDL(pidlFQ)
