@@ -4,12 +4,11 @@ Imports ImageMagick
 ' The Exif pane's degree unit, the degree texts and the GPS editor's coordinate parse (issue 11).
 Public Class ExifViewerTests
     Inherits ProgramTest
-    Implements IDisposable
 
     ' mnuD / mnuDMS set m_DegUnit and show the pane again through ExifDataShow.
     <Fact>
     Public Sub ExifPane_ShowsLatitudeInDegrees_WhenTheUnitIsDegrees()
-        Dim file As String = Path.Combine(Path.GetTempPath(), "exifunit" & Guid.NewGuid().ToString("N") & ".jpg")
+        Dim file As String = Folder & "u.jpg"
         Using img As New MagickImage(MagickColors.Blue, 16, 16)
             Dim exif As New ExifProfile()
             exif.SetValue(ExifTag.GPSLatitudeRef, "S")
@@ -36,7 +35,6 @@ Public Class ExifViewerTests
             Next
         Finally
             cPublicVar.m_DegUnit = old
-            IO.File.Delete(file)
         End Try
     End Sub
 
@@ -79,18 +77,19 @@ Public Class ExifViewerTests
 
     ' ---- The viewer (ImageView) opened as a double-click in the main window opens it ----
 
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "viewer" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Folder As String = NewTempFolder("viewer")
     Private ReadOnly Seen As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
     Private Answer As String = "btnNoSave"
+    Private Editing As Action(Of frmGPSAddEx)
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         If IsFormShown("ImageView") Then
             Field("emFlagViewChanged", False)
             Viewer.Close()
         End If
         Closer.Dispose()
-        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        MyBase.Dispose()
     End Sub
 
     Private ReadOnly Property Viewer As ImageView
@@ -109,10 +108,19 @@ Public Class ExifViewerTests
         target.GetType().GetMethod(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(target, {target, If(e, EventArgs.Empty)})
     End Sub
 
-    ' Message boxes are answered Yes / OK, the save prompt with Answer, other dialogs closed; their texts are kept.
+    ' Message boxes are answered Yes / OK, the save prompt with Answer, the GPS editor (once it has
+    ' filled its boxes) with Editing from the message loop, other dialogs closed; their texts are kept.
     Private Sub Closer_Tick(sender As Object, e As EventArgs) Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible OrElse TypeOf f Is ImageView OrElse f Is Global.Sky_eye.My.MyProject.Forms.frmMain Then Continue For
+            Dim editor = TryCast(f, frmGPSAddEx)
+            If editor IsNot Nothing AndAlso Editing IsNot Nothing Then
+                If editor.ComboIDORef.Items.Count = 0 Then Continue For
+                Dim edit = Editing
+                Editing = Nothing
+                editor.BeginInvoke(New MethodInvoker(Sub() edit(editor)))
+                Continue For
+            End If
             Seen.Add(f.GetType.Name & ":" & String.Join(" ", f.Controls.Cast(Of Control).Select(Function(c) c.Text)))
             If TypeOf f Is frmImageViewSaveComfirm Then
                 Seen.Add(DirectCast(f, frmImageViewSaveComfirm).lblFileName.Text)
@@ -127,7 +135,6 @@ Public Class ExifViewerTests
 
     ' Photos with a white top-left quarter and Exif (maker TestCam), listed in the main window; the viewer shows the first.
     Private Sub OpenViewer(ByVal width As Integer, ByVal height As Integer, ByVal ParamArray names() As String)
-        Directory.CreateDirectory(Folder)
         For Each name In names
             Using bmp As New Bitmap(width, height), g = Graphics.FromImage(bmp), ms As New MemoryStream()
                 g.Clear(Color.Blue)
@@ -311,12 +318,33 @@ Public Class ExifViewerTests
         Assert.Equal(format, New MagickImageInfo(Folder & "s" & ext).Format)
     End Sub
 
-    ' V7: the GPS button opens frmGPSAddEx for the shown photo, the print button the preview.
+    ' V7, E1, E2: the GPS button opens frmGPSAddEx for the shown photo; its OK writes the position
+    ' typed into the photo's Exif, which the viewer's Exif list shows, and its delete takes the GPS
+    ' data out again. The print button opens the preview.
     <Fact>
-    Public Sub Viewer_GpsAndPrintButtonsOpenTheirWindows()
+    Public Sub Viewer_GpsEditorWritesAndDeletes_PrintOpensThePreview()
         OpenViewer(64, 48, "a.jpg")
+        Editing = Sub(f)
+                      f.ComboIDORef.SelectedIndex = 1
+                      f.ComboKEIDORef.SelectedIndex = 0
+                      f.ComboImageDirectionRef.SelectedIndex = 0
+                      f.txtIDODeg.Text = "33" : f.txtIDOMin.Text = "52" : f.txtIDOSec.Text = "4.5"
+                      f.txtKEIDODeg.Text = "151" : f.txtKEIDOMin.Text = "12" : f.txtKEIDOSec.Text = "36"
+                      f.txtImageDirection.Text = "43" : f.txtAltitude.Text = "86"
+                      f.btnOK.PerformClick()
+                  End Sub
         Handler(Viewer, "btnAddGPSData_Click")
-        Assert.Contains(Seen, Function(t) t.StartsWith("frmGPSAddEx:"))
+        Dim row = Function(t As String) Viewer.ListView1.Items.Cast(Of ListViewItem)().FirstOrDefault(Function(i) i.Text = t)?.SubItems(1).Text
+        Assert.True(cGPS.HasIDOKEIDOInfo(Folder & "a.jpg"))
+        Assert.Equal("南緯", row("緯度の南北"))
+        Assert.Equal("33度52分4.500秒", row("緯度"))
+        Assert.Equal("86(海抜基準)", row("高度"))
+        Assert.Equal("TestCam", row("メーカー名"))
+        Editing = Sub(f) f.btnDeleteGPSData.PerformClick()
+        Handler(Viewer, "btnAddGPSData_Click")
+        Assert.False(cGPS.HasIDOKEIDOInfo(Folder & "a.jpg"))
+        Assert.Null(row("緯度"))
+        Assert.Equal("TestCam", row("メーカー名"))
         Closer.Stop()
         mPrintPreview.PrintPreviewForm = New frmPreview
         Handler(Viewer, "btnPreview_Click")

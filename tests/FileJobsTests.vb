@@ -4,21 +4,19 @@ Imports System.Reflection
 ' favourites) through the program's own forms and routines, on files the tests make.
 Public Class FileJobsTests
     Inherits ProgramTest
-    Implements IDisposable
 
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "filejobs" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Folder As String = NewTempFolder("filejobs")
     Private ReadOnly Messages As New List(Of String)
     Private WithEvents Closer As New Windows.Forms.Timer With {.Interval = 100}
 
     Public Sub New()
-        Directory.CreateDirectory(Folder)
         mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar
         Closer.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Closer.Dispose()
-        Directory.Delete(Folder, True)
+        MyBase.Dispose()
     End Sub
 
     Private Pending As New Queue(Of String)
@@ -262,8 +260,6 @@ Public Class FileJobsTests
     ' so closing the main window writes nothing back.
     <Fact>
     Public Sub SettingFileDelete_DeletesBothFiles()
-        Dim old As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Folder)
         Try
             Dim settings As String = mDrawPicture.GetSettingFileFolderPath() & Path.DirectorySeparatorChar
             File.WriteAllText(settings & "Map.ini", "x")
@@ -276,7 +272,6 @@ Public Class FileJobsTests
             Assert.True(cPublicVar.m_FlagSettingFileDeleted)
         Finally
             cPublicVar.m_FlagSettingFileDeleted = False
-            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", old)
         End Try
     End Sub
 End Class

@@ -17,10 +17,9 @@ Public Class GpxTests
         "<wpt lat=""35.3"" lon=""139.3""><ele>30</ele><name>East</name></wpt>" &
         "</gpx>"
 
-    Private m_Dir As String = Path.Combine(Path.GetTempPath(), "gpxtest_" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly m_Dir As String = NewTempFolder("gpxtest_")
 
     Private Function LoadGPX(ByVal strText As String) As Boolean
-        Directory.CreateDirectory(m_Dir)
         Dim strPath As String = Path.Combine(m_Dir, Guid.NewGuid().ToString("N") & ".gpx")
         File.WriteAllText(strPath, strText)
         cGPXData.m_GPXInfo.strGPXFilePath = strPath
@@ -86,7 +85,6 @@ Public Class GpxTests
         Assert.Equal({GpxObjectType.WayPoint, GpxObjectType.Track, GpxObjectType.WayPoint, GpxObjectType.Route,
                       GpxObjectType.Track, GpxObjectType.WayPoint}, kinds.ToArray())
 
-        Directory.CreateDirectory(m_Dir)
         Dim strPath As String = Path.Combine(m_Dir, "label.gpx")
         File.WriteAllText(strPath, strText)
         Dim labels As ArrayList = Nothing

@@ -7,9 +7,11 @@ Public Class MainWindowTests
     Implements IClassFixture(Of MainWindowTests.Started)
 
     ' One start for the class: a settings folder, and photos in a/ (three, and a folder sub/) and b/ (one).
+    ' At the class's end the main window closes, XDG_CONFIG_HOME is put back and the folder deleted.
     Public Class Started
         Implements IDisposable
         Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "mwt" & Guid.NewGuid().ToString("N"))
+        Private ReadOnly OldConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
 
         Public Sub New()
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
@@ -56,15 +58,20 @@ Public Class MainWindowTests
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Form.Close()
-            Closer.Dispose()
-            Directory.Delete(Root, True)
+            Try
+                Form.Close()
+                Closer.Dispose()
+            Finally
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfig)
+                Directory.Delete(Root, True)
+            End Try
         End Sub
     End Class
 
     Private ReadOnly S As Started
 
     Public Sub New(ByVal started As Started)
+        MyBase.New(Path.Combine(started.Root, "config"))
         S = started
         S.Go(S.Dir("a"))
     End Sub

@@ -1,19 +1,18 @@
 Imports System.Reflection
 Imports System.Runtime.InteropServices
+Imports System.Xml.Linq
 Imports ImageMagick
 
 ' Maps (issue 12): Google Earth, the map window with Google Map and the GSI layers, GPX tracks and
 ' the start from another program, through the program's own handlers on photos the tests make.
 Public Class MapTests
     Inherits ProgramTest
-    Implements IDisposable
 
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "maptest" & Guid.NewGuid().ToString("N")) & Path.DirectorySeparatorChar
+    Private ReadOnly Folder As String = NewTempFolder("maptest")
     Private ReadOnly Closer As New Timer With {.Interval = 100}
     Private ReadOnly Messages As New List(Of String)
 
     Public Sub New()
-        Directory.CreateDirectory(Folder)
         mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar.ToString()
         cGPXData.SetPinMarkerNameArray()
         ' Three photos at different places and times; b.jpg has a direction. No names in date order.
@@ -43,10 +42,10 @@ Public Class MapTests
         Closer.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Closer.Dispose()
         If Map IsNot Nothing AndAlso Not Map.IsDisposed Then Map.Close()
-        Directory.Delete(Folder, True)
+        MyBase.Dispose()
     End Sub
 
     Private Sub MakeJpeg(name As String, lat As Double, lng As Double, taken As String, direction As Integer)
@@ -194,17 +193,28 @@ Public Class MapTests
         Assert.False(Application.OpenForms.OfType(Of frmGoogleMap).Any())
     End Sub
 
-    ' M19: with nothing selected the program asks (answered Yes: all photos), writes doc.kml with
-    ' the photos that have GPS, and with no .kml association here shows frmWarning.
+    ' M19: with nothing selected the program asks (answered Yes: all photos), writes doc.kml with a
+    ' placemark and a style for each photo that has GPS, at its position (an "&" in the name made
+    ' full-width, so that the file stays XML), and with no .kml association here shows frmWarning.
     <Fact>
     Public Sub GoogleEarth_NothingSelected_AsksThenWritesKmlForAll()
+        File.Move(Folder & "a.jpg", Folder & "a&b.jpg")
         Dim main = Sky_eye.My.MyProject.Forms.frmMain
+        Dim selectAll As EventHandler = Sub() Select3("a&b.jpg", "b.jpg", "c.jpg")
         mDrawPicture.SelectedTotalNum = 0
-        AddHandler main.サムネイル全選択ToolStripButton1.Click, Sub() Select3("a.jpg", "b.jpg", "c.jpg")
-        main.GoogleEarthShow()
-        Dim kml = File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sky-eye", "Google_Earth", "doc.kml"))
-        Assert.Equal(3, Text.RegularExpressions.Regex.Matches(kml, "<Placemark>").Count)
-        Assert.Contains("<coordinates>141.35,43.06,0</coordinates>", kml)
+        AddHandler main.サムネイル全選択ToolStripButton1.Click, selectAll
+        Try
+            main.GoogleEarthShow()
+        Finally
+            RemoveHandler main.サムネイル全選択ToolStripButton1.Click, selectAll
+        End Try
+        Dim ns As XNamespace = "http://www.opengis.net/kml/2.2"
+        Dim doc = XDocument.Load(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sky-eye", "Google_Earth", "doc.kml"))
+        Dim marks = doc.Descendants(ns + "Placemark").ToList()
+        Assert.Equal({"a＆b.jpg", "b.jpg", "c.jpg"}, marks.Select(Function(m) m.Element(ns + "name").Value))
+        Assert.Equal({"139.76,35.68,0", "135.5,34.7,0", "141.35,43.06,0"}, marks.Select(Function(m) m.Descendants(ns + "coordinates").Single().Value.Trim()))
+        Assert.Equal("#msn_0000000000000002", marks(1).Element(ns + "styleUrl").Value)
+        Assert.Equal(3, doc.Descendants(ns + "StyleMap").Count())
         Assert.Equal(DialogResult.Cancel, mDrawPicture.ReturnDialog)
     End Sub
 

@@ -6,12 +6,6 @@ Imports Microsoft.Win32
 Public Class PrintDeviceTests
     Inherits ProgramTest
 
-    Private Shared Function NewTempFolder() As String
-        Dim folder = Path.Combine(Path.GetTempPath(), "skyeye-print-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(folder)
-        Return folder & Path.DirectorySeparatorChar
-    End Function
-
     Private Shared Sub SaveJpeg(file As String, Optional withGPS As Boolean = False)
         Using img As New MagickImage(MagickColors.SteelBlue, 64, 48)
             If withGPS Then
@@ -53,10 +47,11 @@ Public Class PrintDeviceTests
         Return shown
     End Function
 
-    ' M27: the preview pages forward and back, and zooms in.
+    ' M27: the preview gets one page per selected photo and opens on page 1; it pages forward and
+    ' back, and zooms in.
     <Fact>
     Public Sub Preview_PagesForwardBackAndZooms()
-        Dim folder = NewTempFolder()
+        Dim folder = NewTempFolder("skyeye-print-")
         SaveJpeg(folder & "a.jpg")
         SaveJpeg(folder & "b.jpg")
         Selected(folder, "a.jpg", "b.jpg")
@@ -64,6 +59,8 @@ Public Class PrintDeviceTests
         mPrintPreview.PrintPreviewForm = New frmPreview
         mPrintPreview.PrintPreview()
         With mPrintPreview.PrintPreviewForm
+            Assert.Equal(2, .XlsxReport1.Page.TotalCount)
+            Assert.Equal(1, .XlsxReport1.Option.ViewPage)
             Invoke(mPrintPreview.PrintPreviewForm, "btn次ページ_Click")
             Assert.Equal(2, .XlsxReport1.Option.ViewPage)
             Assert.Equal("2/2", .txtPageNum.Text)
@@ -107,7 +104,7 @@ Public Class PrintDeviceTests
     ' M23, frmMakeGPSThumbNail's count: photos with GPS of the selected ones.
     <Fact>
     Public Sub ShootingPositionMap_CountsSelectedPhotosWithGPS()
-        Dim folder = NewTempFolder()
+        Dim folder = NewTempFolder("skyeye-print-")
         SaveJpeg(folder & "gps.jpg", True)
         SaveJpeg(folder & "plain.jpg")
         Selected(folder, "gps.jpg", "plain.jpg")
@@ -120,7 +117,7 @@ Public Class PrintDeviceTests
     ' name Shift-JIS cannot hold goes as RTF behind its marker.
     <Fact>
     Public Sub SelectionFile_ShiftJISAndOtherNames()
-        Dim folder = NewTempFolder()
+        Dim folder = NewTempFolder("skyeye-print-")
         Selected(folder, "写真.jpg", "café.jpg")
         Dim file = folder & "mapget_photoselection.txt"
         GetType(mGPSThumbNail).GetMethod("WriteSelectedPicFilePath", BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, {file})
@@ -138,7 +135,7 @@ Public Class PrintDeviceTests
     Public Sub CompanionLookup_RegistryPathAndVersion()
         Dim subKey = "Software\Sky-eye tests\" & Guid.NewGuid().ToString("N")
         Dim companion = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "..", "..", "..", "..", "src", "bin", "Debug", "net48", "companion"))
-        Dim old = NewTempFolder()
+        Dim old = NewTempFolder("skyeye-print-")
         mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar
         IO.File.Copy(Path.Combine(Path.GetDirectoryName(GetType(frmMain).Assembly.Location), "Skyeye.exe"), old & "Mapget Pro.exe")
         Try
@@ -182,16 +179,18 @@ Public Class PrintDeviceTests
         End Using
     End Sub
 
-    ' M29: the device under the computer in the tree, its folder, and a photo deleted from it.
+    ' M29: a device folder is counted as a connected device and shown under the computer in the
+    ' tree, with its folder; a photo is deleted from it.
     <Fact>
     Public Sub Device_InTheTreeAndPhotoDeleted()
-        Dim root = NewTempFolder()
+        Dim root = NewTempFolder("skyeye-print-")
         Dim dcim = Path.Combine(root, "Camera", "DCIM")
         Directory.CreateDirectory(dcim)
         SaveJpeg(Path.Combine(dcim, "p.jpg"))
         SaveJpeg(Path.Combine(dcim, "q.jpg"))
         Environment.SetEnvironmentVariable("SKYEYE_WPD_ROOT", root)
         Try
+            Assert.Equal(1, mWPD.RefreshWPDNum())
             Using tree As New TV
                 tree.MakeRootNode()
                 tree.Nodes(0).Expand()
@@ -200,6 +199,7 @@ Public Class PrintDeviceTests
                 Dim device = computer.Nodes.Cast(Of TreeNode).Single(Function(n) n.Text = "Camera")
                 Assert.Equal("DEVICE", CType(device.Tag, CShItem).WPDFolderID)
                 Assert.True(mWPD.IsWPD(CType(device.Tag, CShItem).Path))
+                Assert.False(mWPD.IsWPD(CShItem.MyComputerItem & "\\?\other"))
                 device.Expand()
                 Dim folder = CType(device.Nodes(0).Tag, CShItem)
                 Assert.Equal("DCIM", device.Nodes(0).Text)

@@ -5,9 +5,6 @@ Imports System.Resources
 Public Class ResourceTests
     Inherits ProgramTest
 
-    ' Forms whose stand-in controls (browser, report) do not yet take BeginInit; their resources are
-    ' still read below. Empty this list when those stand-ins are in.
-
     ' Every form whose designer reads its embedded resources opens without a missing-resource error;
     ' the images, icons and image lists come back as the types the designers and My.Resources cast to.
     <Fact>

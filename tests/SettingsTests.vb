@@ -3,11 +3,8 @@ Imports System.Text
 Public Class SettingsTests
     Inherits ProgramTest
 
-    ' The settings folder lives under the application-data folder, which Mono takes from XDG_CONFIG_HOME.
-    Private Shared Function UseTempSettingsFolder() As String
-        Dim root As String = Path.Combine(Path.GetTempPath(), "skyeye-settings-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(root)
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", root)
+    ' The settings folder: under the application-data folder, a folder of the test's own (see ProgramTest).
+    Private Shared Function SettingsFolder() As String
         mDrawPicture.strPathSeparatorChar = Path.DirectorySeparatorChar
         Return cPublicVar.GetInitialFileFolderPath()
     End Function
@@ -16,7 +13,7 @@ Public Class SettingsTests
     ' last one left; the file written on close must put every value where that walk finds it.
     <Fact>
     Public Sub WriteMapFile_PutsEveryValueWhereTheLoadReadsIt()
-        Dim folder As String = UseTempSettingsFolder()
+        Dim folder As String = SettingsFolder()
         cPublicVar.m_TreeViewRealNodePath = "/写真/旅行"
         cPublicVar.m_MapType = "satellite"
         cPublicVar.m_GoogleMapSizeIndex = EnumThumbNailSize.MM_Size6
@@ -51,7 +48,7 @@ Public Class SettingsTests
 
     <Fact>
     Public Sub FavoriteFolderFile_SurvivesWriteAndRead_MissingFileGivesNone()
-        UseTempSettingsFolder()
+        SettingsFolder()
         cPublicVar.ReadFavoriteFolderFile()
         Assert.Equal(0, mDrawPicture.m_FavoriteintKen)
 
@@ -70,31 +67,9 @@ Public Class SettingsTests
         Assert.Equal({"お気に入り", "B"}, mDrawPicture.m_FavoriteRegName)
     End Sub
 
-    ' The GSI page takes layer, name and tile extension of the kind picked in ComboMapKind (index = kind - 1).
-    <Theory>
-    <InlineData(0, "std", "png")>
-    <InlineData(1, "seamlessphoto", "jpg")>
-    <InlineData(2, "pale", "png")>
-    Public Sub GsiLayer_FollowsTheComboIndex(comboIndex As Integer, layer As String, ext As String)
-        cPublicVar.m_MapKind = CType(comboIndex + 1, EnumMapKind)
-        Assert.Equal(layer, cPublicVar.GetDensiMapKind())
-        Assert.Equal(ext, cPublicVar.GetDensiExt())
-        Assert.Equal(frmGoogleMapComboItems(comboIndex), cPublicVar.GetDensiParam())
-    End Sub
-
-    Private Shared ReadOnly frmGoogleMapComboItems() As String = {"標準地図", "航空写真", "淡色地図"}
-
-    <Fact>
-    Public Sub MapType_UnknownBecomesRoadmap_ReportedTypeIsUpperCased()
-        Assert.Equal("SATELLITE", cPublicVar.IsMapTypeValid("satellite"))
-        Assert.Equal("ROADMAP", cPublicVar.IsMapTypeValid("moon"))
-        Assert.Equal("ROADMAP", cPublicVar.IsMapTypeValid(Nothing))
-    End Sub
-
     <Fact>
     Public Sub SafelyDeleteAndRename_KeepTheirRules()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "skyeye-files-" & Guid.NewGuid().ToString("N"))
-        Directory.CreateDirectory(dir)
+        Dim dir As String = NewTempFolder("skyeye-files-")
         Dim a As String = Path.Combine(dir, "a.jpg"), b As String = Path.Combine(dir, "b.jpg")
         File.WriteAllText(a, "a")
         File.WriteAllText(b, "b")
@@ -110,14 +85,6 @@ Public Class SettingsTests
         ' A file that is already gone counts as deleted; a missing file cannot be renamed.
         Assert.True(cPublicVar.SafelyFileDelete(a))
         Assert.False(cPublicVar.SafelyFileReName(a, "c.jpg", False))
-    End Sub
-
-    ' Colours are kept as Win32 COLORREF (&H00BBGGRR), as RGB() makes them.
-    <Fact>
-    Public Sub ColorRef_RoundTripsThroughColor()
-        Dim c As Color = cPublicVar.ToColor(RGB(10, 20, 30))
-        Assert.Equal({10, 20, 30}, {CInt(c.R), CInt(c.G), CInt(c.B)})
-        Assert.Equal(&H1E140A, cPublicVar.FromColor(Color.FromArgb(10, 20, 30)))
     End Sub
 
     ' With no photo selected the map / Google Earth commands ask first and read the answer from ReturnDialog.

@@ -31,7 +31,7 @@ Public Class ShellTests
     ' A path goes to a PIDL and back; its pieces, its parent and its last item join again to the whole.
     <Fact>
     Public Sub PidlHelpers_RoundTrip()
-        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "shell-" & Guid.NewGuid.ToString("N"), "写真")).FullName
+        Dim dir As String = Directory.CreateDirectory(NewTempFolder("shell-") & "写真").FullName
         Dim rel As IntPtr
         Dim pidl As IntPtr = mDrawPicture.GetPIDL(dir, rel)
         Assert.Equal(dir, mDrawPicture.GetPathFromPIDL(pidl))
@@ -61,14 +61,13 @@ Public Class ShellTests
         For Each p As IntPtr In {pidl, rel, joined, parent, last, whole}
             Marshal.FreeCoTaskMem(p)
         Next
-        Directory.Delete(Path.GetDirectoryName(dir), True)
     End Sub
 
     ' EnumObjects lists folders only or files too, hidden ones only with INCLUDEHIDDEN; an empty
     ' folder lists nothing, and a folder that is gone fails.
     <Fact>
     Public Sub EnumObjects_FollowsFlags()
-        Dim dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "shell-" & Guid.NewGuid.ToString("N"))).FullName
+        Dim dir As String = Directory.CreateDirectory(NewTempFolder("shell-") & "d").FullName
         Directory.CreateDirectory(Path.Combine(dir, "sub"))
         Directory.CreateDirectory(Path.Combine(dir, ".hiddensub"))
         Directory.CreateDirectory(Path.Combine(dir, "empty"))
