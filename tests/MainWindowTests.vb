@@ -7,9 +7,11 @@ Public Class MainWindowTests
     Implements IClassFixture(Of MainWindowTests.Started)
 
     ' One start for the class: a settings folder, and photos in a/ (three, and a folder sub/) and b/ (one).
+    ' At the class's end the main window closes, XDG_CONFIG_HOME is put back and the folder deleted.
     Public Class Started
         Implements IDisposable
         Public ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "mwt" & Guid.NewGuid().ToString("N"))
+        Private ReadOnly OldConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
 
         Public Sub New()
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Root, "config"))
@@ -56,15 +58,20 @@ Public Class MainWindowTests
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
-            Form.Close()
-            Closer.Dispose()
-            Directory.Delete(Root, True)
+            Try
+                Form.Close()
+                Closer.Dispose()
+            Finally
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", OldConfig)
+                Directory.Delete(Root, True)
+            End Try
         End Sub
     End Class
 
     Private ReadOnly S As Started
 
     Public Sub New(ByVal started As Started)
+        MyBase.New(Path.Combine(started.Root, "config"))
         S = started
         S.Go(S.Dir("a"))
     End Sub
@@ -202,16 +209,12 @@ Public Class MainWindowTests
     End Sub
 
     ' M12: the selected photo goes to the clipboard as an image of its own size, one that stays
-    ' usable after the copy (Mono's clipboard hands out the image it holds, which is read here, as
-    ' the same process cannot ask its own X selection for it).
+    ' usable after the copy.
     <Fact>
     Public Sub CopyPutsTheSelectedPhotoOnTheClipboard()
         ClickCell(1)
         S.Form.クリップボードにコピーToolStripMenuItem.PerformClick()
-        Dim x11 As Type = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUIX11")
-        Dim held As Object = x11.GetField("Clipboard", BindingFlags.NonPublic Or BindingFlags.Static).GetValue(Nothing)
-        Dim img As Image = CType(held.GetType().GetField("image_source", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).GetValue(held), Image)
-        Assert.Equal(New Size(160, 120), img.Size)
+        Assert.Equal(New Size(160, 120), HeldClipboardImage().Size)
     End Sub
 
     ' M28: the version dialog opens from the help menu and closes.
