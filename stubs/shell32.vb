@@ -1,7 +1,8 @@
 ' Stand-in for shell32.dll, which the program called through Declare on Windows: the functions it calls,
 ' under the names and parameter forms of its Declares (kept in the source inside #If WINDOWS_DLL).
 ' File operations go through System.IO, the folder picker through FolderBrowserDialog, special
-' folders through Environment.GetFolderPath, programs through Process.Start.
+' folders through Environment.GetFolderPath, programs through Process.Start; the shell's open of a
+' document or an address (ShellOpen) through xdg-open.
 
 Imports System.IO
 Imports System.Runtime.InteropServices
