@@ -9,6 +9,7 @@ Public Class ComboBoxEx
     ' *  Windowsメッセージ定数
     ' ****************************************************************
     Const CBN_DROPDOWN As Integer = 7      '  ドロップダウンされた
+    Const WM_REFLECT_COMMAND As Integer = &H2111   '  親から反射された WM_COMMAND
     Const WM_LBUTTONDOWN As Long = &H201   '  マウスの左ボタンが押された
 
     ' ****************************************************************
@@ -28,8 +29,9 @@ Public Class ComboBoxEx
 
         Select Case m.Msg
 
-            ' Empty case: this message is dropped and never reaches the base ComboBox.
-            Case CBN_DROPDOWN                 '  ドロップダウンされた
+            ' Only the reflected dropdown notification is dropped; other commands reach the base ComboBox.
+            Case WM_REFLECT_COMMAND           '  ドロップダウンされた
+                If ((m.WParam.ToInt64() >> 16) And &HFFFF) <> CBN_DROPDOWN Then MyBase.WndProc(m)
                 '                          ドロップダウンイベントが実行されてしまう
                 '                          このメッセージをキャンセルすることにより対処する
                 '                     （MSDN クイズ・オブ・ザ・マンス　最新の一問　No.12の応答）
