@@ -11,7 +11,7 @@ Public Enum GpxColor As UInteger
 
     DarkGreen = &HFF008B00&
 
-    DarkYellow = &H8B8B0000&
+    DarkYellow = &HFF8B8B00&
 
     DarkBlue = &HFF00008B&
 
