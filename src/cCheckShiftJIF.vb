@@ -16,7 +16,7 @@ Module cCheckShiftJIF
         'ただし、一部の文字（噌など）は含まれていない。
 
         Dim i As Integer
-        Dim c As Short
+        Dim c As Integer
 
         Dim eee As System.Text.EncoderFallback
         Dim ddd As System.Text.DecoderFallback
@@ -46,7 +46,7 @@ Module cCheckShiftJIF
         ' rejected.
         For i = 0 To strText.Length - 1
             '文字コードを調べる
-            c = Asc(strText.Substring(i, 1))
+            c = Asc(strText.Substring(i, 1)) And &HFFFF
             ' 文字コードを調べてShift JISに無い文字であれば「False」を返す
             If (c >= &H8740 And c <= &H8799) Or (c >= &HF040 And c <= &HF9FC) Or (c >= &HFA40 And c <= &HFC4B) Or (c = &H81BE) Or (c = &H81BF) Or (c = &H81E6) Or (c = 60) Or (c = 62) Then
                 CheckShiftJIS = False
