@@ -74,9 +74,9 @@ Module cExifData
             Case 2
                 strReturn = "ノーマルAE"
             Case 3
-                strReturn = "シャッター優先AE"
-            Case 4
                 strReturn = "絞り優先AE"
+            Case 4
+                strReturn = "シャッター優先AE"
             Case 5
                 strReturn = "Creative プログラム"
             Case 6
