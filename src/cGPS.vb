@@ -185,11 +185,13 @@ Module cGPS
         ' m_DegUnit picks the style. -35.5 gives 35°30'00.00''S in degree-minute-second mode and
         ' 35.5°S otherwise.
         If m_DegUnit = cPublicVar.EnumDegUnit.MM_DegreeMinuteSecond Then
-            ' Fix truncates toward zero, and the value is already non-negative here, so minutes
-            ' and seconds come only from the fractional part.
-            intDegree = Fix(tmpIDO)
-            intMinute = Fix(((tmpIDO - intDegree) * 60))
-            dblSecond = ((tmpIDO - intDegree) * 60 - intMinute) * 60
+            ' Fix truncates toward zero, and the value is already non-negative here, so degrees,
+            ' minutes and seconds are split from the total seconds rounded to two places.
+            dblSecond = Math.Round(tmpIDO * 3600, 2)
+            intDegree = Fix(dblSecond / 3600)
+            dblSecond = dblSecond - intDegree * 3600
+            intMinute = Fix(dblSecond / 60)
+            dblSecond = dblSecond - intMinute * 60
             strIDO = intDegree.ToString("###0") & "°" & intMinute.ToString("00") & "'" & dblSecond.ToString("00.00") & "''" & strIndex
         Else
             strIDO = Math.Round(tmpIDO, 6) & "°" & strIndex
@@ -218,9 +220,11 @@ Module cGPS
         End If
 
         If m_DegUnit = cPublicVar.EnumDegUnit.MM_DegreeMinuteSecond Then
-            intDegree = Fix(tmpKEIDO)
-            intMinute = Fix(((tmpKEIDO - intDegree) * 60))
-            dblSecond = ((tmpKEIDO - intDegree) * 60 - intMinute) * 60
+            dblSecond = Math.Round(tmpKEIDO * 3600, 2)
+            intDegree = Fix(dblSecond / 3600)
+            dblSecond = dblSecond - intDegree * 3600
+            intMinute = Fix(dblSecond / 60)
+            dblSecond = dblSecond - intMinute * 60
             strKEIDO = intDegree.ToString("###0") & "°" & intMinute.ToString("00") & "'" & dblSecond.ToString("00.00") & "''" & strIndex
         Else
             strKEIDO = Math.Round(tmpKEIDO, 6) & "°" & strIndex
@@ -410,12 +414,13 @@ Module cGPS
     Public Function GetHEICWebPGPSIDOKEIDO(ByVal strFilepath As String, ByRef tmIDO As Double, ByRef tmKEIDO As Double, ByRef strIDO As String,
        ByRef strKEIDO As String, ByRef tmDirection As Single) As Boolean
 
+        Dim image As ImageMagick.IMagickImage = Nothing
         Try
 			Dim ExifGPSana As ImageMagick.Rational
 			Dim gpsData As ImageMagick.Rational()
 			Dim tempData As ImageMagick.IExifValue = Nothing
 
-			Dim image As ImageMagick.IMagickImage = New ImageMagick.MagickImage(strFilepath)
+			image = New ImageMagick.MagickImage(strFilepath)
 
                 Dim strIDONS As String = String.Empty '北緯、南緯
                 Dim strKEIDOEW As String = String.Empty '東経、西経
@@ -454,12 +459,14 @@ Module cGPS
                             ' Expects three rationals: degrees, minutes and seconds, in that
                             ' order. Fewer entries throw, and the Catch turns that into False.
                             gpsData = CType(tempData.GetValue, ImageMagick.Rational())
-							' CInt rounds degrees and minutes to whole numbers, and seconds are
+							' CInt rounds degrees to a whole number, fractional minutes are carried
+							' into the seconds, and seconds are
 							' rounded to three places. 35/1, 30/1, 1234/100 gives 35 + 30/60 +
 							' 12.34/3600, about 35.503428.
 							degree = CInt(CSng(gpsData(0).Numerator) / CSng(gpsData(0).Denominator))
-							minute = CInt(CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator))
-							second = CSng(gpsData(2).Numerator) / CSng(gpsData(2).Denominator)
+							minute = Fix(CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator))
+							second = CSng(gpsData(2).Numerator) / CSng(gpsData(2).Denominator) _
+							 + (CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator) - minute) * 60
                             second = Math.Round(second, 3)
                             tmIDO = degree + minute / 60 + second / 3600
                             If strIDONS = "南緯" Then
@@ -475,8 +482,9 @@ Module cGPS
 
                             gpsData = CType(tempData.GetValue, ImageMagick.Rational())
 							degree = CInt(CSng(gpsData(0).Numerator) / CSng(gpsData(0).Denominator))
-							minute = CInt(CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator))
-							second = CSng(gpsData(2).Numerator) / CSng(gpsData(2).Denominator)
+							minute = Fix(CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator))
+							second = CSng(gpsData(2).Numerator) / CSng(gpsData(2).Denominator) _
+							 + (CSng(gpsData(1).Numerator) / CSng(gpsData(1).Denominator) - minute) * 60
                             second = Math.Round(second, 3)
                             tmKEIDO = degree + minute / 60 + second / 3600
                             If strKEIDOEW = "西経" Then
@@ -502,6 +510,7 @@ Module cGPS
             ' Reached when the image has no EXIF profile.
             Return False
         Catch
+            If image IsNot Nothing Then image.Dispose()
             Return False
         End Try
 

@@ -1682,10 +1682,10 @@ no_KEIDO:
                 ' Decimal degrees: 35.6812 gives degree 35, 0.6812 × 60 = 40.872 gives minute 40,
                 ' and 0.872 × 60 = 52.32 seconds. Fix truncates toward zero.
                 Dim pntData As Double
-                pntData = Val(strData)
-                tmpDeg = CInt(Fix(pntData))
-                tmpMin = CInt(Fix((pntData - tmpDeg) * 60))
-                tmpSec = (((pntData - tmpDeg) * 60) - tmpMin) * 60
+                pntData = Math.Round(Val(strData) * 3600, 3)
+                tmpDeg = CInt(Fix(pntData / 3600))
+                tmpMin = CInt(Fix((pntData - tmpDeg * 3600) / 60))
+                tmpSec = pntData - tmpDeg * 3600 - tmpMin * 60
 
             End If
         End If

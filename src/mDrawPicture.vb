@@ -2675,11 +2675,12 @@ Module mDrawPicture
                     If exifValue IsNot Nothing Then
 
                         rationals = CType(exifValue.GetValue, ImageMagick.Rational())
-                        ' Degrees and minutes are rounded to whole numbers and seconds to three
-                        ' decimals. Example: 35/1, 39/1 and 2938/100 give 35度39分29.380秒.
+                        ' Degrees are rounded to a whole number, fractional minutes are carried into
+                        ' the seconds, and seconds are rounded to three decimals. Example: 35/1, 39/1
+                        ' and 2938/100 give 35度39分29.380秒.
                         lat_d = CInt(rationals(0).Numerator / rationals(0).Denominator)
-                        lat_m = CInt(rationals(1).Numerator / rationals(1).Denominator)
-                        lat_s = CSng(Math.Round(rationals(2).Numerator / rationals(2).Denominator, 3))
+                        lat_m = Fix(rationals(1).Numerator / rationals(1).Denominator)
+                        lat_s = CSng(Math.Round(rationals(2).Numerator / rationals(2).Denominator + (rationals(1).Numerator / rationals(1).Denominator - lat_m) * 60, 3))
 
                         strData = lat_d.ToString & "度" & lat_m.ToString & "分" & lat_s.ToString("###0.000") & "秒"
                         AddHEICExifItem("緯度", strData, objListView)
@@ -2696,8 +2697,8 @@ Module mDrawPicture
 
                         rationals = CType(exifValue.GetValue, ImageMagick.Rational())
                         lat_d = CInt(rationals(0).Numerator / rationals(0).Denominator)
-                        lat_m = CInt(rationals(1).Numerator / rationals(1).Denominator)
-                        lat_s = CSng(Math.Round(rationals(2).Numerator / rationals(2).Denominator, 3))
+                        lat_m = Fix(rationals(1).Numerator / rationals(1).Denominator)
+                        lat_s = CSng(Math.Round(rationals(2).Numerator / rationals(2).Denominator + (rationals(1).Numerator / rationals(1).Denominator - lat_m) * 60, 3))
 
                         strData = lat_d.ToString & "度" & lat_m.ToString & "分" & lat_s.ToString("###0.000") & "秒"
                         AddHEICExifItem("経度", strData, objListView)

@@ -194,8 +194,8 @@ Friend Module ImagingCommon
     Private Function Dms(ByVal v As Object) As String
         Dim r As Rational() = DirectCast(v, Rational())
         Dim d As Double = r(0).ToDouble() + If(r.Length > 1, r(1).ToDouble() / 60, 0) + If(r.Length > 2, r(2).ToDouble() / 3600, 0)
-        Dim deg As Integer = CInt(Math.Floor(d)), min As Integer = CInt(Math.Floor((d - deg) * 60))
-        Dim sec As Double = (d - deg - min / 60.0) * 3600
+        Dim s As Double = Math.Round(d * 3600, 3), deg As Integer = CInt(Math.Floor(s / 3600)), min As Integer = CInt(Math.Floor((s - deg * 3600) / 60))
+        Dim sec As Double = s - deg * 3600 - min * 60
         Return deg & "度" & min & "分" & sec.ToString("0.000", Globalization.CultureInfo.InvariantCulture) & "秒"
     End Function
 
