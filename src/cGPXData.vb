@@ -340,8 +340,11 @@ Module cGPXData
             g.FillPath(myBrush, gp)
             myBrush.Dispose()
 
-            g.DrawPath(New Pen(Color.Black, 2 * createtmpram), gp)
+            Using myPen As New Pen(Color.Black, 2 * createtmpram)
+                g.DrawPath(myPen, gp)
+            End Using
             gp.Dispose()
+            g.Dispose()
             ' Every white pixel becomes transparent, so a white MyColor would produce an invisible
             ' pin.
             myBmp.MakeTransparent(Color.White)
@@ -424,6 +427,7 @@ Module cGPXData
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g.DrawImage(bmp, New Rectangle(0, 0, myBmp.Width, myBmp.Height))
+        g.Dispose()
         bmp.Dispose()
         bmp = Nothing
         Return myBmp
@@ -568,8 +572,13 @@ Module cGPXData
         pt(3).X = size / 2
         pt(3).Y = 0
 
-        g.FillPolygon(New System.Drawing.SolidBrush(Color.Red), pt)
-        g.DrawPolygon(New System.Drawing.Pen(Color.Black, 2), pt)
+        Using myBrush As New System.Drawing.SolidBrush(Color.Red)
+            g.FillPolygon(myBrush, pt)
+        End Using
+        Using myPen As New System.Drawing.Pen(Color.Black, 2)
+            g.DrawPolygon(myPen, pt)
+        End Using
+        g.Dispose()
         mybmp.MakeTransparent(Color.White)
 
         mybmp.Save(strSaveFile, System.Drawing.Imaging.ImageFormat.Png)
@@ -643,6 +652,7 @@ Module cGPXData
 
         g = New cGPXReader(Stream)
         If g.Reader Is Nothing Then
+            Stream.Close()
             Return False
         End If
 
@@ -855,6 +865,7 @@ Module cGPXData
 
         g = New cGPXReader(Stream)
         If g.Reader Is Nothing Then
+            Stream.Close()
             Return False
         End If
 
@@ -881,8 +892,8 @@ Module cGPXData
                             ' without it becomes the start label, with an empty end label.
                             nPosSeparator = myBuf.IndexOf(" to ")
                             If nPosSeparator >= 0 Then
-                                mydatabuf.strStartPointLabel = myBuf.Substring(0, nPosSeparator + 1)
-                                mydatabuf.strEndPointLabel = myBuf.Substring(nPosSeparator + 3)
+                                mydatabuf.strStartPointLabel = myBuf.Substring(0, nPosSeparator)
+                                mydatabuf.strEndPointLabel = myBuf.Substring(nPosSeparator + 4)
                             Else
                                 mydatabuf.strStartPointLabel = myBuf
                                 mydatabuf.strEndPointLabel = String.Empty
@@ -901,8 +912,8 @@ Module cGPXData
                         If myBuf <> String.Empty Then
                             nPosSeparator = myBuf.IndexOf(" to ")
                             If nPosSeparator >= 0 Then
-                                mydatabuf.strStartPointLabel = myBuf.Substring(0, nPosSeparator + 1)
-                                mydatabuf.strEndPointLabel = myBuf.Substring(nPosSeparator + 3)
+                                mydatabuf.strStartPointLabel = myBuf.Substring(0, nPosSeparator)
+                                mydatabuf.strEndPointLabel = myBuf.Substring(nPosSeparator + 4)
                             Else
                                 mydatabuf.strStartPointLabel = myBuf
                                 mydatabuf.strEndPointLabel = String.Empty

@@ -91,8 +91,8 @@ Public Class GpxTests
         Assert.True(cGPXData.GetGPXWayPointLabelName(strPath, labels))
         Dim first = CType(labels(0), cGPXData.GPXLabelName)
         Assert.Equal(3, labels.Count)
-        Assert.Equal("A ", first.strStartPointLabel)
-        Assert.Equal(" B", first.strEndPointLabel)
+        Assert.Equal("A", first.strStartPointLabel)
+        Assert.Equal("B", first.strEndPointLabel)
     End Sub
 
     ' A file with way points only reads without error but leaves no track to draw; a file that is not
