@@ -146,7 +146,7 @@ Public Class clsThumbnail
 #End Region
 
     ''' <summary>
-    ''' Byte size of the GetLocation path buffer, also passed as its length.
+    ''' Byte size of the GetLocation path buffer; half of it is passed as its length in wide characters.
     ''' </summary>
     Private MAX_PATH As Integer = 1024
 
@@ -199,7 +199,7 @@ Public Class clsThumbnail
 
                 ' sz asks for a square box, e.g. sizepic 96 gives 96 x 96; 32 is the requested
                 ' colour depth in bits; flags is ByRef and may come back changed.
-                DirectCast(hBitmap, IExtractImage).GetLocation(pBuf, MAX_PATH, 0, sz, 32, flags)
+                DirectCast(hBitmap, IExtractImage).GetLocation(pBuf, MAX_PATH \ 2, 0, sz, 32, flags)
 
                 DirectCast(hBitmap, IExtractImage).Extract(hbmp)
 
@@ -213,20 +213,20 @@ Public Class clsThumbnail
             Else
                 GetThumbnailImage = 0
             End If
-
-            If pBuf <> IntPtr.Zero Then
-                Marshal.FreeHGlobal(pBuf)
-            End If
-
-            If pBuf <> IntPtr.Zero Then
-                Marshal.FreeCoTaskMem(pidlDirectory)
-            End If
-
-            If pBuf <> IntPtr.Zero Then
-                Marshal.FreeCoTaskMem(pidlRelative)
-            End If
         Catch
         End Try
+
+        If pBuf <> IntPtr.Zero Then
+            Marshal.FreeHGlobal(pBuf)
+        End If
+
+        If pidlDirectory <> IntPtr.Zero Then
+            Marshal.FreeCoTaskMem(pidlDirectory)
+        End If
+
+        If pidlRelative <> IntPtr.Zero Then
+            Marshal.FreeCoTaskMem(pidlRelative)
+        End If
 
         ' These run after the outer Try, so they are reached whether or not a step threw, with
         ' some objects possibly still Nothing.
