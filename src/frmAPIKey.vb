@@ -58,7 +58,7 @@ Public Class frmAPIKey
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         'APIキーをチェック
         If OptUserKey.Checked Then
-            If txtAPIKey.Text = String.Empty Then
+            If Trim(txtAPIKey.Text) = String.Empty Then
                 MessageBox.Show("APIキーを入力して下さい。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub
             End If
