@@ -242,9 +242,9 @@ Partial Public Class frmCatalogInfo
             Dim fileInfo As New System.IO.FileInfo(CatalogFilePath)
             ' Files of 2 GiB or more exceed the Integer range, and CInt throws OverflowException.
             scale = CInt(fileInfo.Length)
-            ' Adds 1023 and then rounds to the nearest value. So 0 bytes shows 1KB, 1024 bytes
-            ' shows 2KB, and 1500 bytes shows 2KB.
-            scale = CInt((scale + 1023) / 1024)
+            ' Adds 1023 and then divides as integers, rounding up. So 0 bytes shows 0KB, 1024 bytes
+            ' shows 1KB, and 1500 bytes shows 2KB.
+            scale = (scale + 1023) \ 1024
 
             If scale < 1024 Then
                 lblFileSize.Text = scale.ToString & "KB"
@@ -365,7 +365,7 @@ Partial Public Class frmCatalogInfo
 
         With ListView1
             .Left = BT
-            .MultiSelect = False
+            .MultiSelect = True
 
             'サイズ変更後のList横幅を求めて列幅を指定
             Width = .Width

@@ -3204,10 +3204,10 @@ noexif:
             lvitem.SubItems.Add("-----")
         End If
         lvitem.SubItems.Add(GetVBString(lpstrDate))
-        ' (nSize + 1023) / 1024 is a Double that the assignment rounds to the nearest whole
-        ' number, so 1500 bytes show as 2KB and 1600 bytes as 3KB. From 1024 KB on, the value is
-        ' divided by 1024 again and shown in MB, rounded the same way.
-        intTmp = (nSize + 1023) / 1024
+        ' (nSize + 1023) \ 1024 rounds up to whole KB, so 1024 bytes show as 1KB and 1600 bytes
+        ' as 2KB. From 1024 KB on, the value is divided by 1024 again and shown in MB, rounded to
+        ' the nearest whole number.
+        intTmp = (nSize + 1023) \ 1024
         If intTmp < 1024 Then
             lvitem.SubItems.Add(intTmp.ToString & "KB")
         Else
