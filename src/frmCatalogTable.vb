@@ -20,7 +20,7 @@ Public Class frmCatalogTable
 
         CatalogInfoCallFrom = CallFromWhere.From_Catalogtable
         ' サムネイルファイルのフルパスを教える
-        emCatalogFilePath = CatalogFolderPath & ListView1.FocusedItem.Text
+        emCatalogFilePath = CatalogFolderPath & ListView1.SelectedItems(0).Text
         ' フォルダパスを教える
         emstrFolderPath = ListView1.SelectedItems(0).SubItems(1).Text
 
@@ -44,6 +44,7 @@ Public Class frmCatalogTable
         Dim SHFileOp As SHFILEOPSTRUCT
         Dim tmpStr As String
         Dim tmpPhmName As String
+        Dim removedNum As Integer      'リストビューから消去した項目数
 
         If ListView1.SelectedItems.Count = 0 Then
             MessageBox.Show("項目を選択してください。", "Sky-eye", _
@@ -112,12 +113,11 @@ Public Class frmCatalogTable
             '削除できた項目をリストビューから消去
             For SrtIdx = 0 To itemNum - 1
                 If flagDelete(SrtIdx) Then
-                    .Items.RemoveAt(Idx(SrtIdx))
-                    ' Each RemoveAt shifts later rows up by one. The next stored index is lowered
-                    ' by SrtIdx + 1, which equals the rows removed so far only while every earlier
-                    ' item was deleted and the indices ascend. Example: indices 3, 5 and 8, all
-                    ' deleted, are removed at 3, then 4, then 6.
-                    If SrtIdx + 1 <= itemNum - 1 Then Idx(SrtIdx + 1) = Idx(SrtIdx + 1) - SrtIdx - 1
+                    .Items.RemoveAt(Idx(SrtIdx) - removedNum)
+                    ' Each RemoveAt shifts later rows up by one. Each stored index is lowered by
+                    ' the number of rows removed so far, as the indices ascend. Example: indices
+                    ' 3, 5 and 8, all deleted, are removed at 3, then 4, then 6.
+                    removedNum = removedNum + 1
                 End If
             Next SrtIdx
 
@@ -176,10 +176,12 @@ Public Class frmCatalogTable
         'リストボックスをクリア
         ListView1.Items.Clear()
         '一覧ファイルを空にする
-        With New IO.StreamWriter(CatalogFolderPath & "CatalogTable.lst", False, System.Text.Encoding.GetEncoding("shift_jis"))
-            ' Opening without append and closing at once leaves CatalogTable.lst with zero length.
-            .Close()
-        End With
+        If IO.Directory.Exists(CatalogFolderPath) Then
+            With New IO.StreamWriter(CatalogFolderPath & "CatalogTable.lst", False, System.Text.Encoding.GetEncoding("shift_jis"))
+                ' Opening without append and closing at once leaves CatalogTable.lst with zero length.
+                .Close()
+            End With
+        End If
         Me.Cursor = Cursors.Default
     End Sub
 
@@ -451,10 +453,10 @@ L0:
         ' Length must fit in Integer. Files of 2 GiB or more throw OverflowException here.
         Dim intValue As Integer = CInt(fileInfo.Length)
 
-        ' Adds 1023 and divides, then CInt rounds to nearest. So 600 bytes shows "2KB", 1,025
-        ' bytes shows "2KB" and an empty file shows "1KB". From 1024 KB on, the value is shown in
+        ' Adds 1023 and divides as integers, rounding up. So 600 bytes shows "1KB", 1,025
+        ' bytes shows "2KB" and an empty file shows "0KB". From 1024 KB on, the value is shown in
         ' MB: 2,000,000 bytes gives 1954 KB, and 1954 / 1024 ≈ 1.91 gives "2MB".
-        intValue = CInt((intValue + 1023) / 1024)
+        intValue = (intValue + 1023) \ 1024
         If intValue < 1024 Then
             GetFileSize = intValue.ToString + "KB"
         Else
@@ -580,7 +582,7 @@ L0:
         Dim tmpListViewWidth As Integer
         With ListView1
             .Visible = False
-            .MultiSelect = False
+            .MultiSelect = True
 
             tmpListViewWidth = .Width
             .Columns.Clear()
@@ -602,8 +604,13 @@ L0:
     Private Sub frmCatalogTable_FormClosed(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         CatalogTableWindowState = WindowState
 
-        CatalogTableLeft = Me.Left
-        CatalogTableTop = Me.Top
+        If CatalogTableWindowState = FormWindowState.Minimized Then
+            CatalogTableLeft = Me.RestoreBounds.Left
+            CatalogTableTop = Me.RestoreBounds.Top
+        Else
+            CatalogTableLeft = Me.Left
+            CatalogTableTop = Me.Top
+        End If
         ' Size is saved only when the window is not maximized, so the last normal size is kept.
         ' Saved sizes are never below 800 × 400.
         If CatalogTableWindowState <> FormWindowState.Maximized Then
