@@ -644,9 +644,11 @@ no_KEIDO:
                 Dim textSize As SizeF = e.Graphics.MeasureString(str, e.Font)
                 ' Horizontal centering: the left edge is bounds.Left + (bounds width - text width)
                 ' / 2.
-                e.Graphics.DrawString(str, e.Font, New SolidBrush(e.ForeColor), _
+                Using textBrush As New SolidBrush(e.ForeColor)
+                    e.Graphics.DrawString(str, e.Font, textBrush, _
                                             bounds.Left + ((bounds.Width - textSize.Width) / 2), _
                                            bounds.Top)
+                End Using
             End If
         End With
     End Sub
@@ -775,7 +777,7 @@ no_KEIDO:
             Exit Function
         End If
         '緯度の秒
-        If Val(txtIDOSec.Text) <> IDOSec Then
+        If CSng(Val(txtIDOSec.Text)) <> IDOSec Then
             IsDirty = True
             Exit Function
         End If
@@ -790,7 +792,7 @@ no_KEIDO:
             Exit Function
         End If
         '経度の秒
-        If Val(txtKEIDOSec.Text) <> KEIDOSec Then
+        If CSng(Val(txtKEIDOSec.Text)) <> KEIDOSec Then
             IsDirty = True
             Exit Function
         End If
@@ -800,12 +802,12 @@ no_KEIDO:
             Exit Function
         End If
         '撮影方向
-        If Val(txtImageDirection.Text) <> ImageDirection Then
+        If CSng(Val(txtImageDirection.Text)) <> ImageDirection Then
             IsDirty = True
             Exit Function
         End If
         '高度
-        If Val(txtAltitude.Text) <> Altitude Then
+        If CSng(Val(txtAltitude.Text)) <> Altitude Then
             IsDirty = True
             Exit Function
         End If
@@ -975,6 +977,7 @@ no_KEIDO:
         ' AddExifGPS returns 1 on success.
         If ret <> 1 Then
             MessageBox.Show("写真のExif情報の書き換えができません。写真を参照しているソフトがあれば閉じたうえで再試行して下さい。", "Mapget", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Return False
         End If
 
         '結果ファイルのコピー
@@ -993,6 +996,7 @@ no_KEIDO:
                 ' Reached when the original cannot be deleted. The edited file is left under its
                 ' のコピー name.
                 MessageBox.Show("Exif情報の書き換えに失敗しました。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                Return False
 
             End If
         End If
@@ -1506,9 +1510,10 @@ no_KEIDO:
             quality = info.quality
         End If
         ' Decodes and compresses the pixels again. SaveImage also disposes bmp.
-        SaveImage(bmp, strFilePath, quality)
+        Dim blnSaved As Boolean = SaveImage(bmp, strFilePath, quality)
 
         bmp.Dispose()
+        If Not blnSaved Then Throw New IOException(strFilePath)
         If LastModifiedTime <> Nothing Then
             File.SetLastWriteTime(strFilePath, LastModifiedTime) '最終更新時刻設定
         End If
@@ -1532,12 +1537,16 @@ no_KEIDO:
             ' first entry becomes ".jpg" after GetExtension and ToLower.
             Dim sExt As String = jgpEncoder.FilenameExtension.Split(Chr(59))(0)
             sExt = Path.GetExtension(sExt).ToLower    'ex ->.jpg
-            ' The path always gets that extension, so "a.jpeg" is written as "a.jpg".
-            strfilePath = Path.ChangeExtension(strfilePath, sExt)
+            ' A path whose extension is not in that list gets that extension, so "a.png" is
+            ' written as "a.jpg". "a.jpeg" keeps its name.
+            If Array.IndexOf(jgpEncoder.FilenameExtension.ToUpper.Split(Chr(59)), "*" & Path.GetExtension(strfilePath).ToUpper) < 0 Then
+                strfilePath = Path.ChangeExtension(strfilePath, sExt)
+            End If
             bmp.Save(strfilePath, jgpEncoder, myEncoderParameters)
             ' bmp is disposed here; callers must not use it afterwards.
             bmp.Dispose()
             myEncoderParameters.Dispose()
+            SaveImage = True
 
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
@@ -1603,7 +1612,10 @@ no_KEIDO:
             Return
         End Try
 
-        DeleteOneFileGPSData(emstrFilePath, emLastModifiedTime)
+        If Not DeleteOneFileGPSData(emstrFilePath, emLastModifiedTime) Then
+            MessageBox.Show("GPS情報の削除に失敗しました。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            m_ReturnDialog = DialogResult.Cancel
+        End If
 
         Me.Close()
     End Sub
