@@ -304,8 +304,10 @@ Public Class frmGPXSetting
             Exit Sub
         End If
 
-        BrushSelect = EnumBrushSelect.mm_CircleColor
-        PanelBrushShow()
+        If OptGPX.Checked AndAlso CheckShowCircle.Checked Then
+            BrushSelect = EnumBrushSelect.mm_CircleColor
+            PanelBrushShow()
+        End If
 
     End Sub
     Private Sub PanelTrackLineColor_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles PanelTrackLineColor.Paint
@@ -810,7 +812,7 @@ Public Class frmGPXSetting
         txtStartPoint.Text = String.Empty
         txtEndPoint.Text = String.Empty
         ' Each entry adds one line ending in CRLF; two entries give "A" CRLF "B" CRLF. With no
-        ' entries the boxes are cleared, but emGPXInfo keeps its earlier labels.
+        ' entries the boxes and the labels in emGPXInfo are cleared.
         If GetUboundArrayList(GPXPoint) >= 0 Then
             For i = 0 To GetUboundArrayList(GPXPoint)
                 GPXLabelName = CType(GPXPoint(i), GPXLabelName)
@@ -819,6 +821,9 @@ Public Class frmGPXSetting
             Next i
             emGPXInfo.strStartPointLabel = txtStartPoint.Text
             emGPXInfo.strEndPointLabel = txtEndPoint.Text
+        Else
+            emGPXInfo.strStartPointLabel = String.Empty
+            emGPXInfo.strEndPointLabel = String.Empty
         End If
 
 
