@@ -52,7 +52,7 @@ Partial Public Class frmGoogleMap
             Return
         End If
         Try
-            If (Num < 0 Or Num > GetUbound(GPSIdo)) Then
+            If (Num < 1 Or Num > GetUbound(GPSIdo)) Then
                 Return
             End If
             Dim showinfo As Integer
@@ -102,7 +102,10 @@ Partial Public Class frmGoogleMap
 
             ' DpiX / 72 turns a point-based weight into pixels. At 96 DPI the factor is 1.333, so
             ' a weight of 2 becomes CInt(2.667) = 3.
-            Dim lineweightfloat As Single = My.Forms.frmMain.CreateGraphics.DpiX / 72.0!
+            Dim lineweightfloat As Single
+            Using g As System.Drawing.Graphics = My.Forms.frmMain.CreateGraphics
+                lineweightfloat = g.DpiX / 72.0!
+            End Using
             Dim lineweight As String
             lineweight = CInt(cGPXData.retLineWeight(cGPXData.m_GPXInfo.GPXLineWeightIndex) * lineweightfloat).ToString
 
