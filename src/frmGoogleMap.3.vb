@@ -55,8 +55,12 @@ Partial Public Class frmGoogleMap
         ToolStrip1.Refresh()
         MenuStrip1.Refresh()
 
-        Label2.Left = ToolStripSeparator4.Bounds.Left + 10
-        txtAddress.Left = Label2.Left + Label2.Width + 3
+        If m_MapKind <> EnumMapKind.MM_GoogleMap Then
+            Label2.Left = ToolStripSeparator4.Bounds.Right + 5
+        Else
+            Label2.Left = ToolStripSeparator5.Bounds.Right + 5
+        End If
+        txtAddress.Left = Label2.Left + Label2.Width + 5
         ' The address box stretches to 20 pixels short of the client area's right edge.
         txtAddress.Width = ClientSize.Width - 20 - txtAddress.Left
 
@@ -94,7 +98,9 @@ Partial Public Class frmGoogleMap
             ' The icon is centred vertically on the assumption that it is 16 pixels high, with the
             ' top moved up one pixel. The text starts 5 pixels after the image width.
             ImageListMapKind.Draw(e.Graphics, rc.Left, CInt(rc.Top + (rc.Height - 16) / 2 - 1), e.Index)
-            e.Graphics.DrawString(CStr(ComboMapKind.Items(e.Index)), e.Font, New SolidBrush(e.ForeColor), rc.Left + ImageListMapKind.ImageSize.Width + 5, rc.Top)
+            Using br As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(CStr(ComboMapKind.Items(e.Index)), e.Font, br, rc.Left + ImageListMapKind.ImageSize.Width + 5, rc.Top)
+            End Using
 
         End If
 
@@ -314,7 +320,10 @@ Partial Public Class frmGoogleMap
         CheckCenterCrossLine.Checked = m_FlagCenterCrossLineShow
 
         FlagCheck = False
-        Dim dpx As Single = Me.CreateGraphics().DpiX
+        Dim dpx As Single
+        Using gDpi As Graphics = Me.CreateGraphics()
+            dpx = gDpi.DpiX
+        End Using
         ' Pixels per point. At 96 DPI this is 96 / 72 ≈ 1.333.
         CPointToPixelX = dpx / 72 '96f,俗にいう1Pointは、1/72インチ
 
@@ -710,6 +719,8 @@ Partial Public Class frmGoogleMap
         tmpFontSize = tmpFontSize * CPointToPixelX
         Dim fnt As New Font(strFontName, tmpFontSize)
         GetLabelSize = g.MeasureString(strText, fnt)
+        fnt.Dispose()
+        g.Dispose()
     End Function
 
     Private Sub MakeWayPointMark()
@@ -731,12 +742,15 @@ Partial Public Class frmGoogleMap
         Dim strFile As String = imageFolderPath & "search" & strPathSeparatorChar & "image" & strPathSeparatorChar & "waypointlabelbackcolor.png"
 
         ' 32×32の画像を作成
-        Dim bmp As New Bitmap(32, 32)
+        Using bmp As New Bitmap(32, 32)
 
-        ' 白色で塗りつぶし
-        Graphics.FromImage(bmp).FillRectangle(New SolidBrush(Color.White), New Rectangle(0, 0, bmp.Width, bmp.Height))
-        ' ファイルに保存
-        bmp.Save(strFile, System.Drawing.Imaging.ImageFormat.Png)
+            ' 白色で塗りつぶし
+            Using g As Graphics = Graphics.FromImage(bmp), br As New SolidBrush(Color.White)
+                g.FillRectangle(br, New Rectangle(0, 0, bmp.Width, bmp.Height))
+            End Using
+            ' ファイルに保存
+            bmp.Save(strFile, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
 
     End Sub
 
@@ -802,9 +816,9 @@ Partial Public Class frmGoogleMap
 
         ' Replace swaps every occurrence of "IDO", "KEI" and "順序" in the template, in that order,
         ' so those letters must not appear anywhere else in it. The numbers are formatted with the
-        ' current culture, so the decimal mark follows the Windows regional settings.
-        strCrossLine = strCrossLine.Replace("IDO", centerIDO.ToString())
-        strCrossLine = strCrossLine.Replace("KEI", centerKEIDO.ToString())
+        ' invariant culture, so the decimal mark is always a period.
+        strCrossLine = strCrossLine.Replace("IDO", centerIDO.ToString(System.Globalization.CultureInfo.InvariantCulture))
+        strCrossLine = strCrossLine.Replace("KEI", centerKEIDO.ToString(System.Globalization.CultureInfo.InvariantCulture))
         strCrossLine = strCrossLine.Replace("順序", MaxZorder.ToString())
 
         Return strCrossLine
