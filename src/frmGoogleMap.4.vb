@@ -141,6 +141,7 @@ Partial Public Class frmGoogleMap
             Dim SearchPointInfo As ArrayList
             For ii = 0 To mDrawPicture.GetUbound(cGPXData.m_GPXSearchPointInfoArray)
                 SearchPointInfo = CType(cGPXData.m_GPXSearchPointInfoArray(ii), ArrayList)
+                If mDrawPicture.GetUboundArrayList(SearchPointInfo) < 0 Then Continue For
                 strLine = My.Resources.GPXStartPointOpenLayers
                 Dim GPXSearchInfo As cGPXData.GPXSearchInfo
                 GPXSearchInfo = CType(SearchPointInfo(0), cGPXData.GPXSearchInfo)
@@ -381,6 +382,7 @@ Partial Public Class frmGoogleMap
             Dim GPXSearchPointInfoAL As ArrayList
             For ii As Integer = 0 To mDrawPicture.GetUbound(cGPXData.m_GPXSearchPointInfoArray)
                 GPXSearchPointInfoAL = CType(cGPXData.m_GPXSearchPointInfoArray(ii), ArrayList)
+                If mDrawPicture.GetUboundArrayList(GPXSearchPointInfoAL) < 0 Then Continue For
                 m_text = My.Resources.GPXStartPoint
                 Dim GPXSearchInfo As cGPXData.GPXSearchInfo
                 GPXSearchInfo = CType(GPXSearchPointInfoAL(0), cGPXData.GPXSearchInfo)
@@ -406,7 +408,10 @@ Partial Public Class frmGoogleMap
         Dim DataPointPenColor As String
         Dim TrackPointPenWeight As Integer
 
-        Dim csx As Single = My.Forms.frmMain.CreateGraphics().DpiX
+        Dim csx As Single
+        Using g As Graphics = My.Forms.frmMain.CreateGraphics()
+            csx = g.DpiX
+        End Using
         Dim CPixelTopX As Single = csx / 72
         TrackPointPenWeight = CInt(CPixelTopX)
 
