@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports System.Text
 Imports Microsoft.Web.WebView2.WinForms
 Imports Microsoft.Web.WebView2.Core
@@ -57,8 +58,8 @@ Partial Public Class frmGoogleMap
                     GPXSearchInfo = CType(GPXSearchPointInfoAL.Item(jj), cGPXData.GPXSearchInfo)
                     strLine = strLine.Replace("GPXGPS切り替え", String.Empty)
                     strLine = strLine.Replace("番号", ii.ToString)
-                    strLine = strLine.Replace("経路経度", CStr(GPXSearchInfo.IKptD.X))
-                    strLine = strLine.Replace("経路緯度", CStr(GPXSearchInfo.IKptD.Y))
+                    strLine = strLine.Replace("経路経度", GPXSearchInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                    strLine = strLine.Replace("経路緯度", GPXSearchInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
                     elevation = Math.Round(GPXSearchInfo.elevation, 3).ToString
                     strLine = strLine.Replace("標高", elevation)
                     strDateTime = GPXSearchInfo.strDateTime
@@ -101,8 +102,8 @@ Partial Public Class frmGoogleMap
 
             strLine = My.Resources.GPXWayPointCommonOpenLayers
             strLine = strLine.Replace("番号", CStr(ii + 1))
-            strLine = strLine.Replace("ウェイポイント経度", GPXSearchWayPointInfo.IKptD.X.ToString)
-            strLine = strLine.Replace("ウェイポイント緯度", GPXSearchWayPointInfo.IKptD.Y.ToString)
+            strLine = strLine.Replace("ウェイポイント経度", GPXSearchWayPointInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+            strLine = strLine.Replace("ウェイポイント緯度", GPXSearchWayPointInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
 
             LabelBackColor = String.Empty
             If cGPXData.m_GPXInfo.FlagLabelBackColorShow = True Then
@@ -147,8 +148,8 @@ Partial Public Class frmGoogleMap
                 GPXSearchInfo = CType(SearchPointInfo(0), cGPXData.GPXSearchInfo)
                 strLine = strLine.Replace("番号", (ii + 1).ToString)
                 strLine = strLine.Replace("スタートポイントの色", DataPointPenColor)
-                strLine = strLine.Replace("始点経度", CStr(GPXSearchInfo.IKptD.X))
-                strLine = strLine.Replace("始点緯度", CStr(GPXSearchInfo.IKptD.Y))
+                strLine = strLine.Replace("始点経度", GPXSearchInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                strLine = strLine.Replace("始点緯度", GPXSearchInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
                 strLine = strLine.Replace("始点の半径", "10")
                 strReadText = strReadText & vbNewLine & strLine
             Next
@@ -266,8 +267,8 @@ Partial Public Class frmGoogleMap
                         Dim GPXSearchInfo As cGPXData.GPXSearchInfo
                         GPXSearchInfo = CType(GPXSearchPointInfoAL.Item(jj), cGPXData.GPXSearchInfo)
                         m_text = m_text.Replace("番号", ii.ToString)
-                        m_text = m_text.Replace("経路経度", CStr(GPXSearchInfo.IKptD.X))
-                        m_text = m_text.Replace("経路緯度", CStr(GPXSearchInfo.IKptD.Y))
+                        m_text = m_text.Replace("経路経度", GPXSearchInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                        m_text = m_text.Replace("経路緯度", GPXSearchInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
                         Dim elevation As String = Math.Round(GPXSearchInfo.elevation, 3).ToString
                         m_text = m_text.Replace("標高", elevation)
                         Dim strDateTime As String = GPXSearchInfo.strDateTime
@@ -290,8 +291,8 @@ Partial Public Class frmGoogleMap
                         Dim GPXSearchInfo As cGPXData.GPXSearchInfo
                         GPXSearchInfo = CType(GPXSearchPointInfoAL.Item(jj), cGPXData.GPXSearchInfo)
                         m_text = My.Resources.GPSOverlayKEIDOIDO
-                        m_text = m_text.Replace("経路経度", CStr(GPXSearchInfo.IKptD.X))
-                        m_text = m_text.Replace("経路緯度", CStr(GPXSearchInfo.IKptD.Y))
+                        m_text = m_text.Replace("経路経度", GPXSearchInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                        m_text = m_text.Replace("経路緯度", GPXSearchInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
                         If jj < mDrawPicture.GetUboundArrayList(GPXSearchPointInfoAL) Then m_text = m_text & ","
                         m_text = m_text & vbNewLine
                         strReadText = strReadText & m_text
@@ -340,8 +341,8 @@ Partial Public Class frmGoogleMap
 
                 m_text = My.Resources.GPXWayPointCommon
                 m_text = m_text.Replace("番号", CStr(ii + 1))
-                m_text = m_text.Replace("ウェイポイント経度", GPXSearchWayPointInfo.IKptD.X.ToString)
-                m_text = m_text.Replace("ウェイポイント緯度", GPXSearchWayPointInfo.IKptD.Y.ToString)
+                m_text = m_text.Replace("ウェイポイント経度", GPXSearchWayPointInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                m_text = m_text.Replace("ウェイポイント緯度", GPXSearchWayPointInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
 
                 'ラベルを作成するm_textをセットする
                 strTop = String.Empty
@@ -388,8 +389,8 @@ Partial Public Class frmGoogleMap
                 GPXSearchInfo = CType(GPXSearchPointInfoAL(0), cGPXData.GPXSearchInfo)
                 m_text = m_text.Replace("表示非表示", "true")
                 m_text = m_text.Replace("番号", (ii + 1).ToString)
-                m_text = m_text.Replace("スタートポイント経度", CStr(GPXSearchInfo.IKptD.X))
-                m_text = m_text.Replace("スタートポイント緯度", CStr(GPXSearchInfo.IKptD.Y))
+                m_text = m_text.Replace("スタートポイント経度", GPXSearchInfo.IKptD.X.ToString(CultureInfo.InvariantCulture))
+                m_text = m_text.Replace("スタートポイント緯度", GPXSearchInfo.IKptD.Y.ToString(CultureInfo.InvariantCulture))
                 strReadText = strReadText & vbNewLine & m_text
             Next
         End If
@@ -464,8 +465,8 @@ Partial Public Class frmGoogleMap
                     m_text = My.Resources.GPSOverlayKEIDOIDO
                     ido = mDrawPicture.GPSIdo(p)
                     keido = mDrawPicture.GPSKeido(p)
-                    m_text = m_text.Replace("経路経度", CStr(keido))
-                    m_text = m_text.Replace("経路緯度", CStr(ido))
+                    m_text = m_text.Replace("経路経度", keido.ToString(CultureInfo.InvariantCulture))
+                    m_text = m_text.Replace("経路緯度", ido.ToString(CultureInfo.InvariantCulture))
                     If ii < mDrawPicture.GetUbound(Q) Then m_text = m_text & ","
                     m_text = m_text & vbNewLine
                     strReadText = strReadText & m_text
@@ -525,8 +526,8 @@ Partial Public Class frmGoogleMap
                     keido = mDrawPicture.GPSKeido(p)
                     m_text = m_text.Replace("GPXGPS切り替え", "//")
                     m_text = m_text.Replace("番号", "0")
-                    m_text = m_text.Replace("経路経度", CStr(keido))
-                    m_text = m_text.Replace("経路緯度", CStr(ido))
+                    m_text = m_text.Replace("経路経度", keido.ToString(CultureInfo.InvariantCulture))
+                    m_text = m_text.Replace("経路緯度", ido.ToString(CultureInfo.InvariantCulture))
                     m_text = m_text & vbNewLine
                     strReadText = strReadText & vbNewLine & m_text
                 End If

@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 
 Imports System.IO
+Imports System.Globalization
 
 Partial Public Class frmGoogleMap
     Inherits System.Windows.Forms.Form
@@ -76,8 +77,8 @@ Partial Public Class frmGoogleMap
         strMapText = strMapText.Replace("マウスカーソル", String.Empty)
         strMapText = strMapText.Replace("Flag距離面積", "//")
 
-        strMapText = strMapText.Replace("IDO", centerIDO.ToString)
-        strMapText = strMapText.Replace("KEI", centerKEIDO.ToString)
+        strMapText = strMapText.Replace("IDO", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strMapText = strMapText.Replace("KEI", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strMapText = strMapText.Replace("縮尺", Scale.ToString)
 
         strMapText = strMapText.Replace("地図タイプ", strMapType)
@@ -117,8 +118,8 @@ Partial Public Class frmGoogleMap
                         strMapText = strMapText.Replace("Xオフセット", CInt(width2 / 2.0).ToString)
                         strMapText = strMapText.Replace("Yオフセット", CInt(height2 / 2.0).ToString)
 
-                        strMapText = strMapText.Replace("IDO1", GPSIdo(n).ToString)
-                        strMapText = strMapText.Replace("KEI1", GPSKeido(n).ToString)
+                        strMapText = strMapText.Replace("IDO1", GPSIdo(n).ToString(CultureInfo.InvariantCulture))
+                        strMapText = strMapText.Replace("KEI1", GPSKeido(n).ToString(CultureInfo.InvariantCulture))
 
 
                         If GPSDirection(n) <> -1 Then
@@ -146,7 +147,7 @@ Partial Public Class frmGoogleMap
                             height3 = CInt((width3 * height2) / width2)
                         Else
                             height3 = 300
-                            width3 = CInt((height3 * width2) / height2)
+                            If height2 > 0 Then width3 = CInt((height3 * width2) / height2) Else width3 = height3
                         End If
                         strMapText = strMapText.Replace("ThumbLargeWidth", width3.ToString)
                         strMapText = strMapText.Replace("ThumbLargeHeight", height3.ToString)
@@ -245,8 +246,8 @@ Partial Public Class frmGoogleMap
         Else
             strMapText = strMapText.Replace("Flag赤十字", String.Empty)
         End If
-        strMapText = strMapText.Replace("中心緯度", centerIDO.ToString)
-        strMapText = strMapText.Replace("中心経度", centerKEIDO.ToString)
+        strMapText = strMapText.Replace("中心緯度", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strMapText = strMapText.Replace("中心経度", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strMapText = strMapText.Replace("縮尺", Scale.ToString)
 
         strResultText = strResultText & vbNewLine & strMapText
@@ -353,8 +354,8 @@ Partial Public Class frmGoogleMap
             strMapText = strMapText.Replace("Flag距離面積", String.Empty)
         End If
 
-        strMapText = strMapText.Replace("IDO", centerIDO.ToString)
-        strMapText = strMapText.Replace("KEI", centerKEIDO.ToString)
+        strMapText = strMapText.Replace("IDO", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strMapText = strMapText.Replace("KEI", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strMapText = strMapText.Replace("縮尺", Scale.ToString)
 
         strMapText = strMapText.Replace("地図タイプ", strMapType)
@@ -526,9 +527,9 @@ Partial Public Class frmGoogleMap
 
                         strMapText = strMapText.Replace("ラベル起点Y", markerOffsetL.ToString)
 
-                        strMapText = strMapText.Replace("IDO1", GPSIdo(n).ToString)
+                        strMapText = strMapText.Replace("IDO1", GPSIdo(n).ToString(CultureInfo.InvariantCulture))
 
-                        strMapText = strMapText.Replace("KEI1", GPSKeido(n).ToString)
+                        strMapText = strMapText.Replace("KEI1", GPSKeido(n).ToString(CultureInfo.InvariantCulture))
 
                         If GPSDirection(n) <> -1 Then
                             strMapText = strMapText.Replace("DIRECTION", (GPSDirection(n)).ToString & "度")
@@ -562,7 +563,7 @@ Partial Public Class frmGoogleMap
                             height3 = CInt((width3 * height2) / width2)
                         Else
                             height3 = 300
-                            width3 = CInt((height3 * width2) / height2)
+                            If height2 > 0 Then width3 = CInt((height3 * width2) / height2) Else width3 = height3
                         End If
                         strMapText = strMapText.Replace("ThumbLargeWidth", width3.ToString)
                         strMapText = strMapText.Replace("ThumbLargeHeight", height3.ToString)
@@ -578,6 +579,9 @@ Partial Public Class frmGoogleMap
                 End If
             Next counter
         End If
+
+        fn.Dispose()
+        dy.Dispose()
 
         '/***** 軌跡を配置 *****/
         If cPublicVar.m_TrackKind = cPublicVar.EnumTrackKind.MM_GPSLIne Then
@@ -762,8 +766,8 @@ Partial Public Class frmGoogleMap
             strMapText = strMapText.Replace("Flag赤十字", String.Empty)
         End If
 
-        strMapText = strMapText.Replace("中心緯度", centerIDO.ToString)
-        strMapText = strMapText.Replace("中心経度", centerKEIDO.ToString)
+        strMapText = strMapText.Replace("中心緯度", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strMapText = strMapText.Replace("中心経度", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strMapText = strMapText.Replace("縮尺", Scale.ToString)
 
         strResultText = strResultText & vbNewLine & strMapText

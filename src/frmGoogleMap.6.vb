@@ -2,6 +2,7 @@ Option Explicit On
 
 Imports Magick
 Imports System.IO
+Imports System.Globalization
 Imports AxXlsxReport.AxXlsxReportView
 Imports System.Text
 Imports Microsoft.Web.WebView2.Core
@@ -80,8 +81,8 @@ Partial Public Class frmGoogleMap
             strPreText = strPreText.Replace("Flag距離面積", String.Empty)
         End If
 
-        strPreText = strPreText.Replace("IDO", centerIDO.ToString)
-        strPreText = strPreText.Replace("KEI", centerKEIDO.ToString)
+        strPreText = strPreText.Replace("IDO", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strPreText = strPreText.Replace("KEI", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strPreText = strPreText.Replace("縮尺", Scale.ToString)
         strPreText = strPreText.Replace("地図タイプ", strMapType)
         strPreText = strPreText.Replace("情報ウィンドウ表示非表示", CheckInfoWindowShow.Checked.ToString.ToLower)
@@ -190,8 +191,8 @@ Partial Public Class frmGoogleMap
                                     strMainData = strMainData.Replace("Flagラベルファイル名", "//")
                                     strMainData = strMainData.Replace("写真情報", " ")
                             End Select
-                            strMainData = strMainData.Replace("IDO1", GPSIdo(ichi).ToString)
-                            strMainData = strMainData.Replace("KEI1", GPSKeido(ichi).ToString)
+                            strMainData = strMainData.Replace("IDO1", GPSIdo(ichi).ToString(CultureInfo.InvariantCulture))
+                            strMainData = strMainData.Replace("KEI1", GPSKeido(ichi).ToString(CultureInfo.InvariantCulture))
 
                             If GPSDirection(ichi) <> -1 Then
                                 strMainData = strMainData.Replace("DIRECTION",
@@ -444,8 +445,8 @@ Partial Public Class frmGoogleMap
         Else
             strMainData = strMainData.Replace("Flag赤十字", String.Empty)
         End If
-        strMainData = strMainData.Replace("中心緯度", centerIDO.ToString)
-        strMainData = strMainData.Replace("中心経度", centerKEIDO.ToString)
+        strMainData = strMainData.Replace("中心緯度", centerIDO.ToString(CultureInfo.InvariantCulture))
+        strMainData = strMainData.Replace("中心経度", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         strMainData = strMainData.Replace("縮尺", Scale.ToString)
         strMapFile = strMapFile & vbCrLf & strMainData
 

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Printing
 Imports System.Text
@@ -145,8 +146,8 @@ Partial Public Class frmGoogleMap
         ' index 16 is out of range.
         myTextArray = Split(myText, vbCrLf)
         myTextArray(16) = MakeGoogleAPIKey(myTextArray(16))
-        myTextArray(27) = myTextArray(27).Replace("IDO", centerIDO.ToString)
-        myTextArray(27) = myTextArray(27).Replace("KEI", centerKEIDO.ToString)
+        myTextArray(27) = myTextArray(27).Replace("IDO", centerIDO.ToString(CultureInfo.InvariantCulture))
+        myTextArray(27) = myTextArray(27).Replace("KEI", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         myTextArray(30) = myTextArray(30).Replace("縮尺", Scale.ToString)
         myTextArray(38) = myTextArray(38).Replace("地図タイプ", strMapType)
         myText = String.Join(vbCrLf, myTextArray)
@@ -216,8 +217,8 @@ Partial Public Class frmGoogleMap
         myText = My.Resources.KeisokuPreText
         myTextArray = Split(myText, vbCrLf)
         myTextArray(16) = MakeGoogleAPIKey(myTextArray(16))
-        myTextArray(27) = myTextArray(27).Replace("IDO", centerIDO.ToString)
-        myTextArray(27) = myTextArray(27).Replace("KEI", centerKEIDO.ToString)
+        myTextArray(27) = myTextArray(27).Replace("IDO", centerIDO.ToString(CultureInfo.InvariantCulture))
+        myTextArray(27) = myTextArray(27).Replace("KEI", centerKEIDO.ToString(CultureInfo.InvariantCulture))
         myTextArray(30) = myTextArray(30).Replace("縮尺", Scale.ToString)
         myTextArray(38) = myTextArray(38).Replace("地図タイプ", strMapType)
         myText = String.Join(vbCrLf, myTextArray)
