@@ -749,8 +749,9 @@ JUMP_MakeGoogleMapThumbNail:
             End If
             RefreshGoogle_Map(lat, lon, emMapScale)
 
-        Catch
-
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text,
+                                MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Sub
 
