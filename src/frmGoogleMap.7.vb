@@ -282,10 +282,12 @@ Partial Public Class frmGoogleMap
     Private Sub 面積計測ToolStripButton1_Click(sender As Object, e As EventArgs) Handles 面積計測ToolStripButton1.Click
 
         ' Saves the current marker settings so CloseKeisoku can restore them.
-        emOldMarkerStringKind = m_MarkerStringKind
-        emOldMarkerKind = m_MarkerKind
-        emFlagDirection = m_FlagDirection
-        emFlagMarkerLargeSize = m_FlagMarkerLargeSize
+        If emKeisokuMode <> KeisokuMode.mm_KyoriKeisoku And emKeisokuMode <> KeisokuMode.mm_MensekiKeisoku Then
+            emOldMarkerStringKind = m_MarkerStringKind
+            emOldMarkerKind = m_MarkerKind
+            emFlagDirection = m_FlagDirection
+            emFlagMarkerLargeSize = m_FlagMarkerLargeSize
+        End If
 
         ' Measuring always uses plain large markers, with no label and no direction.
         m_MarkerKind = EnumMarkerKind.MM_Marker
@@ -305,10 +307,12 @@ Partial Public Class frmGoogleMap
 
     Private Sub 距離計測ToolStripButton1_Click(sender As Object, e As EventArgs) Handles 距離計測ToolStripButton1.Click
 
-        emOldMarkerStringKind = m_MarkerStringKind
-        emOldMarkerKind = m_MarkerKind
-        emFlagDirection = m_FlagDirection
-        emFlagMarkerLargeSize = m_FlagMarkerLargeSize
+        If emKeisokuMode <> KeisokuMode.mm_KyoriKeisoku And emKeisokuMode <> KeisokuMode.mm_MensekiKeisoku Then
+            emOldMarkerStringKind = m_MarkerStringKind
+            emOldMarkerKind = m_MarkerKind
+            emFlagDirection = m_FlagDirection
+            emFlagMarkerLargeSize = m_FlagMarkerLargeSize
+        End If
 
         m_MarkerKind = EnumMarkerKind.MM_Marker
         m_MarkerStringKind = EnumMarkerStringKind.MM_NoString
@@ -326,6 +330,15 @@ Partial Public Class frmGoogleMap
 
     Private Sub 起動時の画面に戻るToolStripButton1_Click(sender As Object, e As EventArgs) Handles 起動時の画面に戻るToolStripButton1.Click
 
+        If emKeisokuMode = KeisokuMode.mm_KyoriKeisoku Or emKeisokuMode = KeisokuMode.mm_MensekiKeisoku Then
+            m_MarkerStringKind = emOldMarkerStringKind
+            m_MarkerKind = emOldMarkerKind
+            m_FlagDirection = emFlagDirection
+            m_FlagMarkerLargeSize = emFlagMarkerLargeSize
+            MakeMarkerImageFile()
+            emKeisokuMode = KeisokuMode.mm_None
+            MarkerCheckedChange()
+        End If
         emKeisokuMode = KeisokuMode.mm_None
         CheckCenterCrossLine.AutoCheck = True
         CheckCenterCrossLine.ForeColor = Color.White
@@ -537,7 +550,9 @@ Partial Public Class frmGoogleMap
         FlagPaint = False
         FlagSplitter = False
         If blnRefresh Then
-            GoogleMapThumbNailRefreshFromOffScreen(Picpanel.CreateGraphics())
+            Using g As Graphics = Picpanel.CreateGraphics()
+                GoogleMapThumbNailRefreshFromOffScreen(g)
+            End Using
         End If
     End Sub
 
