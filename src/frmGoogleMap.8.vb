@@ -423,7 +423,9 @@ Partial Public Class frmGoogleMap
             ' The row under the cursor has changed, so a tooltip still showing would describe the
             ' wrong picture.
             ToolTip1.SetToolTip(Picpanel, "")	'表示している文字列を消す。
-            GoogleMapThumbNailRefreshFromOffScreen(Picpanel.CreateGraphics)
+            Using tmpGraphics As System.Drawing.Graphics = Picpanel.CreateGraphics
+                GoogleMapThumbNailRefreshFromOffScreen(tmpGraphics)
+            End Using
             FlagPaint = False	'2002/12/03
         End If
     End Sub
@@ -445,6 +447,7 @@ Partial Public Class frmGoogleMap
             FlagPicSelected = True
             SelectedPicNum = 1
             emPicRow = 0
+            If VScroll1.Visible = True Then VScroll1.Value = 0
         Else
             ' Any key other than Up moves down. The selection stops at 1 and at emTotalKen; it
             ' does not wrap.
