@@ -212,6 +212,12 @@ Partial Public Class frmGoogleMap
             m_FlagGPSLineShow = False
         End If
 
+        FlagCheck = True
+        CheckTrackShow.Checked = False
+        FlagCheck = False
+
+        SortByPictureDate()
+
         RefreshWebBrowser(False)
 
     End Sub
@@ -726,7 +732,9 @@ Partial Public Class frmGoogleMap
         Using BackColorMap As New System.IO.MemoryStream(dataBytes, 0, dataBytes.Length)
             ' The image is copied into a new Bitmap because GDI+ needs the source stream to stay
             ' open for the life of a stream-based Bitmap; the copy outlives the stream.
-            img64x = New System.Drawing.Bitmap(System.Drawing.Bitmap.FromStream(BackColorMap, True))
+            Using StreamImage As System.Drawing.Image = System.Drawing.Bitmap.FromStream(BackColorMap, True)
+                img64x = New System.Drawing.Bitmap(StreamImage)
+            End Using
         End Using
 
         System.Windows.Forms.Clipboard.Clear()
