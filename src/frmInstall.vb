@@ -93,12 +93,16 @@ Partial Public Class frmInstall
 			objTempTypeInfo.hInstApp = 0
 			objTempTypeInfo.lpIDList = 0
 			mDrawPicture.DoOpacity(Me)
-			mGPSThumbNail.ShellExecuteEX(objTempTypeInfo)
+			If Not CBool(mGPSThumbNail.ShellExecuteEX(objTempTypeInfo)) Then
+				Opacity = 100
+				Throw New Exception("インストーラーを起動できませんでした。")
+			End If
 
 			''WAIT_TIMEOUT の間は待機する
 			Do While (mDrawPicture.WaitForSingleObject(objTempTypeInfo.hProcess, 0) = 258)
 				mGPSThumbNail.WaitTime(1000)
 			Loop 
+			mDrawPicture.CloseHandle(objTempTypeInfo.hProcess)
 			mDrawPicture.ReturnDialog = DialogResult.OK
 			Me.Close()
 		Catch ex As Exception
