@@ -251,6 +251,7 @@ Partial Public Class frmMain
         End With
         hBitMap = CreateDIBSection(hDC, MyBI, DIB_RGB_COLORS, lpBits, 0, 0)
         If hBitMap = 0 Then
+            GdiHandles.ReleaseHdcOf(g, hDC)
             Exit Sub
         End If
         hdcMemory = CreateCompatibleDC(hDC)
@@ -675,7 +676,9 @@ Partial Public Class frmMain
 
             ' Folders can be shown before any file thumbnail is ready.
             If i >= 1 Then
-                ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics)
+                Using g As Graphics = PicPanel.CreateGraphics
+                    ThumbNailRefreshFromOffScreen(g)
+                End Using
             End If
             If FlagRecycleBin = False Then
                 If FlagUseCatalog = True Then
@@ -778,6 +781,8 @@ Partial Public Class frmMain
             FlagDraw = False
             FlagPaint = False
             Exit Sub
+        Finally
+            mg.Dispose()
         End Try
 
     End Sub
