@@ -178,7 +178,7 @@ Partial Public Class frmMain
                                     Dim myInt As Integer = Q(f)
                                     ' The bar shows the 1-based position within the file range,
                                     ' e.g. intFolderKen 3 and f 5 give 3.
-                                    If ProgressBar1.Maximum >= (f + 1) Then ProgressBar1.Value = f + 1 - intFolderKen
+                                    If ProgressBar1.Maximum >= (f + 1 - intFolderKen) Then ProgressBar1.Value = f + 1 - intFolderKen
                                     ' strMyFile is 1-based from intFolderKen, e.g. f =
                                     ' intFolderKen reads strMyFile(1).
                                     Dim myfnameOnly As String = strMyFile(f + 1 - intFolderKen)
@@ -347,7 +347,7 @@ FunctionExit:
         FolderYes = False
         FolderNot = False
 
-        For i As Integer = intFolderKen To intTotalKen
+        For i As Integer = intFolderKen To intTotalKen - 1
             If i > GetUbound(Q) Then
                 Exit For
             End If
