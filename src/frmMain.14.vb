@@ -64,6 +64,7 @@ Partial Public Class frmMain
             'クラス変数の初期化
             FlagThumbNailShowCompleted = False
             DpX = GR.DpiY / 72
+            GR.Dispose()
             m_PicRow = 0
             Oldm_PicRow = 0
             FlagThumbnailSelected = False
@@ -140,7 +141,7 @@ Partial Public Class frmMain
                     If emFileHandle<>0 then
                         mDrawPicture.WriteCloseCatalogFile(emFileHandle)
                     End If
-                    If IO.Directory.Exists(emCatalogFilePath) = True Then
+                    If IO.File.Exists(emCatalogFilePath) = True Then
                         IO.File.Delete(emCatalogFilePath)
                         ' Val of the bare file name undoes the padding (0000012 gives 12), so the
                         ' key matches the unpadded number in the table.
@@ -444,7 +445,9 @@ Partial Public Class frmMain
             'サムネイル再移動
             If intOldFolderKen >= 1 Then
 
-                ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics())
+                Using GRs As Graphics = PicPanel.CreateGraphics()
+                    ThumbNailRefreshFromOffScreen(GRs)
+                End Using
 
             End If
 
@@ -471,6 +474,7 @@ Partial Public Class frmMain
             Else
                 If SetThumbNailhBitmap(intOldFolderKen, intOldFolderKen + intFileKen - 1, True, flag_exist, FlagWPD, True) Then
                 Else
+                    FlagUseCatalog = BooCatalog
                     Return False
                 End If
             End If
@@ -947,12 +951,16 @@ SubErr:
                         RowDiff = 0
                     End If
                     SetThumbNailhBitmap(m_PicRow * m_colConst, intThumbKen - 1 + RowDiff + m_PicRow * m_colConst, False, True, BooNext, True)
+                    Using GRs As Graphics = PicPanel.CreateGraphics()
+                        ThumbNailRefreshFromOffScreen(GRs)
+                    End Using
                 Else
                     FlagPaint = True
-                    ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics())
+                    Using GRs As Graphics = PicPanel.CreateGraphics()
+                        ThumbNailRefreshFromOffScreen(GRs)
+                    End Using
                     FlagPaint = False
                 End If
-                ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics())
             End If
         End If
 
