@@ -32,6 +32,7 @@ Partial Public Class frmMain
                 Color.Gray,
                 Color.White, m1)
             e.Graphics.FillRectangle(lgBrush, e.ClipRectangle)
+            lgBrush.Dispose()
         End If
     End Sub
 
@@ -150,7 +151,9 @@ Partial Public Class frmMain
         Call ListView1.Items.Clear()
         Call StatusStripRefresh(StatusStrip1)
 
-        Call ThumbNailRefreshFromOffScreen(Me.PicPanel.CreateGraphics())
+        Using g As Graphics = Me.PicPanel.CreateGraphics()
+            Call ThumbNailRefreshFromOffScreen(g)
+        End Using
 
     End Sub
 
@@ -163,7 +166,9 @@ Partial Public Class frmMain
         FlagThumbnailSelected = False
         FlagFolderLabelNameSelected = False
         mDrawPicture.SelectedTotalNum = 0
-        Call ThumbNailRefreshFromOffScreen(Me.PicPanel.CreateGraphics())
+        Using g As Graphics = Me.PicPanel.CreateGraphics()
+            Call ThumbNailRefreshFromOffScreen(g)
+        End Using
         Call StatusStripRefresh(StatusStrip1)
 
     End Sub
@@ -260,6 +265,7 @@ Partial Public Class frmMain
         Dim i As Integer
         Dim tgx As Graphics
         tgx = Me.PicPanel.CreateGraphics()
+        Try
         ' Clicks are ignored in the recycle bin and while thumbnails are being drawn.
         If mDrawPicture.FlagRecycleBin = True Then
             Exit Sub
@@ -535,6 +541,10 @@ Partial Public Class frmMain
 
         End If
 
+        Finally
+            tgx.Dispose()
+        End Try
+
     End Sub
 
     Private Sub PicPanel_MouseUp(sender As Object, e As MouseEventArgs) Handles PicPanel.MouseUp
@@ -549,6 +559,7 @@ Partial Public Class frmMain
 
         Dim tgx As Graphics
         tgx = Me.PicPanel.CreateGraphics()
+        Try
 
         tmpIndex = intFolderKen
         PicIndex = GetIndex(e.X, e.Y)
@@ -595,7 +606,7 @@ Partial Public Class frmMain
 
                 Case Keys.Control
 
-                    If intFileKen >= 1 Then
+                    If intFileKen >= 1 AndAlso PicIndex >= tmpIndex Then
                         For i = 1 To mDrawPicture.SelectedTotalNum
                             If PicIndex = tmpIndex + mDrawPicture.PicNumStorage(i) Then
                                 Exit For
@@ -666,6 +677,10 @@ Partial Public Class frmMain
             Me.GoogleMap表示ToolStripMenuItem.Enabled = True
         End If
         Call GoogleEarth_GoogleMapEnabledChange()
+
+        Finally
+            tgx.Dispose()
+        End Try
 
     End Sub
 
@@ -786,9 +801,11 @@ Partial Public Class frmMain
                                 FileAccess.Read)
             ' Other formats are decoded through GDI+, and a file it cannot read raises an
             ' exception to the caller.
-            MyPicture = New Bitmap(MyFileStream)
-
-            MyFileStream.Close()
+            Try
+                MyPicture = New Bitmap(MyFileStream)
+            Finally
+                MyFileStream.Close()
+            End Try
 
             GetPicSize = MyPicture.Width.ToString() & "×" & MyPicture.Height.ToString()
             MyPicture.Dispose()
