@@ -80,7 +80,7 @@ Partial Public Class frmMain
                 Me.Cursor = Cursors.Default
                 Return False
             End If
-            If System.IO.File.Exists(strFQPathName) = True Then
+            If System.IO.File.Exists(strFQPathName.Replace(vbNullChar, String.Empty)) = True Then
                 Me.Cursor = Cursors.Default
                 Return False
             End If
@@ -200,15 +200,17 @@ Partial Public Class frmMain
             intTotalKen -= mySelectedTotal   'サムネイル画像総数の見直し
             ThumbNailPictDeselect()
         Else
-            ' When every file of the folder was removed, ThumbBitmap is indexed by position
-            ' PicNumStorage(k) + i directly, not through Q. Setting intTotalKen to i keeps only
+            ' When every file of the folder was removed, ThumbBitmap is indexed through Q, as in the
+            ' branch above. Setting intTotalKen to i keeps only
             ' the thumbnails that come before this folder.
             For k = 1 To mySelectedTotal
                 lngRet = PicNumStorage(k) + i
-                If ThumbBitmap(lngRet) <> 0 Then
-                    DeleteObject(ThumbBitmap(lngRet))
-                    ThumbBitmap(lngRet) = 0
+                j = Q(lngRet)
+                If ThumbBitmap(j) <> 0 Then
+                    DeleteObject(ThumbBitmap(j))
+                    ThumbBitmap(j) = 0
                 End If
+                ThumbFileName(j) = String.Empty
             Next k
             intFileKen = 0
             intTotalKen = i
@@ -245,9 +247,9 @@ Partial Public Class frmMain
         If ReturnDialog = DialogResult.Cancel Then Exit Sub
         Application.DoEvents()
         ' frmRename is expected to have updated strMyFile. Only the first selected thumbnail's
-        ' caption is copied, indexed by position intFolderKen + PicNumStorage(1), not through Q.
+        ' caption is copied, to the storage index Q(intFolderKen + PicNumStorage(1)).
         GetAddStr = strMyFile(PicNumStorage(1) + 1)
-        ThumbFileName(intFolderKen + PicNumStorage(1)) = GetAddStr
+        ThumbFileName(Q(intFolderKen + PicNumStorage(1))) = GetAddStr
         ThumbNailRefreshFromOffScreen(PicPanel.CreateGraphics())
     End Sub
     '
@@ -930,7 +932,7 @@ gc:
                             ' The My Computer selection is read before DoRefresh runs. When that
                             ' node is selected, DoRefresh is told so and MyComputerExpand is
                             ' skipped.
-                            If Tv1.SelectedNode.Text = CShItem.strMyComputer Then
+                            If Tv1.SelectedNode IsNot Nothing AndAlso Tv1.SelectedNode.Text = CShItem.strMyComputer Then
                                 FlagMyComputerIsSelected = True
                             End If
 
