@@ -292,9 +292,9 @@ Partial Public Class frmMain
                 fAllreadyRegged = False
 
                 '既に登録があるか
-                If tmpIntken > 0 Then
+                If FlagAlreadyRegged = True AndAlso tmpIntken > 0 Then
                     For i = 0 To tmpIntken - 1
-                        If tmpVirtualPath(i).ToLower.Equals(tmpVirtualPath1.ToLower) = True Then
+                        If tmpVirtualPath(i).ToLower.Equals(FavoriteRegFolderVirtualPath.ToLower) = True Then
                             'インデックスを取得
                             tmpIntIdx = i
                             fAllreadyRegged = True
@@ -655,8 +655,8 @@ Partial Public Class frmMain
         SF.LineAlignment = StringAlignment.Center
         e.DrawBackground()
 
-        e.Graphics.FillRectangle(New SolidBrush(SystemColors.Control), e.Bounds)
-        e.Graphics.DrawLine(New Pen(SystemColors.ControlDark), e.Bounds.Left, e.Bounds.Bottom - 1,
+        e.Graphics.FillRectangle(SystemBrushes.Control, e.Bounds)
+        e.Graphics.DrawLine(SystemPens.ControlDark, e.Bounds.Left, e.Bounds.Bottom - 1,
                                                                 e.Bounds.Right, e.Bounds.Bottom - 1)
         e.Graphics.DrawIcon(My.Resources.お気に入り, 1, 1)
 
@@ -821,7 +821,7 @@ Partial Public Class frmMain
             Dim tmpVirtualPath As String = m_FavoriteVirtualPath(tmpIndex)
             strPath = m_FavoriteRealPath(tmpIndex)
 
-            Dim fWPD As Boolean = mWPD.IsWPD(CType(Tv1.SelectedNode.Tag, CShItem).Path)
+            Dim fWPD As Boolean = mWPD.IsWPD(strPath)
 
             '実在しないフォルダの選択
             If IsVirtualNetWorkDrive(strPath) = False And DirectoryExists(strPath, False) = False And fWPD = False Then
@@ -920,11 +920,13 @@ Partial Public Class frmMain
             TV1DoSelect(strWRK, True, False)
             Me.Cursor = Cursors.Default
 
-            ' Reset only on this path. The empty Catch ends the click without a message and leaves
-            ' it True.
+            ' Reset on this path. The Catch also resets it and reports the error.
             FlagFavoriteButtonPress = False
 
-        Catch
+        Catch pEx As Exception
+            Me.Cursor = Cursors.Default
+            FlagFavoriteButtonPress = False
+            MessageBox.Show(pEx.Message, "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
 
     End Sub
@@ -1186,7 +1188,7 @@ Partial Public Class frmMain
             ListFavoriteNoHScrollBar(objLV)
 
             '選択されていれば
-            If objLV.SelectedItems.Count > 0 Then
+            If tmpRegName1 <> String.Empty Then
 
                 '選択があったならインデックスを探す
                 If tmpIntken > 0 Then
