@@ -164,7 +164,9 @@ Partial Public Class frmMain
                         MessageBox.Show("このフォルダの一時ファイルを削除しました。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                 Else
-                    MessageBox.Show("一時ファイルがありません。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    If FlagShowMessage Then
+                        MessageBox.Show("一時ファイルがありません。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    End If
                 End If
 
             Catch objError As Exception
@@ -385,15 +387,15 @@ Partial Public Class frmMain
     Private Sub CopyMoveToOtherFolder(ByVal files() As String, ByVal TargetDirPath As String, ByVal Effect As DragDropEffects)
 
         Dim PicStatusShowedFlag As Boolean = False
-        Dim intCommandType As Integer = SelectedTotalNum
+        Dim intCommandType As Integer = GetUbound(files) + 1
 
         Try
             If TargetDirPath.Substring(TargetDirPath.Length - 1, 1) <> strPathSeparatorChar Then
                 TargetDirPath = TargetDirPath & strPathSeparatorChar
             End If
 
-            ' The progress form opens only when the selection count reaches MaxStep. Progress is i
-            ' divided by SelectedTotalNum, e.g. file 5 of 20 gives 0.25.
+            ' The progress form opens only when the file count reaches MaxStep. Progress is i
+            ' divided by the file count, e.g. file 5 of 20 gives 0.25.
             If intCommandType >= MaxStep Then
                 PicStatusShowedFlag = True
             Else
@@ -436,7 +438,7 @@ Partial Public Class frmMain
                 ' present goes to the overwrite dialog. Any other failure shows its message and
                 ' stops the whole loop.
                 Try
-                    If Effect = DragDropEffects.Copy Then
+                    If Effect <> DragDropEffects.Move Then
                         My.Computer.FileSystem.CopyFile(ff, NewPicName)
                     Else
                         My.Computer.FileSystem.MoveFile(ff, NewPicName)
@@ -467,7 +469,7 @@ Partial Public Class frmMain
 
                             Continue For
                         Else
-                            If Effect = DragDropEffects.Copy Then
+                            If Effect <> DragDropEffects.Move Then
                                 My.Computer.FileSystem.CopyFile(ff, NewPicName, True)
                             Else
                                 My.Computer.FileSystem.MoveFile(ff, NewPicName, True)
@@ -500,12 +502,15 @@ Partial Public Class frmMain
 
             PicPanel.Refresh()
 
-        Catch
+        Catch objError As Exception
             If IsFormShown("frmPicStatus") Then
                 frmPicStatus.Close()
             End If
 
             Me.Cursor = Cursors.Default
+
+            MessageBox.Show(objError.Message, "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            PicPanel.Refresh()
         End Try
 
     End Sub
