@@ -45,7 +45,7 @@ Partial Public Class frmMain
             If My.Computer.FileSystem.FileExists(strfile) Then
                 If Not My.Computer.FileSystem.FileExists(strDestFile) Then
                     Try
-                        If Effect = DragDropEffects.Copy Then
+                        If Effect <> DragDropEffects.Move Then
                             My.Computer.FileSystem.CopyFile(strfile, strDestFile, True)
                         Else
                             'ファイル移動
@@ -81,7 +81,7 @@ Partial Public Class frmMain
                         strDestFile = GetOtherFileNamePath(TargetFolderPath, strCopyFile)
                     End If
                     Try
-                        If Effect = DragDropEffects.Copy Then
+                        If Effect <> DragDropEffects.Move Then
                             ' Overwrite is True here because the destination already exists unless
                             ' a new name was chosen.
                             My.Computer.FileSystem.CopyFile(strfile, strDestFile, True)
@@ -137,6 +137,10 @@ Partial Public Class frmMain
     Private Sub Tv1_DragLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Tv1.DragLeave
         ' Dropping the references makes the next DragOver treat whatever node it meets as new.
         clickedNode = Nothing
+        If m_nodeHighlight IsNot Nothing Then
+            m_nodeHighlight.BackColor = Tv1.BackColor
+            m_nodeHighlight.ForeColor = Tv1.ForeColor
+        End If
         m_nodeHighlight = Nothing
         Tv1.Refresh()
     End Sub
@@ -311,7 +315,7 @@ Partial Public Class frmMain
     Private Sub ShowlblWaiting()
         lblWaiting.Parent = Me
         lblWaiting.BringToFront()
-        lblWaiting.Location = New Point((Me.ClientRectangle.Width - lblConnecting.Width) / 2, (Me.ClientRectangle.Height - lblConnecting.Height) / 2)
+        lblWaiting.Location = New Point((Me.ClientRectangle.Width - lblWaiting.Width) / 2, (Me.ClientRectangle.Height - lblWaiting.Height) / 2)
         lblWaiting.Visible = True
         lblWaiting.Refresh()
     End Sub
