@@ -306,6 +306,8 @@ Next_i:
             ' sets the flag True only after the loop ends.
             If emFlagMakeMapThumbNailCompleted Then
                 cPublicVar.m_FlagDoEventsJUMP = True
+                If myImageDirection IsNot Nothing Then myImageDirection.Dispose()
+                If myImageDirectionSelected IsNot Nothing Then myImageDirectionSelected.Dispose()
                 Return False
             End If
 
@@ -316,11 +318,16 @@ Next_i:
                 If FlagBreak Then
                     frmProgressBar.Hide()
                     frmProgressBar.Close()
+                    If myImageDirection IsNot Nothing Then myImageDirection.Dispose()
+                    If myImageDirectionSelected IsNot Nothing Then myImageDirectionSelected.Dispose()
                     Return False
                 End If
             End If
         Next i
 
+
+        If myImageDirection IsNot Nothing Then myImageDirection.Dispose()
+        If myImageDirectionSelected IsNot Nothing Then myImageDirectionSelected.Dispose()
 
         emFlagMakeMapThumbNailCompleted = True
 
@@ -411,7 +418,10 @@ Next_i:
             System.IO.FileMode.Open, _
             System.IO.FileAccess.Read)
         Try
-            thumb = New System.Drawing.Bitmap(CurrFile)
+            Dim ms As New System.IO.MemoryStream()
+            CurrFile.CopyTo(ms)
+            ms.Position = 0
+            thumb = New System.Drawing.Bitmap(ms)
         Catch
         End Try
         CurrFile.Close()
@@ -538,9 +548,10 @@ Next_i:
                     End Using
                 Else
                     Dim info As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/" + htmlImg.mimeType.ToLower())
+                    If info Is Nothing Then Continue For
                     ' An image with no nameProp is named after its alt text. The extension comes
                     ' from the encoder's first pattern, for example "*.JPG;*.JPEG" gives ".jpg".
-                    FileName = SavePath + "\" + htmlImg.alt + System.IO.Path.GetExtension(info.FilenameExtension.Split(";"c)(0)).ToLower()
+                    FileName = SavePath + "\" + System.IO.Path.GetFileName(htmlImg.alt) + System.IO.Path.GetExtension(info.FilenameExtension.Split(";"c)(0)).ToLower()
 
                     Using s As System.IO.Stream = CType(CType(System.Net.HttpWebRequest.Create(htmlImg.href), System.Net.HttpWebRequest).GetResponse(), System.Net.HttpWebResponse).GetResponseStream()
                         Using fs As New System.IO.FileStream(FileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
