@@ -169,6 +169,7 @@ Partial Public Class frmMain
             End If
             ' Walk through all installed printers on the computer
         Next
+        If String.Compare(strCurrentPrinter, PrinterName, True) <> 0 Then Exit Sub
         SetDefaultPrinter(strCurrentPrinter)
     End Sub
 
@@ -177,8 +178,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub SetDefaultPrinter(ByVal printerName As String)
         If printerName = New System.Drawing.Printing.PrinterSettings().PrinterName Then Exit Sub ' already the default (Mono has no WMI)
-        Dim query As New System.Management.ManagementObjectSearcher("Select * from Win32_Printer")
-        Dim printers As System.Management.ManagementObjectCollection = query.[Get]()
+        Using query As New System.Management.ManagementObjectSearcher("Select * from Win32_Printer")
+        Using printers As System.Management.ManagementObjectCollection = query.[Get]()
         Dim printer As System.Management.ManagementObject
         For Each printer In printers
 
@@ -186,6 +187,8 @@ Partial Public Class frmMain
                 Dim returnValue As Long = Convert.ToInt64(printer.InvokeMethod("SetDefaultPrinter", Nothing, Nothing)("returnValue"))
             End If
         Next
+        End Using
+        End Using
     End Sub
 
     Private Sub SetUseExifPicMenuChecked()
@@ -404,12 +407,14 @@ LoopNext:
             SelectedTotalNum = strMyFile.Length - 1
             GetGPSIDOKEIDOInfo(EnumShowKind.MM_GoogleEarth)
             If MakeGoogleEarthThumbNail() = False Then
+                frmNotice.Close()
                 If FlagBreak = False Then
                     MessageBox.Show("サムネイル画像の作成に失敗しました。", "Google Map", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
                 Return False
             End If
             If MakeKMLFile() = False Then
+                frmNotice.Close()
                 Return False
             End If
 
@@ -510,6 +515,7 @@ LoopNext:
                     GoogleMapLeft = -1
                     GoogleMapTop = -1
                 End If
+                GoogleRegKey.Close()
             End If
             SelectedTotalNum = strMyFile.Length - 1
             If IsFormShown("frmVersion") Then frmVersion.Close()
