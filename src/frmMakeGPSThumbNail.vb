@@ -157,8 +157,10 @@ Public Class frmMakeGPSThumbNail
     Private Sub GroupBox2_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox2.Paint
         GroupBoxDraw3DStyle(GroupBox2, e.Graphics)
         'アルバム欄のコンボボックスに接続するL型の線
-        e.Graphics.DrawLine(New Pen(Color.Gray, 1), OptAlbum.Left + 10, OptAlbum.Top + OptAlbum.Height, OptAlbum.Left + 10, ComboGroup.Top + CInt(ComboGroup.Height / 2))
-        e.Graphics.DrawLine(New Pen(Color.Gray, 1), OptAlbum.Left + 10, ComboGroup.Top + CInt(ComboGroup.Height / 2), ComboGroup.Left - 2, ComboGroup.Top + CInt(ComboGroup.Height / 2))
+        Using GrayPen As New Pen(Color.Gray, 1)
+            e.Graphics.DrawLine(GrayPen, OptAlbum.Left + 10, OptAlbum.Top + OptAlbum.Height, OptAlbum.Left + 10, ComboGroup.Top + CInt(ComboGroup.Height / 2))
+            e.Graphics.DrawLine(GrayPen, OptAlbum.Left + 10, ComboGroup.Top + CInt(ComboGroup.Height / 2), ComboGroup.Left - 2, ComboGroup.Top + CInt(ComboGroup.Height / 2))
+        End Using
     End Sub
 
     Private Sub GroupBox3_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox3.Paint
@@ -167,6 +169,7 @@ Public Class frmMakeGPSThumbNail
         ' Separator between the all/selected options and CheckGPSInfo, 10 pixels in from each
         ' side.
         e.Graphics.DrawLine(MyBrushGray, CInt(10), CInt(OptSelectedPic.Top + OptSelectedPic.Height + 2), CInt(CType(sender, GroupBox).ClientRectangle.Width - 10), CInt(OptSelectedPic.Top + OptSelectedPic.Height + 2))
+        MyBrushGray.Dispose()
 
     End Sub
     Private Sub GroupBox4_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox4.Paint
