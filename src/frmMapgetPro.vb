@@ -65,7 +65,7 @@ Public Class frmMapgetPro
     Private Sub frmMapgetPro_FormClosed(ByVal sender As Object,
             ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
-        DeleteTempFolder()   'ダウンロードしたTempファイルを削除する：安全の為もう一度実行
+        CancelWebClient()
         'ダウンロードMapget Pro
         'コントロールハンドラ（イベント）の削除と開放処理
         ControlHandlerDispose()
@@ -73,6 +73,7 @@ Public Class frmMapgetPro
             WebClient1.Dispose()
             WebClient1 = Nothing
         End If
+        DeleteTempFolder()   'ダウンロードしたTempファイルを削除する：安全の為もう一度実行
 
     End Sub
 
@@ -147,8 +148,8 @@ Public Class frmMapgetPro
         End If
 
         Try
-            ' OK is set as soon as a download starts. Only the Cancel and close buttons set it
-            ' back to Cancel.
+            ' OK is set as soon as a download starts. The Cancel and close buttons and a failed
+            ' download set it back to Cancel.
             ReturnDialog = DialogResult.OK
             ' The client is created once and reused for later retries, so the handlers are
             ' attached only once and each event fires once.
@@ -210,6 +211,14 @@ Public Class frmMapgetPro
             Application.DoEvents()  '再描画
             frmInstall.ShowDialog(Me)   'インストール画面を表示
             Me.Close()
+        Else
+            ReturnDialog = DialogResult.Cancel
+            btnDL.Enabled = True
+            btnCancel.Enabled = False
+            lblMessage.Visible = False
+            Dim rc2 As DialogResult = MessageBox.Show(e.Error.Message, "エラー",
+                MessageBoxButtons.OK,
+                MessageBoxIcon.Exclamation)
         End If
     End Sub
 
@@ -246,7 +255,7 @@ Public Class frmMapgetPro
             ' Only the first line is read. Dropping the dots turns "7.02.05" into "70205", so the
             ' archive becomes "mapgetpro70205.zip". A version with a character that is illegal in
             ' a file name is emptied, giving "mapgetpro.zip".
-            strVersion = str(0)   'バージョン：7.02.05
+            If (str.Length > 0) Then strVersion = str(0) 'バージョン：7.02.05
             strVersion = strVersion.Replace(".", String.Empty)
             If (strVersion.IndexOfAny(Path.GetInvalidFileNameChars()) >= 0) Then
                 strVersion = String.Empty
