@@ -103,7 +103,7 @@ Public Class frmMarkerSetting
                     ss = g.MeasureString(strString, drawFont)
 
                     If emDispMarkerString = cPublicVar.EnumMarkerStringKind.MM_Number Then
-                        g.DrawString(strString, drawFont, New SolidBrush(Color.Black), (ClientWidth - ss.Width) / 2, (ClientHeight - ss.Height) / 2 - DrawHeight / 5)
+                        g.DrawString(strString, drawFont, Brushes.Black, (ClientWidth - ss.Width) / 2, (ClientHeight - ss.Height) / 2 - DrawHeight / 5)
                     Else
                         ' Index 0 is 白色 and 1 is 透明, following the order of the designer item
                         ' list; FormatSetting and SetPublicVar use the same mapping.
@@ -122,19 +122,24 @@ Public Class frmMarkerSetting
                             p = GetRoundRect(rect, 6)
                             Dim drawBrush As New SolidBrush(Color.White)
                             g.FillPath(drawBrush, p)
+                            drawBrush.Dispose()
 
                             Dim drawPen As New Pen(Color.Gray, 1.0F)
                             g.DrawPath(drawPen, p)
+                            drawPen.Dispose()
+                            p.Dispose()
 
                             Dim ff As New StringFormat()
                             ff.Alignment = StringAlignment.Center
                             ff.LineAlignment = StringAlignment.Center
-                            g.DrawString(strString, drawFont, New SolidBrush(Color.Black), rect, ff)
+                            g.DrawString(strString, drawFont, Brushes.Black, rect, ff)
+                            ff.Dispose()
                         Else
-                            g.DrawString(strString, drawFont, New SolidBrush(Color.Black), ClientWidth / 2 + DrawWidth / 2 - DrawWidth * 0.25, (ClientHeight - ss.Height) / 2 - DrawHeight / 5 - 1)
+                            g.DrawString(strString, drawFont, Brushes.Black, ClientWidth / 2 + DrawWidth / 2 - DrawWidth * 0.25, (ClientHeight - ss.Height) / 2 - DrawHeight / 5 - 1)
                         End If
                     End If
                 End If
+                drawFont.Dispose()
             End If
         Else
             If OptImageWithBorder.Checked = True Then
@@ -502,6 +507,7 @@ Public Class frmMarkerSetting
         x2 = LineColor.Left - b * 2
         y2 = y1
         e.Graphics.DrawLine(p, x1, y1, x2, y2)
+        p.Dispose()
     End Sub
 
     Private Sub FrameImageSize_Paint(sender As Object, e As PaintEventArgs) Handles FrameImageSize.Paint
