@@ -197,9 +197,11 @@ Public Class frmMessage
                 Case cPublicVar.MessageFrom.mm_TV1FolderReName
                     '入力値取得
                     strNewName = Me.txtFolderName.Text
-                    ' orgName is set in Load for this mode, and the comparison ignores case.
-                    If Me.orgName.ToLower.Equals(strNewName.ToLower) Then
+                    ' orgName is set in Load for this mode. Only an unchanged name closes here; a
+                    ' change in letter case goes on to the rename.
+                    If Me.orgName.Equals(strNewName) Then
                         Me.Close()
+                        Exit Sub
                     End If
                     If strNewName = String.Empty Then
                         'ファイル名が入力されていない場合
@@ -365,9 +367,10 @@ Public Class frmMessage
                 Case cPublicVar.MessageFrom.mm_ThumbnailFolderRename
                     '入力値取得
                     strNewName = Me.txtFolderName.Text
-                    ' orgName is the name shown at load time, and the comparison ignores case.
-                    If Me.orgName.ToLower.Equals(strNewName.ToLower) Then
+                    ' orgName is the name shown at load time. Only an unchanged name closes here.
+                    If Me.orgName.Equals(strNewName) Then
                         Me.Close()
+                        Exit Sub
                     End If
                     If strNewName = String.Empty Then
                         'ファイル名が入力されていない場合
