@@ -56,19 +56,20 @@ Public Class frmPreview
         ' Left and Top are saved even when maximized; Load uses them to place the maximized window
         ' on the same screen area.
         frmPreviewWindowState = Me.WindowState
-        frmPreviewLeft = Me.Left
-        frmPreviewTop = Me.Top
+        Dim saveBounds As Rectangle = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds, Me.Bounds)
+        frmPreviewLeft = saveBounds.Left
+        frmPreviewTop = saveBounds.Top
 
         ' Size is saved only from a non-maximized window, so closing while maximized keeps the
         ' earlier normal size for the next restore. A width of 200 is saved as 310.
         If frmPreviewWindowState <> FormWindowState.Maximized Then
-            If Me.Width >= MinWidth Then
-                frmPreviewWidth = Me.Width
+            If saveBounds.Width >= MinWidth Then
+                frmPreviewWidth = saveBounds.Width
             Else
                 frmPreviewWidth = MinWidth
             End If
-            If Me.Height >= MinHeight Then
-                frmPreviewHeight = Me.Height
+            If saveBounds.Height >= MinHeight Then
+                frmPreviewHeight = saveBounds.Height
             Else
                 frmPreviewHeight = MinHeight
             End If
