@@ -10,6 +10,9 @@ Public Class frmVersion
         sf.LineAlignment = StringAlignment.Center
 
         e.Graphics.DrawString(NewVersion, fnt, sb, drawRect, sf)
+        sf.Dispose()
+        sb.Dispose()
+        fnt.Dispose()
 
     End Sub
 
