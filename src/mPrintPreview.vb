@@ -344,6 +344,7 @@ Module mPrintPreview
         '画像の解像度の縦横比を計算
         Dim CpX As Single = CppixelG.DpiX / 25.4
         Dim CpY As Single = CppixelG.DpiY / 25.4
+        CppixelG.Dispose()
 
         '現在サイズの片端幅を求める
         Dim wEduW As Integer = PicW * CpX
@@ -521,10 +522,10 @@ Module mPrintPreview
                     DeleteDC(dcWrite)
                     'IPictureへ変換
                     pd.Handle = dcBitmap
-                    ' With fPictureOwnsHandle set to 1 the picture takes over dcBitmap, so the DIB
-                    ' is selected out of dcWrite and that DC deleted first. Any non-negative
+                    ' With fPictureOwnsHandle set to 0 the picture does not own dcBitmap: the program
+                    ' deletes it itself when the picture is cleared or replaced. Any non-negative
                     ' HRESULT counts as success.
-                    If OleCreatePictureIndirect(pd, iid, 1, m_ole) >= 0 Then
+                    If OleCreatePictureIndirect(pd, iid, 0, m_ole) >= 0 Then
                         ExCopyPicture = m_ole
                         m_ole = Nothing
                     End If
