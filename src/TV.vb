@@ -129,6 +129,7 @@ Public Class TV
             content.Properties(props)
             If parentItem.WPDFolderID = String.Empty Then
                 AddWPDNode(parent, CShItem.MyComputerItem & "\" & id, "DEVICE", mWPD.WrapObject(props, "DEVICE").Name)
+                device.Close()
                 Continue For
             End If
             Dim objects As PortableDeviceApiLib.IEnumPortableDeviceObjectIDs = Nothing
@@ -138,10 +139,11 @@ Public Class TV
                 objects.Next(1, objectID, fetched)
                 If fetched = 0 Then Exit Do
                 Dim po As PortableDeviceObject = mWPD.WrapObject(props, objectID)
-                If po.kind <> PortableDeviceObject.ObjectKind.FOLDER Then Continue Do
+                If po Is Nothing OrElse po.kind <> PortableDeviceObject.ObjectKind.FOLDER Then Continue Do
                 Dim folderPath As String = parentItem.Path & "\" & po.Name
                 AddWPDNode(parent, folderPath, mWPD.GetWPDFolderID(po.Name, parentItem.WPDFolderID, folderPath), po.Name)
             Loop
+            device.Close()
         Next
     End Sub
 

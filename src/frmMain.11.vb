@@ -490,6 +490,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
         Dim objDevice As IPortableDeviceContent
         Dim i As Integer
         strTempFolderPath = GetTempWPDFolderPath()
+        If strTempFolderPath = String.Empty Then Return False
         Mgr = New PortableDeviceManagerClass
         Mgr.RefreshDeviceList()
         nCnt = 0
@@ -591,6 +592,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
             objEnumObjectIDs.Next(1, outObjectID, outCountofObjectID)
             If outCountofObjectID > 0 Then
                 po = WrapObject(twpd1, outObjectID)
+                If po Is Nothing Then Continue Do
                 Select Case po.kind
                     Case PortableDeviceObject.ObjectKind.FILE
                         ext = GetKAKUTYOSI(po.Name)

@@ -139,6 +139,8 @@ Module mWPD
     '選択したんＷＰＤファイルを削除する
     Public Sub DeleteSelectedWPDFile()
 
+        Dim openedDevice As WPDDevice = Nothing
+
         Try
             Dim m_fileName As String
             ' Upper-cased so that names from the device compare case-insensitively.
@@ -184,6 +186,7 @@ Module mWPD
             myPortableDevices(myIndex).DeviceClass = New PortableDeviceApiLib.PortableDeviceClass()
 
             myPortableDevices(myIndex).DeviceClass.Open(myPortableDevices(myIndex).DeviceID, m_params)
+            openedDevice = myPortableDevices(myIndex)
 
             Dim content As PortableDeviceApiLib.IPortableDeviceContent = Nothing
 
@@ -237,6 +240,7 @@ Module mWPD
                 End If
 
                 Dim obj As PortableDeviceObject = mWPD.WrapObject(properties, objectIdValue)
+                If obj Is Nothing Then Continue Do
 
                 Select Case obj.kind
                     Case PortableDeviceObject.ObjectKind.FOLDER
@@ -260,6 +264,8 @@ Module mWPD
             Loop
 
         Catch
+        Finally
+            If openedDevice IsNot Nothing Then openedDevice.DeviceClass.Close()
         End Try
 
         ' Runs after any failure in the Try as well, since every exception there is swallowed.
@@ -377,12 +383,13 @@ Module mWPD
             memoryStream.Dispose()
 
 
-            Dim webpFileStream As FileStream = File.Create(strSaveFilePath)
-            image.Write(webpFileStream, MagickFormat.WebP)
-            webpFileStream.Close()
-            webpFileStream.Dispose()
-
-            image.Dispose()
+            Try
+                Using webpFileStream As FileStream = File.Create(strSaveFilePath)
+                    image.Write(webpFileStream, MagickFormat.WebP)
+                End Using
+            Finally
+                image.Dispose()
+            End Try
 
             Return True
 
@@ -475,6 +482,7 @@ Module mWPD
         ' Returns the ID of the child folder of ParentFolderID named FolderName, compared
         ' case-insensitively. Returns an empty string for a non-device path, a missing device or
         ' any exception.
+        Dim openedDevice As WPDDevice = Nothing
         Try
 
             If sPath = String.Empty Then
@@ -518,6 +526,7 @@ Module mWPD
 
                 myPortableDevices(myIndex).DeviceClass = New PortableDeviceApiLib.PortableDeviceClass()
                 myPortableDevices(myIndex).DeviceClass.Open(myPortableDevices(myIndex).DeviceID, m_params)
+                openedDevice = myPortableDevices(myIndex)
 
                 Dim content As PortableDeviceApiLib.IPortableDeviceContent = Nothing
                 myPortableDevices(myIndex).DeviceClass.Content(content)
@@ -554,6 +563,7 @@ Module mWPD
                 Dim t_portableObject As PortableDeviceObject = Nothing
 
                 Dim m_Num As Integer = 0
+                Dim m_FolderID As String = String.Empty
 
                 Do
                     objectIds.Next(1, objectIdValue, fetchedObjects)
@@ -563,10 +573,12 @@ Module mWPD
                     End If
 
                     t_portableObject = mWPD.WrapObject(properties, objectIdValue)
+                    If t_portableObject Is Nothing Then Continue Do
 
                     Select Case t_portableObject.kind
                         Case PortableDeviceObject.ObjectKind.FOLDER
                             m_Num = m_Num + 1
+                            m_FolderID = t_portableObject.Id
                             ' The first matching folder wins; later folders with the same name are
                             ' never reached.
                             If t_portableObject.Name.ToLower = FolderName.ToLower Then
@@ -579,8 +591,8 @@ Module mWPD
                 Loop
 
                 If m_Num = 1 Then
-                    If t_portableObject Is Nothing = False Then
-                        Return t_portableObject.Id
+                    If m_FolderID <> String.Empty Then
+                        Return m_FolderID
                     Else
                         Return String.Empty
                     End If
@@ -594,6 +606,8 @@ Module mWPD
 
         Catch
             Return String.Empty
+        Finally
+            If openedDevice IsNot Nothing Then openedDevice.DeviceClass.Close()
         End Try
 
     End Function
@@ -638,7 +652,7 @@ Module mWPD
                 My.Computer.FileSystem.CreateDirectory(m_strTempWPDFolderPath)
             Catch
                 '作成失敗
-                Return False
+                Return String.Empty
             End Try
         End If
 
@@ -769,7 +783,7 @@ Module mWPD
             key.fmtid = New Guid(&HEF6B490D, &H5CD8, &H437A, &HAF, &HFC, &HDA, &H8B, &H60, &HEE, &H4A, &H3C)
             key.pid = mWPD.WPD_OBJECT_ORIGINAL_FILE_NAME
 
-            If nameOriginal <> String.Empty Then
+            If nameOriginal = String.Empty Then
                 Try
                     selectValues.GetStringValue(key, nameOriginal)
                 Catch ex As Exception

@@ -96,6 +96,10 @@ Namespace Global.PortableDeviceApiLib
             If m_Folder Is Nothing Then Throw New COMException("The device is not open.", DeviceFolders.E_NOT_FOUND)
             ppContent = New DeviceContent(m_Folder)
         End Sub
+
+        Public Sub Close()
+            m_Folder = Nothing
+        End Sub
     End Class
 
     Public Class PortableDevice
