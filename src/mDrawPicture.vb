@@ -1704,8 +1704,11 @@ Module mDrawPicture
         Dim bmp As Bitmap = Nothing
         Dim myFormat As Imaging.PixelFormat
         Dim myStream As System.IO.FileStream = New System.IO.FileStream(PicFile, IO.FileMode.Open, IO.FileAccess.Read)
+        Dim ms As New System.IO.MemoryStream()
+        myStream.CopyTo(ms)
+        ms.Position = 0
         Try
-            bmp = New Bitmap(myStream)
+            bmp = New Bitmap(ms)
         Catch
 
         End Try
