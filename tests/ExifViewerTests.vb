@@ -38,6 +38,21 @@ Public Class ExifViewerTests
         End Try
     End Sub
 
+    ' A WebP's pane, read through Magick.NET, names exposure program 3 aperture priority.
+    <Fact>
+    Public Sub ExifPane_NamesTheExposureProgram_ForAWebP()
+        Dim file As String = Folder & "e.webp"
+        Using img As New MagickImage(MagickColors.Blue, 16, 16)
+            Dim exif As New ExifProfile()
+            exif.SetValue(ExifTag.ExposureProgram, CUShort(3))
+            img.SetProfile(exif)
+            img.Write(file, MagickFormat.WebP)
+        End Using
+        Dim lv As New ListView()
+        mDrawPicture.ExifDataShow(file, "e.webp", lv)
+        Assert.Equal("絞り優先AE", lv.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "露出プログラム").SubItems(1).Text)
+    End Sub
+
     ' Degrees to degree-minute-second text and back to decimal, with the hemisphere from the sign.
     <Fact>
     Public Sub CoordinateTexts_FollowTheUnit_AndTheSignGivesTheHemisphere()
@@ -48,6 +63,9 @@ Public Class ExifViewerTests
             Assert.Equal("35°30'00.00''N ", cGPS.GetIDOFormat(35.5))
             Assert.Equal("139°15'00.00''E ", cGPS.GetKEIDOFormat(139.25))
             Assert.Equal("139°15'00.00''W ", cGPS.GetKEIDOFormat(-139.25))
+            ' 35.3 is exactly 35°18'; the seconds never show as 60.
+            Assert.Equal("35°18'00.00''N ", cGPS.GetIDOFormat(35.3))
+            Assert.Equal("36°54'00.00''E ", cGPS.GetKEIDOFormat(36.9))
             cPublicVar.m_DegUnit = cPublicVar.EnumDegUnit.MM_D
             Assert.Equal("35.5°S ", cGPS.GetIDOFormat(-35.5))
             Assert.Equal("139.25°E ", cGPS.GetKEIDOFormat(139.25))
@@ -61,6 +79,7 @@ Public Class ExifViewerTests
     <Theory>
     <InlineData("35.6812", True, 35, 40, 52.32)>
     <InlineData("-33.8679", False, 33, 52, 4.44)>
+    <InlineData("35.3", True, 35, 18, 0)>
     <InlineData("35度40分52.5秒", True, 35, 40, 52.5)>
     <InlineData("33度52分4.44秒S", False, 33, 52, 4.44)>
     <InlineData("139°46'01.5''W", False, 139, 46, 1.5)>

@@ -85,6 +85,11 @@ Public Class FileJobsTests
         Assert.Equal("new b", File.ReadAllText(dest & "b.jpg"))
         Assert.Equal("new c", File.ReadAllText(dest & "c.jpg"))
         Assert.True(File.Exists(Folder & "c.jpg"))
+        ' A clipboard with no drop effect (None) copies too, with or without a clash.
+        CopyWithAnswers({MakeFile("d.jpg", "new d"), Folder & "b.jpg"}, dest, DragDropEffects.None, "btnOverWrite")
+        Assert.Equal("new d", File.ReadAllText(dest & "d.jpg"))
+        Assert.True(File.Exists(Folder & "d.jpg"))
+        Assert.True(File.Exists(Folder & "b.jpg"))
     End Sub
 
     ' "All other name" is asked once and gives every clashing file a new name; a move takes the
@@ -182,6 +187,21 @@ Public Class FileJobsTests
         MakeFile("old/x.jpg", "x")
         cPublicVar.m_FlagMessagefrm = cPublicVar.MessageFrom.mm_TV1FolderReName
         mDrawPicture.m_strNodePath = Folder & "old"
+        ' OK with the name unchanged just closes the dialog, with no message.
+        Using dlg As New frmMessage
+            dlg.Show()
+            dlg.btnOK.PerformClick()
+            Assert.False(dlg.Visible)
+        End Using
+        Assert.Empty(Messages)
+        ' A change of letter case alone still renames.
+        Using dlg As New frmMessage
+            dlg.Show()
+            dlg.txtFolderName.Text = "Old"
+            dlg.btnOK.PerformClick()
+        End Using
+        Assert.Equal("Old", Path.GetFileName(Directory.GetDirectories(Folder).Single()))
+        mDrawPicture.m_strNodePath = Folder & "Old"
         Using dlg As New frmMessage
             dlg.Show()
             dlg.txtFolderName.Text = "new"
@@ -204,6 +224,13 @@ Public Class FileJobsTests
         CallMain("SetClipBoard", New String() {Folder & "src"}, DragDropEffects.Copy)
         CallMain("FileFolderPaste", Folder & "dest" & Path.DirectorySeparatorChar)
         Assert.Equal("x", File.ReadAllText(Folder & "dest/src/x.jpg"))
+        Assert.True(File.Exists(Folder & "src/x.jpg"))
+        ' Photos on a clipboard with no drop effect (as other programs leave it) are copied, not moved.
+        Clipboard.SetDataObject(New DataObject(DataFormats.FileDrop, New String() {Folder & "src/x.jpg"}))
+        mDrawPicture.mstrPath = Folder & "src" & Path.DirectorySeparatorChar
+        Sky_eye.My.MyProject.Forms.frmMain.m_Csh = New CShItem With {.Path = mDrawPicture.mstrPath}
+        CallMain("FileFolderPaste", Folder & "dest" & Path.DirectorySeparatorChar)
+        Assert.Equal("x", File.ReadAllText(Folder & "dest/x.jpg"))
         Assert.True(File.Exists(Folder & "src/x.jpg"))
     End Sub
 
