@@ -103,12 +103,21 @@ Public Class MapTests
     ' direction image of the photo that has a direction.
     <Fact>
     Public Sub GoogleMap_PageHasTheMarkersInDateOrder()
-        Dim text = OpenMap()
-        Assert.Equal({"43.06", "35.68", "34.7"}, Lats(text))
-        Assert.Contains("maps.googleapis.com", text)
-        Dim images = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sky-eye", "Google_Map", "images")
-        Assert.True(File.Exists(Path.Combine(images, "directionimage1.png")))
-        Assert.Equal(3, Map.emTotalKen)
+        ' Under a culture with a decimal comma the page still has coordinates with a period.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            Dim text = OpenMap()
+            Assert.DoesNotContain("43,06", text)
+            Assert.Contains("43.06", text)
+            Assert.Equal({"43.06", "35.68", "34.7"}, Lats(text))
+            Assert.Contains("maps.googleapis.com", text)
+            Dim images = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Sky-eye", "Google_Map", "images")
+            Assert.True(File.Exists(Path.Combine(images, "directionimage1.png")))
+            Assert.Equal(3, Map.emTotalKen)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 
     ' G6: sorting by name puts the markers in file-name order; the check box hides them.
@@ -159,6 +168,12 @@ Public Class MapTests
         Assert.Contains(vbLf & "measureKind = ""kyori"";", Page())
         Map.計測終了ToolStripButton1.PerformClick()
         Assert.DoesNotContain(vbLf & "measureKind = ""kyori"";", Page())
+        ' Distance, then area, then the end of measuring brings back the user's marker label.
+        Map.距離計測ToolStripButton1.PerformClick()
+        Map.面積計測ToolStripButton1.PerformClick()
+        Map.計測終了ToolStripButton1.PerformClick()
+        Assert.Equal(cPublicVar.EnumMarkerStringKind.MM_Number, cPublicVar.m_MarkerStringKind)
+        Assert.Contains("label: ""1""", Page())
     End Sub
 
     ' M22 / G7: a GPX file's track (colour, width), way points with labels and start point go into
@@ -180,6 +195,15 @@ Public Class MapTests
         Assert.Contains("SP.push({ show: true, no: 1, lng: 139.76, lat: 35.68 });", text)
         Map.mnuGPXDelete.PerformClick()
         Assert.DoesNotContain("OV.push", Page())
+        ' A track with an empty segment before the real one: the start point of the real one.
+        File.WriteAllText(Folder & "t.gpx", "<?xml version=""1.0""?><gpx version=""1.1"" xmlns=""http://www.topografix.com/GPX/1/1"">" &
+            "<trk><name>empty</name><trkseg></trkseg></trk>" &
+            "<trk><name>walk</name><trkseg><trkpt lat=""35.68"" lon=""139.76""><ele>10</ele></trkpt><trkpt lat=""35.69"" lon=""139.7""><ele>40</ele></trkpt></trkseg></trk></gpx>")
+        Assert.True(cGPXData.GetGPXData())
+        cGPXData.m_FlagGPXSearchMode = True
+        Map.RefreshWebBrowser(True)
+        Assert.Empty(Messages)
+        Assert.Contains("SP.push({ show: true, no: 2, lng: 139.76, lat: 35.68 });", Page())
     End Sub
 
     ' M22: the line through the photos joins them in shooting order.
@@ -187,6 +211,10 @@ Public Class MapTests
     Public Sub GpsLine_JoinsThePhotosInDateOrder()
         cPublicVar.m_FlagGPSLineShow = True
         Assert.Matches("OV\.push\(\{ no: \d+, pts: \[\s*\[141\.35, 43\.06\],\s*\[139\.76, 35\.68\],\s*\[135\.5, 34\.7\]\s*\]", OpenMap())
+        ' Deleting the line gives back the sort combo and unchecks the track box.
+        Map.mnuGPXDelete.PerformClick()
+        Assert.True(Map.ComboSortItem.Enabled)
+        Assert.False(Map.CheckTrackShow.Checked)
     End Sub
 
     ' M22: the line through the photos from the main window needs two photos; with one the code
