@@ -1102,7 +1102,7 @@ no_KEIDO:
         pil2.Value(17) = (a(1))
         pil2.Value(18) = (a(2))
         pil2.Value(19) = (a(3))
-        a = BitConverter.GetBytes(CInt(1000))
+        a = BitConverter.GetBytes(1000)
         pil2.Value(20) = (a(0))   '0
         pil2.Value(21) = (a(1))
         pil2.Value(22) = (a(2))
@@ -1135,7 +1135,7 @@ no_KEIDO:
         pil4.Value(17) = (a(1))
         pil4.Value(18) = (a(2))
         pil4.Value(19) = (a(3))
-        a = BitConverter.GetBytes(CInt(1000))
+        a = BitConverter.GetBytes(1000)
         pil4.Value(20) = (a(0))   '0
         pil4.Value(21) = (a(1))
         pil4.Value(22) = (a(2))
@@ -1162,7 +1162,7 @@ no_KEIDO:
         pil17.Value(2) = (a(2))
         pil17.Value(3) = (a(3))
 
-        a = BitConverter.GetBytes(CInt(100))
+        a = BitConverter.GetBytes(100)
         pil17.Value(4) = (a(0))
         pil17.Value(5) = (a(1))
         pil17.Value(6) = (a(2))

@@ -186,7 +186,7 @@ Partial Public Class frmGoogleMap
         APIKeyPath = ApplicationDataPath & "MarkerWithLabel.js"
         If My.Computer.FileSystem.FileExists(APIKeyPath) = False Then
             Dim enc As Encoding = New UTF8Encoding(False)
-            strResourceName = CStr(My.Resources.MarkerWithLabel)
+            strResourceName = My.Resources.MarkerWithLabel
             File.WriteAllText(APIKeyPath, strResourceName, enc)
         End If
 
@@ -230,7 +230,7 @@ Partial Public Class frmGoogleMap
         APIKeyPath = ApplicationDataPath & "MarkerWithLabel.js"
         If My.Computer.FileSystem.FileExists(APIKeyPath) = False Then
             Dim enc As Encoding = New UTF8Encoding(False)
-            m_text = CStr(My.Resources.MarkerWithLabel)
+            m_text = My.Resources.MarkerWithLabel
             File.WriteAllText(APIKeyPath, m_text, enc)
         End If
         APIKeyPath = ApplicationDataPath & "polygonzo.js"
@@ -243,7 +243,7 @@ Partial Public Class frmGoogleMap
         End If
         If My.Computer.FileSystem.FileExists(APIKeyPath) = False Then
             Dim enc As Encoding = New UTF8Encoding(False)
-            m_text = CStr(My.Resources.polygonzo)
+            m_text = My.Resources.polygonzo
             File.WriteAllText(APIKeyPath, m_text, enc)
         End If
 

@@ -206,7 +206,7 @@ Partial Public Class frmMain
                                     If myiRtn = 0 Then
                                         If myMemBitmap Then
                                             Dim bmpInfo As BitmapEx
-                                            MinnuwBitmap = CreateCompatibleDC(CInt(Myhdc))
+                                            MinnuwBitmap = CreateCompatibleDC(Myhdc)
                                             myBufferDC = SelectObject(MinnuwBitmap, myMemBitmap)
                                             GetBitmapObject(myMemBitmap, Marshal.SizeOf(GetType(BitmapEx)), bmpInfo)
                                             mySourceW = bmpInfo.bmWidth
@@ -226,7 +226,7 @@ Partial Public Class frmMain
                                                                      0,
                                                                      0)
                                             If myDIB Then
-                                                MyDIBHDC = CreateCompatibleDC(CInt(Myhdc))
+                                                MyDIBHDC = CreateCompatibleDC(Myhdc)
                                                 mydwWidth = SelectObject(MyDIBHDC, myDIB)
                                                 SetRect(mr, 0, 0, MyW, MyH)
                                                 ' The whole cell is filled light grey first, so the
@@ -234,9 +234,9 @@ Partial Public Class frmMain
                                                 ' fixed colour. The brush is deselected before it is
                                                 ' deleted.
                                                 myhbrush = CreateSolidBrush(RGB(224, 224, 224))
-                                                myReBrush = SelectObject(CInt(MyDIBHDC), myhbrush)
+                                                myReBrush = SelectObject(MyDIBHDC, myhbrush)
                                                 FillRect(MyDIBHDC, mr, myhbrush)
-                                                SelectObject(CInt(MyDIBHDC), myReBrush)
+                                                SelectObject(MyDIBHDC, myReBrush)
                                                 DeleteObject(myhbrush)
                                                 ' HALFTONE stretching needs the brush origin reset
                                                 ' right after the mode is set, or the halftone
@@ -253,7 +253,7 @@ Partial Public Class frmMain
                                                 ' myDIB from the DC, so it can still be saved and
                                                 ' then deleted.
                                                 SelectObject(MyDIBHDC, mydwWidth)
-                                                DeleteDC(CInt(MyDIBHDC))
+                                                DeleteDC(MyDIBHDC)
                                             End If
 
                                             ' The DrawPic bitmap must be deselected from the DC
@@ -269,9 +269,9 @@ Partial Public Class frmMain
                                             End If
                                         Else
                                             '今動画
-                                            myDIB = CreateDIBSection(CInt(Myhdc), mybi, 0, myPixcel, 0, 0)
+                                            myDIB = CreateDIBSection(Myhdc, mybi, 0, myPixcel, 0, 0)
                                             If myDIB Then
-                                                DrawFileIcon(myfname, CInt(myDIB), Myhdc)
+                                                DrawFileIcon(myfname, myDIB, Myhdc)
                                             End If
                                             If emFlagCatalogOpen Then
                                                 SaveCatalogThumbnail(myfnameOnly, Myhdc, myDIB, MyW, MyH, lngBPP, lngOrgY, lngOrgX, emFileHandle)

@@ -343,7 +343,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
                 tmpHBitmapHeight = psi.bmHeight
                 PicRect(tmpdestX, tmpdestw, tmpdestY, tmpdesth, tmpHBitmapWidth, tmpHBitmapHeight, MyH, MyW)
 
-                tmpDestDC = CInt(tmpThumbnailDC2)
+                tmpDestDC = tmpThumbnailDC2
                 tmpTargetBitmap = CreateDIBSection(tmpDestDC, BMI, DIB_RGB_COLORS, ppvOut, 0, 0)
                 If tmpTargetBitmap Then
                     ' 内容をコピー
@@ -362,7 +362,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
                     ' After switching to HALFTONE, the brush origin is reset so brushes stay
                     ' aligned with the bitmap.
                     SetBrushOrgEx(tmpNewBmp2, 0, 0, 0)
-                    StretchBlt(tmpNewBmp2, tmpdestX, tmpdestY, tmpdestw, tmpdesth, tmpThumbnailDC, CInt(0), CInt(0), tmpHBitmapWidth, tmpHBitmapHeight, SRCCOPY)
+                    StretchBlt(tmpNewBmp2, tmpdestX, tmpdestY, tmpdestw, tmpdesth, tmpThumbnailDC, 0, 0, tmpHBitmapWidth, tmpHBitmapHeight, SRCCOPY)
                     SelectObject(tmpNewBmp2, tmpHBitmapOld2)
                     DeleteDC(tmpNewBmp2)
                     'Bitmap配列に取り込む
@@ -374,7 +374,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
                 DeleteDC(tmpThumbnailDC)
                 DeleteObject(tmpHBitmap)
             Else 'アイコンサムネイルを採用する
-                tmpDestDC = CInt(tmpThumbnailDC2)
+                tmpDestDC = tmpThumbnailDC2
                 tmpTargetBitmap = CreateDIBSection(tmpDestDC, BMI, DIB_RGB_COLORS, ppvOut, 0, 0)
                 If tmpTargetBitmap Then
                     Call DrawFileIcon(mstrPath & strTargetFile, tmpTargetBitmap, tmpDestDC)
@@ -422,7 +422,7 @@ ByVal FlagDoEvents As Boolean) As Boolean
         ' The new picture always takes the last display position, which equals the old total.
         TargetDIndex = k2
         If GetUbound(Q) >= TargetDIndex Then
-            Q(TargetDIndex) = CType(TargetQIndex, Integer)
+            Q(TargetDIndex) = TargetQIndex
             ThumbFileName(Q(TargetDIndex)) = strFileName
         End If
         '本体の追加

@@ -701,8 +701,8 @@ Partial Public Class frmMain
             '存在チェックを追加　２０１３／０８／０４
             If IO.File.Exists(strSaiKage) = False Then
                 With StatusStrip1
-                    .Items(0).Text = ("全画像数：" & Space(1)) & CStr(intFileKen.ToString())
-                    .Items(1).Text = ("選択画像数：" & Space(1)) & CStr(mDrawPicture.SelectedTotalNum.ToString())
+                    .Items(0).Text = ("全画像数：" & Space(1)) & intFileKen.ToString()
+                    .Items(1).Text = ("選択画像数：" & Space(1)) & mDrawPicture.SelectedTotalNum.ToString()
                     .Items(2).Text = ("画像容量：" & Space(1)) & ""
                     .Items(3).Text = ("画像サイズ：" & Space(1)) & ""
                     .Items(4).Text = ("更新日時：" & Space(1)) & ""
@@ -710,7 +710,7 @@ Partial Public Class frmMain
                 Exit Sub
             End If
             With emStatusStrip
-                .Items(0).Text = ("全画像数：" & Space(1)) & CStr(intFileKen.ToString())
+                .Items(0).Text = ("全画像数：" & Space(1)) & intFileKen.ToString()
                 If mDrawPicture.SelectedTotalNum = 1 Then
                     .Items(1).Text = ("選択画像数：" & Space(1) & "1")
                     Dim fi As New IO.FileInfo(strSaiKage)
@@ -732,7 +732,7 @@ Partial Public Class frmMain
                     Dim tmpFileUpdate As Date = IO.File.GetLastWriteTime(strSaiKage)
                     .Items(4).Text = ("更新日時：" & Space(1)) & tmpFileUpdate.ToString
                 Else
-                    .Items(1).Text = ("選択画像数：" & Space(1)) & CStr(mDrawPicture.SelectedTotalNum.ToString())
+                    .Items(1).Text = ("選択画像数：" & Space(1)) & mDrawPicture.SelectedTotalNum.ToString()
                     .Items(2).Text = ("画像容量：" & Space(1)) & ""
                     .Items(3).Text = ("画像サイズ：" & Space(1)) & ""
                     .Items(4).Text = ("更新日時：" & Space(1)) & ""
@@ -741,8 +741,8 @@ Partial Public Class frmMain
             End With
         Else
             With StatusStrip1
-                .Items(0).Text = ("全画像数：" & Space(1)) & CStr(intFileKen.ToString())
-                .Items(1).Text = ("選択画像数：" & Space(1)) & CStr(mDrawPicture.SelectedTotalNum.ToString())
+                .Items(0).Text = ("全画像数：" & Space(1)) & intFileKen.ToString()
+                .Items(1).Text = ("選択画像数：" & Space(1)) & mDrawPicture.SelectedTotalNum.ToString()
                 .Items(2).Text = ("画像容量：" & Space(1)) & ""
                 .Items(3).Text = ("画像サイズ：" & Space(1)) & ""
                 .Items(4).Text = ("更新日時：" & Space(1)) & ""

@@ -647,10 +647,10 @@ SubErr2:
 
         SFI = New ShellDll.SHFILEINFO
         memDC = mDrawPicture.CreateCompatibleDC(pHDC)
-        SavehBitmap = CInt(mDrawPicture.SelectObject(memDC, hBitmapDest))
+        SavehBitmap = mDrawPicture.SelectObject(memDC, hBitmapDest)
         mDrawPicture.SetRect(RECT, 0, 0, MyW, MyH)
         Color = mDrawPicture.CreateSolidBrush(RGB(224, 224, 224))
-        Dim SaveBrush As Integer = CInt(mDrawPicture.SelectObject(memDC, Color))
+        Dim SaveBrush As Integer = mDrawPicture.SelectObject(memDC, Color)
         mDrawPicture.FillRect(CType(memDC, IntPtr), RECT, Color)
         ' The previous brush, and later the previous bitmap, are selected back before their
         ' replacements or the DC are deleted, since a GDI object still selected into a DC is not

@@ -168,7 +168,7 @@ Public Class frmMakeGPSThumbNail
         Dim MyBrushGray As New Pen(Color.DarkGray)
         ' Separator between the all/selected options and CheckGPSInfo, 10 pixels in from each
         ' side.
-        e.Graphics.DrawLine(MyBrushGray, CInt(10), CInt(OptSelectedPic.Top + OptSelectedPic.Height + 2), CInt(CType(sender, GroupBox).ClientRectangle.Width - 10), CInt(OptSelectedPic.Top + OptSelectedPic.Height + 2))
+        e.Graphics.DrawLine(MyBrushGray, 10, OptSelectedPic.Top + OptSelectedPic.Height + 2, CType(sender, GroupBox).ClientRectangle.Width - 10, OptSelectedPic.Top + OptSelectedPic.Height + 2)
         MyBrushGray.Dispose()
 
     End Sub

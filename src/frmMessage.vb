@@ -506,7 +506,7 @@ Public Class frmMessage
         '削除ボタンの隠しているか
         Me.btnGroupNameReset.Visible = False
         Me.StatusStrip1.Visible = False
-        Me.Height = CInt(149)
+        Me.Height = 149
 
         'フォームロード終了
         FlagFormLoad = False

@@ -53,7 +53,7 @@ Public Class frmPrint
                             ' "6".
                             intSelectBoundary = CShort(.Text.IndexOf("-"))
                             If intSelectBoundary = -1 Then
-                                intTempStartPageNo = CStr(.Text)
+                                intTempStartPageNo = .Text
                                 intTempEndPageNo = ""
 
                                 ' This rejects page 0 and "00" as well as a zero single page.
@@ -76,9 +76,9 @@ Public Class frmPrint
                                 If intSelectBoundary = 0 Then
                                     intTempStartPageNo = String.Empty
                                 Else
-                                    intTempStartPageNo = CStr(.Text.Substring(0, intSelectBoundary))
+                                    intTempStartPageNo = .Text.Substring(0, intSelectBoundary)
                                 End If
-                                intTempEndPageNo = CStr(.Text.Substring(intSelectBoundary + 1))
+                                intTempEndPageNo = .Text.Substring(intSelectBoundary + 1)
 
 
                                 ' Val of an empty part is 0. So "-5" fails on a zero start, and

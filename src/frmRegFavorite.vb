@@ -331,7 +331,7 @@ Friend Class frmRegFavorite
 							.Text = ""
 							.Text = GetRegName
 							.SelectionStart = 0
-							.SelectionLength = CInt(.Text.Length)
+							.SelectionLength = .Text.Length
 							.Focus()
 						End With
 					End If
@@ -367,7 +367,7 @@ Friend Class frmRegFavorite
 			With txtRegName
 				If .Enabled = True Then
 					.SelectionStart = 0
-					.SelectionLength = CInt(.Text.Length)
+					.SelectionLength = .Text.Length
 					.Select()
 				End If
 			End With

@@ -3286,7 +3286,7 @@ noexif:
         dwAttr = &H200 Or &H8
         uFlags = &H0
 
-        ShellDll.SHGetFileInfo(pidl, uFlags, SHFI, CInt(ShellDll.cbFileInfo), dwAttr)
+        ShellDll.SHGetFileInfo(pidl, uFlags, SHFI, ShellDll.cbFileInfo, dwAttr)
         Dim strdisplayname As String = GetStrFromBufferA(SHFI.szDisplayName)
         ' The desktop PIDL is freed only after its display name has been copied out.
         System.Runtime.InteropServices.Marshal.FreeCoTaskMem(pidl)

@@ -64,7 +64,7 @@ Module mListViewCompare
                 iRet = LOWORD(hr) * -1
             End If
         End If
-        ListViewCompareProc = CInt(iRet)
+        ListViewCompareProc = iRet
 
     End Function
     Public Function ListView_GetListItem(ByVal lngIndex As Integer, ByVal hwnd As Integer) As String
@@ -106,7 +106,7 @@ Module mListViewCompare
         ListView_SetItem_Ret = SendMessageLVITEM(hWnd, LVM_SETITEM,
                                                  0, pItem) <> 0
 
-        ListView_SetItem = CBool(ListView_SetItem_Ret)
+        ListView_SetItem = ListView_SetItem_Ret
     End Function
     Public Function ListView_SortItems(ByVal hwndLV As Integer,
         ByRef pfnCompare As ListViewCompareProcDelegate,
