@@ -459,7 +459,7 @@ LoopNext:
 
             Dim GoogleRegKey As RegistryKey = Registry.CurrentUser.OpenSubKey("Software\Civil_Works_Sky-eye\Startup", False)
             Dim tmpstr As String
-            Dim tmpVL, tmpVT, tmpVW, tmpVH As Integer
+            Dim tmpVW, tmpVH As Integer
 
             ' With no saved settings, position and size are all -1, the same values used below
             ' when the saved placement is on no screen.
@@ -483,10 +483,8 @@ LoopNext:
                 End If
 
 
-                tmpVL = CInt(GoogleRegKey.GetValue("left", 0))
-                GoogleMapLeft = tmpVL
-                tmpVT = CInt(GoogleRegKey.GetValue("top", 0))
-                GoogleMapTop = tmpVT
+                GoogleMapLeft = CInt(GoogleRegKey.GetValue("left", 0))
+                GoogleMapTop = CInt(GoogleRegKey.GetValue("top", 0))
                 tmpVW = CInt(GoogleRegKey.GetValue("width", -1))
                 If tmpVW < 0 Then
                     tmpVW = -1

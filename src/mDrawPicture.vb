@@ -941,8 +941,7 @@ Module mDrawPicture
         ' A bitmap can be selected into only one DC at a time, so hBitmap must not be selected
         ' elsewhere during this call. The original object is restored before bmpDC is deleted.
         hDC = SelectObject(bmpDC, hBitmap)
-        Dim bmpSize As Integer = System.Runtime.InteropServices.Marshal.SizeOf(GetType(BitmapEx))
-        GetObject(hBitmap, bmpSize, bmp)
+        GetObject(hBitmap, System.Runtime.InteropServices.Marshal.SizeOf(GetType(BitmapEx)), bmp)
         myWidth = bmp.bmWidth
         myHeight = bmp.bmHeight
 
