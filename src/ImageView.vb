@@ -404,9 +404,9 @@ Friend Class ImageView
             ' path and the exception path.
             DC = GdiHandles.HdcFromGraphics(objDX)
             SetTextColor(DC, cPublicVar.FromColor(System.Drawing.Color.Black)) '文字色を設定
-            SetBkMode(DC, 1) 'モードを背景透過に設定
+            SetBkMode(DC, TRANSPARENT) 'モードを背景透過に設定
 
-            SetMapMode(DC, 1) 'ﾏｯﾋﾟﾝｸﾞ ﾓｰﾄﾞを設定
+            SetMapMode(DC, MMETRIC.MM_TEXT) 'ﾏｯﾋﾟﾝｸﾞ ﾓｰﾄﾞを設定
             'データの作成
             If strFilePath <> String.Empty Then
                 If DrawPic(strFilePath, hBitmap, hWidth, hHeight, True, intOrient, intAngle, intTemp, False) = 0 Then
@@ -436,7 +436,7 @@ Friend Class ImageView
 
                             SetStretchBltMode(OldmemDC, StretchMode) 'イメージをスムーズにする設定
                             SetBrushOrgEx(OldmemDC, 0, 0, 0)
-                            StretchBlt(OldmemDC, 0, 0, hWidth, hHeight, memDC, 0, 0, PicFileSizeH, PicFileSizeW, 13369376)
+                            StretchBlt(OldmemDC, 0, 0, hWidth, hHeight, memDC, 0, 0, PicFileSizeH, PicFileSizeW, SRCCOPY)
                             ' The original bitmaps are reselected before the memory DCs are
                             ' deleted. hBitmap from DrawPic is owned here and deleted, while hDIB
                             ' lives on until SaveJpeg below.
@@ -2436,7 +2436,7 @@ Friend Class ImageView
                 TmpDC = CreateCompatibleDC(x) 'デスクトップと互換性のあるメモリDCの作成
                 OldTmpDc = SelectObject(TmpDC, hBitmap) 'リソースのビットマップの選択
 
-                SetStretchBltMode(x, 4) 'イメージをスムーズにする設定
+                SetStretchBltMode(x, STRETCH_HALFTONE) 'イメージをスムーズにする設定
                 SetBrushOrgEx(x, 0, 0, 0)
 
                 ' When the zoomed image overflows both axes, only the visible source window is
@@ -2444,7 +2444,7 @@ Friend Class ImageView
                 ' PictW×PictH, shifted left or up by the scroll offset on an overflowing axis and
                 ' centered on the other.
                 If PictW > PicWidth And PictH > PicHeight Then
-                    lRet = StretchBlt(x, PicLeft, PicTop, PicWidth, PicHeight, TmpDC, NewX, NewY, NewW, NewH, 13369376)
+                    lRet = StretchBlt(x, PicLeft, PicTop, PicWidth, PicHeight, TmpDC, NewX, NewY, NewW, NewH, SRCCOPY)
 
                 Else
                     Dim PSX As Integer
@@ -2460,7 +2460,7 @@ Friend Class ImageView
                     Else
                         PSY = PicTop
                     End If
-                    lRet = StretchBlt(x, PSX, PSY, PictW, PictH, TmpDC, 0, 0, bW, bH, 13369376)
+                    lRet = StretchBlt(x, PSX, PSY, PictW, PictH, TmpDC, 0, 0, bW, bH, SRCCOPY)
 
                 End If
 
@@ -2535,9 +2535,9 @@ Friend Class ImageView
             hdc = GdiHandles.HdcFromGraphics(g)
             bmp = CreateCompatibleDC(hdc) 'デスクトップと互換性のあるメモリDCの作成
             SelectObject(bmp, hBitmap) 'リソースのビットマップの選択
-            SetStretchBltMode(hdc, 4) 'イメージをスムーズにする設定
+            SetStretchBltMode(hdc, STRETCH_HALFTONE) 'イメージをスムーズにする設定
             SetBrushOrgEx(hdc, 0, 0, 0)
-            Call StretchBlt(hdc, 0, 0, DestWidth, DestHeight, bmp, 0, 0, bW, bH, 13369376)
+            Call StretchBlt(hdc, 0, 0, DestWidth, DestHeight, bmp, 0, 0, bW, bH, SRCCOPY)
             DeleteDC(bmp)
             GdiHandles.ReleaseHdcOf(g, hdc)
 

@@ -121,9 +121,8 @@ Partial Public Class frmMain
                 ' GDI expects a DC to hold its original object when it is deleted.
                 hBmp = SelectObject(NewHDC, OldHDC)
 
-                ' &HCC0020 is the GDI SRCCOPY raster operation, so the source pixels are copied
-                ' unchanged onto the bitmap's device context.
-                Call BitBlt(retDC, 0, 0, PicWidth, PicHeight, NewHDC, 0, 0, &HCC0020)
+                ' SRCCOPY copies the source pixels unchanged onto the bitmap's device context.
+                Call BitBlt(retDC, 0, 0, PicWidth, PicHeight, NewHDC, 0, 0, SRCCOPY)
                 SelectObject(NewHDC, hBmp)
                 DeleteDC(NewHDC)
                 ' ReleaseHdc must run before g is disposed and before TmpImage is handed to the

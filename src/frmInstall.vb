@@ -99,7 +99,7 @@ Partial Public Class frmInstall
 			End If
 
 			''WAIT_TIMEOUT の間は待機する
-			Do While (mDrawPicture.WaitForSingleObject(objTempTypeInfo.hProcess, 0) = 258)
+			Do While (mDrawPicture.WaitForSingleObject(objTempTypeInfo.hProcess, 0) = mDrawPicture.WAIT_TIMEOUT)
 				mGPSThumbNail.WaitTime(1000)
 			Loop 
 			mDrawPicture.CloseHandle(objTempTypeInfo.hProcess)

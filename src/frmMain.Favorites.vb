@@ -536,7 +536,7 @@ Partial Public Class frmMain
             .Refresh()
 
             '垂直方向のスクロールバーの幅を取得（SM_CXVSCROLL）
-            tmp1 = GetSystemMetrics(2)
+            tmp1 = GetSystemMetrics(SM_CXVSCROLL)
             ListFavoriteMargin = tmp1 + 5
 
             '幅いっぱいの位置とサイズにする
@@ -548,7 +548,7 @@ Partial Public Class frmMain
             '垂直方向のスクロールバーがある場合（WS_VSCROLL）
             If (GetWindowLong(.Handle, GWL_nIndex.GWL_STYLE) And &H200000) <> 0 Then
                 '垂直方向のスクロールバーの幅を取得（SM_CXVSCROLL）
-                tmp1 = GetSystemMetrics(2)
+                tmp1 = GetSystemMetrics(SM_CXVSCROLL)
                 ListFavoriteMargin = tmp1 + 5
             Else
                 ListFavoriteMargin = 5

@@ -791,7 +791,7 @@ Partial Public Class frmMain
             Do While dt1 >= DateTime.Now
                 ' While waiting, pending messages are pumped with DoEvents. Other event handlers
                 ' can run inside this call.
-                If MsgWaitForMultipleObjects(0, 0, False, dt1.Subtract(DateTime.Now).TotalMilliseconds, &HFF) = 0 Then
+                If MsgWaitForMultipleObjects(0, 0, False, dt1.Subtract(DateTime.Now).TotalMilliseconds, QS_ALLINPUT) = 0 Then
                     Application.DoEvents()
                 End If
             Loop

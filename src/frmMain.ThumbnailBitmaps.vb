@@ -363,10 +363,10 @@ NextStep:
 
         strMsg = "MS UI Gothic"
         Dim iFontSize As Integer = 9
-        Dim iFontWeight As Integer = 400
+        Dim iFontWeight As Integer = FW_NORMAL
         ' The height is 9 points times CPointToPixelY. For example, a factor of 1.333 gives a
         ' 12-pixel font. The charset value 1 is DEFAULT_CHARSET.
-        Dim hFont As Integer = CreateFont(CType(iFontSize * CPointToPixelY, Integer), 0, 0, 0, iFontWeight, 0, 0, 0, 1, 0, 0, 0, 0, strMsg)
+        Dim hFont As Integer = CreateFont(CType(iFontSize * CPointToPixelY, Integer), 0, 0, 0, iFontWeight, 0, 0, 0, DEFAULT_CHARSET, 0, 0, 0, 0, strMsg)
         Dim hSaveFont As Integer = SelectObject(pHDC, hFont)
 
         Dim FlagWPD As Boolean = False
@@ -457,8 +457,8 @@ NextStep:
         GrDC1 = GdiHandles.HdcFromGraphics(graf)
         strMsg = "MS UI Gothic"
         Dim iFontSize As Integer = 9
-        Dim iFontWeight As Integer = 400
-        Dim hFont As Integer = CreateFont(CType(iFontSize * CPointToPixelY, Integer), 0, 0, 0, iFontWeight, 0, 0, 0, 1, 0, 0, 0, 0, strMsg)
+        Dim iFontWeight As Integer = FW_NORMAL
+        Dim hFont As Integer = CreateFont(CType(iFontSize * CPointToPixelY, Integer), 0, 0, 0, iFontWeight, 0, 0, 0, DEFAULT_CHARSET, 0, 0, 0, 0, strMsg)
         Dim hSaveFont As Integer = SelectObject(GrDC1, hFont)
 
 

@@ -46,7 +46,7 @@ Partial Public Class frmMain
         Do
             lResult = MsgWaitForMultipleObjects(1, hTimer, False, _
                                                         65535, _
-                                                        255)
+                                                        QS_ALLINPUT)
             System.Windows.Forms.Application.DoEvents()
 
         Loop While lResult <> WAIT_OBJECT_0
@@ -257,7 +257,7 @@ Partial Public Class frmMain
         hdcMemory = CreateCompatibleDC(hDC)
         hBitMapOld = SelectObject(hdcMemory, hBitMap)
         ' &HFF0062 is WHITENESS, which clears the back buffer to white.
-        PatBlt(hdcMemory, 0, 0, width, height, &HFF0062)
+        PatBlt(hdcMemory, 0, 0, width, height, WHITENESS)
         ' WorkI ends up as minus the number of trailing visible cells that have no item. Example:
         ' 12 cells, intThumbKen 12, 30 items, first visible index 20. That leaves 10 items, so
         ' WorkI = -2 and the last two cells are blanked.
@@ -314,9 +314,9 @@ Partial Public Class frmMain
                     dy = i \ m_colConst
                     dx = dx * (MyW + HBT) + HBT
                     dy = dy * totalBT + VBT
-                    PatBlt(hdcMemory, dx, dy, MyW, MyH, &HFF0062)
+                    PatBlt(hdcMemory, dx, dy, MyW, MyH, WHITENESS)
                     dy = dy + MyH + LBT
-                    PatBlt(hdcMemory, dx, dy, MyW, MyLH, &HFF0062)
+                    PatBlt(hdcMemory, dx, dy, MyW, MyLH, WHITENESS)
                 End If
             Next i
         End With
@@ -379,9 +379,9 @@ Partial Public Class frmMain
                     dy = i \ m_colConst
                     dx = dx * (MyW + HBT) + HBT
                     dy = dy * totalBT + VBT
-                    PatBlt(hDC, dx, dy, MyW, MyH, &HFF0062)
+                    PatBlt(hDC, dx, dy, MyW, MyH, WHITENESS)
                     dy = dy + MyH + LBT
-                    PatBlt(hDC, dx, dy, MyW, MyLH, &HFF0062)
+                    PatBlt(hDC, dx, dy, MyW, MyLH, WHITENESS)
                 End If
             Next i
             DrawThumbNailSelectedLine(hDC)
@@ -451,7 +451,7 @@ Partial Public Class frmMain
         If strText.Equals(String.Empty) = True Then
             TargetBrush = CreateSolidBrush(RGB(255, 255, 255))
             hBrushOld = SelectObject(pHDC, TargetBrush)
-            PatBlt(pHDC, dx, dy, MyW, MyLH, &HFF0062)
+            PatBlt(pHDC, dx, dy, MyW, MyLH, WHITENESS)
             SelectObject(pHDC, hBrushOld)
             DeleteObject(TargetBrush)
             Call SetRect(rc, dx, dy, dx + MyW, dy + MyLH)
@@ -487,7 +487,7 @@ Partial Public Class frmMain
         ' PATCOPY, which fills the label with that brush.
         iRtn = CreateSolidBrush(TargetBrush)
         hBrushOld = SelectObject(pHDC, iRtn)
-        PatBlt(pHDC, dx, dy, MyW, MyLH, &HF00021)
+        PatBlt(pHDC, dx, dy, MyW, MyLH, PATCOPY)
         SelectObject(pHDC, hBrushOld)
         DeleteObject(iRtn)
 

@@ -616,11 +616,11 @@ SubErr2:
         [structure] = New mDrawPicture.SHFILEOPSTRUCT()
 
         'フォルダ変数の削除関数コマンドセット
-        fFlags = 1044 ' FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI
+        fFlags = FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI ' FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI
 
         'カタログファィル削除
         [structure].hwnd = CType(Me.Handle.ToInt32, System.IntPtr)
-        [structure].wFunc = 3 ' FO_DELETE
+        [structure].wFunc = FO_DELETE ' FO_DELETE
         [structure].fFlags = CShort(fFlags)
         ' SHFileOperation takes a list ended by two null characters. CatalogFolderPath must
         ' already end with a separator.
@@ -659,15 +659,15 @@ SubErr2:
         mDrawPicture.DeleteObject(Color)
 
         ' アイコンのサイズを取得する。 
-        Dim SizeX As Integer = mDrawPicture.GetSystemMetrics(11)
-        Dim SizeY As Integer = mDrawPicture.GetSystemMetrics(12)
+        Dim SizeX As Integer = mDrawPicture.GetSystemMetrics(SM_CXICON)
+        Dim SizeY As Integer = mDrawPicture.GetSystemMetrics(SM_CYICON)
         TargetX = CInt((MyW - SizeX) / 2)
         TargetY = CInt((MyH - SizeY) / 2)
         ' SHGFI_ICON (256) returns an icon handle owned by the caller, hence DestroyIcon after
         ' drawing.
         Dim iiRtn As Integer = ShellDll.SHGetFileInfo(strFilePath, 0, SFI, _
                                             System.Runtime.InteropServices.Marshal.SizeOf(SFI), _
-                                            256) ' SHGFI_ICON
+                                            ShellDll.SHGFI.SHGFI_ICON) ' SHGFI_ICON
         ShellDll.DrawIcon(memDC, TargetX, TargetY, SFI.hIcon)
         ShellDll.DestroyIcon(SFI.hIcon)
         mDrawPicture.SelectObject(memDC, SavehBitmap)

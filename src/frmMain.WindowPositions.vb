@@ -266,12 +266,12 @@ Partial Public Class frmMain
                             ' FOF_NOERRORUI flags. Without FOF_ALLOWUNDO the file is removed
                             ' permanently rather than sent to the Recycle Bin, and no dialog is
                             ' shown.
-                            tmpInt = 4
-                            tmpInt = tmpInt + 16
-                            tmpInt = tmpInt + 1024
+                            tmpInt = FOF_SILENT
+                            tmpInt = tmpInt + FOF_NOCONFIRMATION
+                            tmpInt = tmpInt + FOF_NOERRORUI
                             objSHFileOpStruct.hwnd = Me.Handle.ToInt32
                             ' 3 is FO_DELETE.
-                            objSHFileOpStruct.wFunc = 3
+                            objSHFileOpStruct.wFunc = FO_DELETE
                             objSHFileOpStruct.fFlags = CShort(tmpInt)
                             ' SHFileOperation needs pFrom to end in two null characters. A single
                             ' terminator would make it read past the name as if more files

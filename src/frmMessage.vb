@@ -272,7 +272,7 @@ Public Class frmMessage
                             SEOS.hwnd = Me.Handle.ToInt32
                             ' wFunc 4 is the shell's FO_RENAME code. The rename stays inside the
                             ' parent folder, because pTo differs from pFrom only in the last name.
-                            SEOS.wFunc = 4
+                            SEOS.wFunc = FO_RENAME
                             ' The shell reads pFrom and pTo as lists of paths, each ending in a
                             ' null, with an extra null ending the list. Both nulls are needed, or
                             ' the shell reads past the path.
@@ -430,7 +430,7 @@ Public Class frmMessage
                             'FOF_NOCONFIRMATION
                             intRet = intRet + 16
                             SEOS.hwnd = Me.Handle.ToInt32
-                            SEOS.wFunc = 4
+                            SEOS.wFunc = FO_RENAME
                             SEOS.pFrom = strOldPath & vbNullChar & vbNullChar
                             SEOS.pTo = strNewPath & vbNullChar & vbNullChar
                             SEOS.fFlags = CType(intRet, Short)

@@ -510,10 +510,10 @@ Module mPrintPreview
                     DeleteObject(brush)
                     ' STRETCH_HALFTONE must be followed by SetBrushOrgEx to reset the brush
                     ' origin. The old mode is kept in nRet and restored after the blit.
-                    nRet = SetStretchBltMode(dcWrite, 4) 'STRETCH_HALFTONE
+                    nRet = SetStretchBltMode(dcWrite, STRETCH_HALFTONE) 'STRETCH_HALFTONE
                     SetBrushOrgEx(dcWrite, 0, 0, 0)
                     'ビットマップの転送
-                    StretchBlt(dcWrite, 0, 0, cWidth, cHeight, dcMemory, 0, 0, bWidth, bHeight, &HCC0020) 'SRCCOPY
+                    StretchBlt(dcWrite, 0, 0, cWidth, cHeight, dcMemory, 0, 0, bWidth, bHeight, SRCCOPY) 'SRCCOPY
                     '書き込み用dcのstrechbltモードを元に戻す
                     SetStretchBltMode(dcWrite, nRet)
                     '書き込み用dcのもとのオブジェクト選択する
