@@ -2519,7 +2519,7 @@ Friend Class ImageView
         Dim PictBmp As Bitmap
 
         Dim hdc As Integer
-        Dim bmp As Integer
+        Dim memDC As Integer
 
         Dim DestX As Integer
         Dim DestWidth As Integer
@@ -2533,12 +2533,12 @@ Friend Class ImageView
             PictBmp = New Bitmap(DestWidth, DestHeight)
             Dim g As Graphics = Graphics.FromImage(PictBmp)
             hdc = GdiHandles.HdcFromGraphics(g)
-            bmp = CreateCompatibleDC(hdc) 'デスクトップと互換性のあるメモリDCの作成
-            SelectObject(bmp, hBitmap) 'リソースのビットマップの選択
+            memDC = CreateCompatibleDC(hdc) 'デスクトップと互換性のあるメモリDCの作成
+            SelectObject(memDC, hBitmap) 'リソースのビットマップの選択
             SetStretchBltMode(hdc, STRETCH_HALFTONE) 'イメージをスムーズにする設定
             SetBrushOrgEx(hdc, 0, 0, 0)
-            Call StretchBlt(hdc, 0, 0, DestWidth, DestHeight, bmp, 0, 0, bW, bH, SRCCOPY)
-            DeleteDC(bmp)
+            Call StretchBlt(hdc, 0, 0, DestWidth, DestHeight, memDC, 0, 0, bW, bH, SRCCOPY)
+            DeleteDC(memDC)
             GdiHandles.ReleaseHdcOf(g, hdc)
 
             My.Computer.Clipboard.Clear()

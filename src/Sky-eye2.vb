@@ -74,9 +74,9 @@ Partial Public Class frmMain
         Dim BackhWnd As Integer
         Dim PicWidth As Integer
         Dim PicHeight As Integer
-        Dim OldHDC As Integer
+        Dim hPicBitmap As Integer
         Dim NewHDC As Integer
-        Dim hBmp As Integer
+        Dim hOldObject As Integer
         Dim retDC As Integer
         Dim retV As Integer
         Dim TmpImage As Bitmap
@@ -97,7 +97,7 @@ Partial Public Class frmMain
 
                 ' A nonzero return means the picture could not be drawn. The cursor is reset here
                 ' because this path exits without reaching the normal reset.
-                retV = DrawPic(strFileName, OldHDC, 0, 0, False, PicWidth, PicHeight, BackhWnd, True)
+                retV = DrawPic(strFileName, hPicBitmap, 0, 0, False, PicWidth, PicHeight, BackhWnd, True)
                 If retV <> 0 Then
                     Me.Cursor = Cursors.Default
 
@@ -116,14 +116,14 @@ Partial Public Class frmMain
                 NewHDC = CreateCompatibleDC(retDC)
 
 
-                ' This puts the handle returned by DrawPic into the memory DC. hBmp keeps the
+                ' This puts the handle returned by DrawPic into the memory DC. hOldObject keeps the
                 ' object that was selected before, so it can be put back before DeleteDC, because
                 ' GDI expects a DC to hold its original object when it is deleted.
-                hBmp = SelectObject(NewHDC, OldHDC)
+                hOldObject = SelectObject(NewHDC, hPicBitmap)
 
                 ' SRCCOPY copies the source pixels unchanged onto the bitmap's device context.
                 Call BitBlt(retDC, 0, 0, PicWidth, PicHeight, NewHDC, 0, 0, SRCCOPY)
-                SelectObject(NewHDC, hBmp)
+                SelectObject(NewHDC, hOldObject)
                 DeleteDC(NewHDC)
                 ' ReleaseHdc must run before g is disposed and before TmpImage is handed to the
                 ' clipboard, because the Graphics stays locked while its HDC is out. Setting retDC

@@ -156,7 +156,7 @@ Public Class clsThumbnail
 
         Dim ifDesktop As IShellFolder = Nothing
         Dim ifDirectory As IShellFolder = Nothing
-        Dim hBitmap As Object = Nothing
+        Dim extractor As Object = Nothing
         Dim pidlDirectory As IntPtr = 0
         Dim pidlRelative As IntPtr = 0
         Dim pBuf As IntPtr = 0
@@ -180,9 +180,8 @@ Public Class clsThumbnail
             ' it, as GetUIObjectOf expects.
             ifDirectory.ParseDisplayName(0, 0, fileName, 0, pidlRelative, 0)
 
-            ' One item (cidl = 1) is passed, and IExtractImage is requested for it; hBitmap holds
-            ' that extractor.
-            ifDirectory.GetUIObjectOf(0, 1, pidlRelative, IID_IExtractImage, 0, hBitmap)
+            ' One item (cidl = 1) is passed, and its IExtractImage is returned in extractor.
+            ifDirectory.GetUIObjectOf(0, 1, pidlRelative, IID_IExtractImage, 0, extractor)
 
             Dim sz As New SIZE
             sz.cx = sizepic
@@ -199,9 +198,9 @@ Public Class clsThumbnail
 
                 ' sz asks for a square box, e.g. sizepic 96 gives 96 x 96; 32 is the requested
                 ' colour depth in bits; flags is ByRef and may come back changed.
-                DirectCast(hBitmap, IExtractImage).GetLocation(pBuf, MAX_PATH \ 2, 0, sz, 32, flags)
+                DirectCast(extractor, IExtractImage).GetLocation(pBuf, MAX_PATH \ 2, 0, sz, 32, flags)
 
-                DirectCast(hBitmap, IExtractImage).Extract(hbmp)
+                DirectCast(extractor, IExtractImage).Extract(hbmp)
 
             Catch ex As Exception
 
@@ -232,7 +231,7 @@ Public Class clsThumbnail
         ' some objects possibly still Nothing.
         mDrawPicture.MRComObject(ifDesktop, False)
         mDrawPicture.MRComObject(ifDirectory, False)
-        mDrawPicture.MRComObject(hBitmap, False)
+        mDrawPicture.MRComObject(extractor, False)
         mDrawPicture.MRComObject(IID_IShellFolder, False)
         mDrawPicture.MRComObject(IID_IExtractImage, False)
 

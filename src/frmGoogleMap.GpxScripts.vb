@@ -166,7 +166,7 @@ Partial Public Class frmGoogleMap
 
     Private Sub SetMarkerWithLabel()
 
-        Dim strResourceName As String
+        Dim markerWithLabelScript As String
         Dim strText As String
 
         'API用マーカーWithLabel情報
@@ -182,12 +182,12 @@ Partial Public Class frmGoogleMap
 
             End Try
         End If
-        Dim APIKeyPath As String
-        APIKeyPath = ApplicationDataPath & "MarkerWithLabel.js"
-        If My.Computer.FileSystem.FileExists(APIKeyPath) = False Then
+        Dim scriptPath As String
+        scriptPath = ApplicationDataPath & "MarkerWithLabel.js"
+        If My.Computer.FileSystem.FileExists(scriptPath) = False Then
             Dim enc As Encoding = New UTF8Encoding(False)
-            strResourceName = My.Resources.MarkerWithLabel
-            File.WriteAllText(APIKeyPath, strResourceName, enc)
+            markerWithLabelScript = My.Resources.MarkerWithLabel
+            File.WriteAllText(scriptPath, markerWithLabelScript, enc)
         End If
 
 

@@ -184,13 +184,13 @@ Partial Public Class frmMain
                                     Dim myfnameOnly As String = strMyFile(f + 1 - intFolderKen)
                                     Dim myfname As String = mstrPath & myfnameOnly
 
-                                    Dim MinnuwBitmap As Integer
+                                    Dim srcMemDC As Integer
                                     Dim myMemBitmap As Integer
                                     Dim myiRtn As Integer
-                                    Dim mydwWidth As Integer
+                                    Dim prevDibObject As Integer
                                     Dim mydwBmHeight As Integer
 
-                                    Dim myBufferDC As Integer
+                                    Dim prevSrcObject As Integer
 
                                     myiRtn = DrawPic(myfname,
                                              myMemBitmap,
@@ -206,8 +206,8 @@ Partial Public Class frmMain
                                     If myiRtn = 0 Then
                                         If myMemBitmap Then
                                             Dim bmpInfo As BitmapEx
-                                            MinnuwBitmap = CreateCompatibleDC(Myhdc)
-                                            myBufferDC = SelectObject(MinnuwBitmap, myMemBitmap)
+                                            srcMemDC = CreateCompatibleDC(Myhdc)
+                                            prevSrcObject = SelectObject(srcMemDC, myMemBitmap)
                                             GetBitmapObject(myMemBitmap, Marshal.SizeOf(GetType(BitmapEx)), bmpInfo)
                                             mySourceW = bmpInfo.bmWidth
                                             mydwBmHeight = bmpInfo.bmHeight
@@ -227,7 +227,7 @@ Partial Public Class frmMain
                                                                      0)
                                             If myDIB Then
                                                 MyDIBHDC = CreateCompatibleDC(Myhdc)
-                                                mydwWidth = SelectObject(MyDIBHDC, myDIB)
+                                                prevDibObject = SelectObject(MyDIBHDC, myDIB)
                                                 SetRect(mr, 0, 0, MyW, MyH)
                                                 ' The whole cell is filled light grey first, so the
                                                 ' space left around an image fitted by PicRect has a
@@ -245,22 +245,22 @@ Partial Public Class frmMain
                                                 SetBrushOrgEx(MyDIBHDC, 0, 0, 0)
                                                 StretchBlt(MyDIBHDC,
                                                            lLeft, lTop, lWidth, lHeight,
-                                                           MinnuwBitmap,
+                                                           srcMemDC,
                                                            0, 0, mySourceW, mydwBmHeight,
                                                            SRCCOPY)
-                                                ' mydwWidth holds the object that was selected
+                                                ' prevDibObject holds the object that was selected
                                                 ' before myDIB. Restoring it before DeleteDC frees
                                                 ' myDIB from the DC, so it can still be saved and
                                                 ' then deleted.
-                                                SelectObject(MyDIBHDC, mydwWidth)
+                                                SelectObject(MyDIBHDC, prevDibObject)
                                                 DeleteDC(MyDIBHDC)
                                             End If
 
                                             ' The DrawPic bitmap must be deselected from the DC
-                                            ' before either is deleted; myBufferDC holds the
+                                            ' before either is deleted; prevSrcObject holds the
                                             ' object that was there first.
-                                            SelectObject(MinnuwBitmap, myBufferDC)
-                                            DeleteDC(MinnuwBitmap)
+                                            SelectObject(srcMemDC, prevSrcObject)
+                                            DeleteDC(srcMemDC)
                                             DeleteObject(myMemBitmap)
                                             If emFlagCatalogOpen Then
                                                 ' Only the bare file name is stored, so entries are

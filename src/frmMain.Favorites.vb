@@ -944,9 +944,9 @@ Partial Public Class frmMain
             Return False
         End If
 
-        Dim lpckindString As System.IO.DriveType = GetDriveType(strPath)
+        Dim driveType As System.IO.DriveType = GetDriveType(strPath)
 
-        If lpckindString = System.IO.DriveType.NoRootDirectory Then
+        If driveType = System.IO.DriveType.NoRootDirectory Then
             Return True
         Else
             Return False

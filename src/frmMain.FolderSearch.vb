@@ -298,11 +298,11 @@ ByVal FlagDoEvents As Boolean) As Boolean
         Dim tmpdestX As Integer, tmpdestY As Integer, tmpdestw As Integer, tmpdesth As Integer
         Dim strTargetFile As String, tmpTargetQIndex As Integer
         Dim tmpThumbnailDC2 As Integer
-        Dim tmpNewBmp2 As Integer
+        Dim tmpMemDC2 As Integer
         Dim tmpHBitmapOld2 As Integer
         Dim hBrushOld As Integer
         Dim tmpHBitmap As Integer
-        Dim tmpHBitmapBack2 As Integer
+        Dim hBackBrush As Integer
         Dim rt As mPrintPreview.RECTEx
         ' header
         Dim BMI As mDrawPicture.BITMAPINFO
@@ -347,24 +347,24 @@ ByVal FlagDoEvents As Boolean) As Boolean
                 tmpTargetBitmap = CreateDIBSection(tmpDestDC, BMI, DIB_RGB_COLORS, ppvOut, 0, 0)
                 If tmpTargetBitmap Then
                     ' 内容をコピー
-                    tmpNewBmp2 = CreateCompatibleDC(tmpThumbnailDC2)
-                    tmpHBitmapOld2 = SelectObject(tmpNewBmp2, tmpTargetBitmap)
+                    tmpMemDC2 = CreateCompatibleDC(tmpThumbnailDC2)
+                    tmpHBitmapOld2 = SelectObject(tmpMemDC2, tmpTargetBitmap)
                     ' 背景を描く
                     SetRect(rt, 0, 0, MyW, MyH)
-                    tmpHBitmapBack2 = CreateSolidBrush(RGB(224, 224, 224)) ' 背景色
-                    hBrushOld = SelectObject(tmpNewBmp2, tmpHBitmapBack2)
-                    FillRect(tmpNewBmp2, rt, tmpHBitmapBack2)
-                    SelectObject(tmpNewBmp2, hBrushOld)
-                    DeleteObject(tmpHBitmapBack2)
+                    hBackBrush = CreateSolidBrush(RGB(224, 224, 224)) ' 背景色
+                    hBrushOld = SelectObject(tmpMemDC2, hBackBrush)
+                    FillRect(tmpMemDC2, rt, hBackBrush)
+                    SelectObject(tmpMemDC2, hBrushOld)
+                    DeleteObject(hBackBrush)
 
                     'SetStretchBltModeは削除してはいけない! 縮小拡大しない限り入らないため混乱???
-                    SetStretchBltMode(tmpNewBmp2, STRETCH_HALFTONE)
+                    SetStretchBltMode(tmpMemDC2, STRETCH_HALFTONE)
                     ' After switching to HALFTONE, the brush origin is reset so brushes stay
                     ' aligned with the bitmap.
-                    SetBrushOrgEx(tmpNewBmp2, 0, 0, 0)
-                    StretchBlt(tmpNewBmp2, tmpdestX, tmpdestY, tmpdestw, tmpdesth, tmpThumbnailDC, 0, 0, tmpHBitmapWidth, tmpHBitmapHeight, SRCCOPY)
-                    SelectObject(tmpNewBmp2, tmpHBitmapOld2)
-                    DeleteDC(tmpNewBmp2)
+                    SetBrushOrgEx(tmpMemDC2, 0, 0, 0)
+                    StretchBlt(tmpMemDC2, tmpdestX, tmpdestY, tmpdestw, tmpdesth, tmpThumbnailDC, 0, 0, tmpHBitmapWidth, tmpHBitmapHeight, SRCCOPY)
+                    SelectObject(tmpMemDC2, tmpHBitmapOld2)
+                    DeleteDC(tmpMemDC2)
                     'Bitmap配列に取り込む
                     ThumbBitmap(tmpTargetQIndex) = tmpTargetBitmap
                 End If

@@ -428,7 +428,7 @@ Partial Public Class frmMain
         Dim FlagLabelSelected As Boolean
         Dim TargetBrush As Integer
         Dim TargetTextColor As Integer
-        Dim iRtn As Integer
+        Dim hLabelBrush As Integer
         Dim rc As RECTEx
         Dim hBrushOld As Integer
         Dim InitIndex As Integer
@@ -485,11 +485,11 @@ Partial Public Class frmMain
         End If
         ' TargetBrush holds a color value at this point; the real brush is made here. &HF00021 is
         ' PATCOPY, which fills the label with that brush.
-        iRtn = CreateSolidBrush(TargetBrush)
-        hBrushOld = SelectObject(pHDC, iRtn)
+        hLabelBrush = CreateSolidBrush(TargetBrush)
+        hBrushOld = SelectObject(pHDC, hLabelBrush)
         PatBlt(pHDC, dx, dy, MyW, MyLH, PATCOPY)
         SelectObject(pHDC, hBrushOld)
-        DeleteObject(iRtn)
+        DeleteObject(hLabelBrush)
 
         Call SetRect(rc, dx, dy, dx + MyW, dy + MyLH)
         CopyRect(tmpRc1, rc)

@@ -639,7 +639,7 @@ SubErr2:
     ''' </summary>
     Private Sub DrawFileIcon(ByVal strFilePath As String, ByVal hBitmapDest As Integer, ByVal pHDC As Integer)
         Dim SFI As ShellDll.SHFILEINFO
-        Dim Color As Integer
+        Dim hBrush As Integer
         Dim SavehBitmap As Integer
         Dim memDC As Integer
         Dim RECT As RECTEx
@@ -649,14 +649,14 @@ SubErr2:
         memDC = mDrawPicture.CreateCompatibleDC(pHDC)
         SavehBitmap = mDrawPicture.SelectObject(memDC, hBitmapDest)
         mDrawPicture.SetRect(RECT, 0, 0, MyW, MyH)
-        Color = mDrawPicture.CreateSolidBrush(RGB(224, 224, 224))
-        Dim SaveBrush As Integer = mDrawPicture.SelectObject(memDC, Color)
-        mDrawPicture.FillRect(CType(memDC, IntPtr), RECT, Color)
+        hBrush = mDrawPicture.CreateSolidBrush(RGB(224, 224, 224))
+        Dim SaveBrush As Integer = mDrawPicture.SelectObject(memDC, hBrush)
+        mDrawPicture.FillRect(CType(memDC, IntPtr), RECT, hBrush)
         ' The previous brush, and later the previous bitmap, are selected back before their
         ' replacements or the DC are deleted, since a GDI object still selected into a DC is not
         ' deleted.
         mDrawPicture.SelectObject(memDC, SaveBrush)
-        mDrawPicture.DeleteObject(Color)
+        mDrawPicture.DeleteObject(hBrush)
 
         ' アイコンのサイズを取得する。 
         Dim SizeX As Integer = mDrawPicture.GetSystemMetrics(SM_CXICON)

@@ -87,8 +87,8 @@ Partial Public Class frmMain
             ' If CreateDIBSection fails, NoImagehBitmap stays 0.
             If hBmp Then
                 ' 描画元のBitmapデータ
-                Dim ind As Integer = CreateCompatibleDC(dc)
-                Dim inh As Integer = SelectObject(ind, hBmp)
+                Dim destDC As Integer = CreateCompatibleDC(dc)
+                Dim oldDestObject As Integer = SelectObject(destDC, hBmp)
 
                 Dim wrc As RECTEx
                 SetRect(wrc, 0, 0, MyW, MyH)
@@ -96,21 +96,21 @@ Partial Public Class frmMain
                 Dim BrushHandle As Integer = CreateSolidBrush(RGB(224, 224, 224))
                 ' The brush is deselected and deleted straight after filling so no GDI brush is
                 ' left behind.
-                Dim OldBrushHandle As Integer = SelectObject(ind, BrushHandle)
-                FillRect(ind, wrc, BrushHandle)
-                SelectObject(ind, OldBrushHandle)
+                Dim OldBrushHandle As Integer = SelectObject(destDC, BrushHandle)
+                FillRect(destDC, wrc, BrushHandle)
+                SelectObject(destDC, OldBrushHandle)
                 DeleteObject(BrushHandle)
 
                 ' 拡大時にスムーズにする
-                SetStretchBltMode(ind, StretchBltMode.STRETCH_HALFTONE)
+                SetStretchBltMode(destDC, StretchBltMode.STRETCH_HALFTONE)
                 ' After switching to HALFTONE mode, GDI requires the brush origin to be set again,
                 ' or the brush can be misaligned.
-                SetBrushOrgEx(ind, 0, 0, 0)
-                StretchBlt(ind, x, y, tx, ty, srcDC, 0, 0, cx, cy, TernaryRasterOperations.SRCCOPY)
+                SetBrushOrgEx(destDC, 0, 0, 0)
+                StretchBlt(destDC, x, y, tx, ty, srcDC, 0, 0, cx, cy, TernaryRasterOperations.SRCCOPY)
                 ' hBmp is deselected before DeleteDC so the bitmap outlives the DC and can be kept
                 ' in NoImagehBitmap.
-                SelectObject(ind, inh)
-                DeleteDC(ind)
+                SelectObject(destDC, oldDestObject)
+                DeleteDC(destDC)
 
                 NoImagehBitmap = hBmp
             End If

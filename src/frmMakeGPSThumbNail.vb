@@ -165,11 +165,11 @@ Public Class frmMakeGPSThumbNail
 
     Private Sub GroupBox3_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox3.Paint
         GroupBoxDraw3DStyle(GroupBox3, e.Graphics)
-        Dim MyBrushGray As New Pen(Color.DarkGray)
+        Dim grayPen As New Pen(Color.DarkGray)
         ' Separator between the all/selected options and CheckGPSInfo, 10 pixels in from each
         ' side.
-        e.Graphics.DrawLine(MyBrushGray, 10, OptSelectedPic.Top + OptSelectedPic.Height + 2, CType(sender, GroupBox).ClientRectangle.Width - 10, OptSelectedPic.Top + OptSelectedPic.Height + 2)
-        MyBrushGray.Dispose()
+        e.Graphics.DrawLine(grayPen, 10, OptSelectedPic.Top + OptSelectedPic.Height + 2, CType(sender, GroupBox).ClientRectangle.Width - 10, OptSelectedPic.Top + OptSelectedPic.Height + 2)
+        grayPen.Dispose()
 
     End Sub
     Private Sub GroupBox4_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox4.Paint

@@ -27,8 +27,8 @@ Public Class frmPrint
     End Sub
     Private Sub cmdPrint_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdPrint.Click
         Dim intSelectBoundary As Short
-        Dim intTempStartPageNo As String
-        Dim intTempEndPageNo As String
+        Dim strTempStartPageNo As String
+        Dim strTempEndPageNo As String
 
         If OptAllPage.Checked = True Then
             mDrawPicture.PrintPageSelect = mDrawPicture.PageSelect.MM_AllPage
@@ -53,18 +53,18 @@ Public Class frmPrint
                             ' "6".
                             intSelectBoundary = CShort(.Text.IndexOf("-"))
                             If intSelectBoundary = -1 Then
-                                intTempStartPageNo = .Text
-                                intTempEndPageNo = ""
+                                strTempStartPageNo = .Text
+                                strTempEndPageNo = ""
 
                                 ' This rejects page 0 and "00" as well as a zero single page.
-                                If Val(intTempStartPageNo) = 0 Then
+                                If Val(strTempStartPageNo) = 0 Then
                                     MessageBox.Show("ページ番号の指定が不正です。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     .SelectionStart = 0
                                     .SelectionLength = .Text.Length
                                     .Select()
                                     Exit Sub
 
-                                ElseIf Val(intTempStartPageNo) > mDrawPicture.SelectedTotalNum Then
+                                ElseIf Val(strTempStartPageNo) > mDrawPicture.SelectedTotalNum Then
                                     MessageBox.Show("ページ番号が最大ページ数を超えています。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     .SelectionStart = 0
                                     .SelectionLength = .Text.Length
@@ -74,24 +74,24 @@ Public Class frmPrint
 
                             Else
                                 If intSelectBoundary = 0 Then
-                                    intTempStartPageNo = String.Empty
+                                    strTempStartPageNo = String.Empty
                                 Else
-                                    intTempStartPageNo = .Text.Substring(0, intSelectBoundary)
+                                    strTempStartPageNo = .Text.Substring(0, intSelectBoundary)
                                 End If
-                                intTempEndPageNo = .Text.Substring(intSelectBoundary + 1)
+                                strTempEndPageNo = .Text.Substring(intSelectBoundary + 1)
 
 
                                 ' Val of an empty part is 0. So "-5" fails on a zero start, and
                                 ' "3-" fails because 3 is greater than an end of 0. A reversed
                                 ' range like "6-3" is also rejected.
-                                If Val(intTempStartPageNo) = 0 _
-                                    Or Val(intTempStartPageNo) > Val(intTempEndPageNo) Then
+                                If Val(strTempStartPageNo) = 0 _
+                                    Or Val(strTempStartPageNo) > Val(strTempEndPageNo) Then
                                     MessageBox.Show("ページ番号の指定が不正です。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     .SelectionStart = 0
                                     .SelectionLength = .Text.Length
                                     .Select()
                                     Exit Sub
-                                ElseIf Val(intTempEndPageNo) > mDrawPicture.SelectedTotalNum Then
+                                ElseIf Val(strTempEndPageNo) > mDrawPicture.SelectedTotalNum Then
                                     MessageBox.Show("ページ番号が最大ページ数を超えています。", "Sky-eye", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                                     ' Only the end page after the "-" is selected. For "3-12" with
                                     ' 10 pages, "12" is highlighted.

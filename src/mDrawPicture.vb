@@ -914,7 +914,7 @@ Module mDrawPicture
         ' ratio kept. The caller owns and deletes the result, and hBitmap is neither changed nor
         ' deleted. Returns 0 when the DIB section cannot be created.
         Dim bmpDC As Integer             'メモリデバイスコンテキスト
-        Dim hDC As Integer               '元のビットマップハンドル
+        Dim hOldBitmap As Integer        '元のビットマップハンドル
         Dim bmp As BitmapEx
         Const BPSIZE As Integer = 24    '1ピクセルあたりのバイト数は24ビット
         Dim rc As RECTEx                 '描画する範囲を格納するRect構造体
@@ -940,7 +940,7 @@ Module mDrawPicture
         bmpDC = CreateCompatibleDC(lhDC)
         ' A bitmap can be selected into only one DC at a time, so hBitmap must not be selected
         ' elsewhere during this call. The original object is restored before bmpDC is deleted.
-        hDC = SelectObject(bmpDC, hBitmap)
+        hOldBitmap = SelectObject(bmpDC, hBitmap)
         GetObject(hBitmap, System.Runtime.InteropServices.Marshal.SizeOf(GetType(BitmapEx)), bmp)
         myWidth = bmp.bmWidth
         myHeight = bmp.bmHeight
@@ -1007,7 +1007,7 @@ Module mDrawPicture
         End If
         '描かれた内容を取得する
 
-        SelectObject(bmpDC, hDC)
+        SelectObject(bmpDC, hOldBitmap)
         DeleteDC(bmpDC)
 
         'メモリデバイスコンテキストの後始末
