@@ -76,12 +76,12 @@ Public Class frmCatalogTable
             ReDim flagDelete(.SelectedItems.Count - 1)
             ' The flags total 1044: no progress, confirmation or error dialogs. A failure shows
             ' only in the return value.
-            wFlags = FOF_SILENT                  'FOF_SILENT
-            wFlags = wFlags + FOF_NOCONFIRMATION        'FOF_NOCONFIRMATION
-            wFlags = wFlags + FOF_NOERRORUI      'FOF_NOERRORUI
+            wFlags = FOF_SILENT
+            wFlags = wFlags + FOF_NOCONFIRMATION
+            wFlags = wFlags + FOF_NOERRORUI
 
             SHFileOp.hwnd = Me.Handle.ToInt32
-            SHFileOp.wFunc = FO_DELETE          'FO_DELETE
+            SHFileOp.wFunc = FO_DELETE
             SHFileOp.fFlags = wFlags
 
             For SrtIdx = 0 To .SelectedItems.Count - 1
@@ -157,12 +157,12 @@ Public Class frmCatalogTable
                 If IO.Path.GetExtension(CatalogFolderPath & srcFiles(fCount)).ToUpper = ".PHM" Then
 
                     'narrowImageFileに該当するファイルがある場合削除
-                    wFlags = FOF_SILENT                  'FOF_SILENT
-                    wFlags = wFlags + FOF_NOCONFIRMATION        'FOF_NOCONFIRMATION
-                    wFlags = wFlags + FOF_NOERRORUI      'FOF_NOERRORUI
+                    wFlags = FOF_SILENT
+                    wFlags = wFlags + FOF_NOCONFIRMATION
+                    wFlags = wFlags + FOF_NOERRORUI
 
                     SHFileOp.hwnd = Me.Handle.ToInt32
-                    SHFileOp.wFunc = FO_DELETE          'FO_DELETE
+                    SHFileOp.wFunc = FO_DELETE
                     SHFileOp.fFlags = wFlags
                     SHFileOp.pFrom = srcFiles(fCount) & vbNullChar & vbNullChar
                     ' The result is ignored. The list view is cleared and the list file emptied

@@ -616,11 +616,11 @@ SubErr2:
         [structure] = New mDrawPicture.SHFILEOPSTRUCT()
 
         'フォルダ変数の削除関数コマンドセット
-        fFlags = FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI ' FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI
+        fFlags = FOF_SILENT Or FOF_NOCONFIRMATION Or FOF_NOERRORUI
 
         'カタログファィル削除
         [structure].hwnd = CType(Me.Handle.ToInt32, System.IntPtr)
-        [structure].wFunc = FO_DELETE ' FO_DELETE
+        [structure].wFunc = FO_DELETE
         [structure].fFlags = CShort(fFlags)
         ' SHFileOperation takes a list ended by two null characters. CatalogFolderPath must
         ' already end with a separator.
