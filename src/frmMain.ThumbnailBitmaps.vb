@@ -365,7 +365,7 @@ NextStep:
         Dim iFontSize As Integer = 9
         Dim iFontWeight As Integer = FW_NORMAL
         ' The height is 9 points times CPointToPixelY. For example, a factor of 1.333 gives a
-        ' 12-pixel font. The charset value 1 is DEFAULT_CHARSET.
+        ' 12-pixel font.
         Dim hFont As Integer = CreateFont(CType(iFontSize * CPointToPixelY, Integer), 0, 0, 0, iFontWeight, 0, 0, 0, DEFAULT_CHARSET, 0, 0, 0, 0, strMsg)
         Dim hSaveFont As Integer = SelectObject(pHDC, hFont)
 

@@ -663,7 +663,7 @@ SubErr2:
         Dim SizeY As Integer = mDrawPicture.GetSystemMetrics(SM_CYICON)
         TargetX = CInt((MyW - SizeX) / 2)
         TargetY = CInt((MyH - SizeY) / 2)
-        ' SHGFI_ICON (256) returns an icon handle owned by the caller, hence DestroyIcon after
+        ' SHGFI_ICON returns an icon handle owned by the caller, hence DestroyIcon after
         ' drawing.
         Dim iiRtn As Integer = ShellDll.SHGetFileInfo(strFilePath, 0, SFI, _
                                             System.Runtime.InteropServices.Marshal.SizeOf(SFI), _

@@ -262,15 +262,13 @@ Partial Public Class frmMain
                             SearchedPicNumStr = Val(SearchedFileName.Substring(0, SearchedFileName.IndexOf("."))).ToString()
 
                             CatalogTableReWrite(strThumbPath & "CatalogTable.lst", False, vbNullChar, SearchedPicNumStr)
-                            ' 4, 16 and 1024 are the Win32 FOF_SILENT, FOF_NOCONFIRMATION and
-                            ' FOF_NOERRORUI flags. Without FOF_ALLOWUNDO the file is removed
+                            ' Without FOF_ALLOWUNDO the file is removed
                             ' permanently rather than sent to the Recycle Bin, and no dialog is
                             ' shown.
                             tmpInt = FOF_SILENT
                             tmpInt = tmpInt + FOF_NOCONFIRMATION
                             tmpInt = tmpInt + FOF_NOERRORUI
                             objSHFileOpStruct.hwnd = Me.Handle.ToInt32
-                            ' 3 is FO_DELETE.
                             objSHFileOpStruct.wFunc = FO_DELETE
                             objSHFileOpStruct.fFlags = CShort(tmpInt)
                             ' SHFileOperation needs pFrom to end in two null characters. A single

@@ -270,8 +270,8 @@ Public Class frmMessage
                             'FOF_NOCONFIRMATION
                             intRet = intRet + 16
                             SEOS.hwnd = Me.Handle.ToInt32
-                            ' wFunc 4 is the shell's FO_RENAME code. The rename stays inside the
-                            ' parent folder, because pTo differs from pFrom only in the last name.
+                            ' The rename stays inside the parent folder, because pTo differs from
+                            ' pFrom only in the last name.
                             SEOS.wFunc = FO_RENAME
                             ' The shell reads pFrom and pTo as lists of paths, each ending in a
                             ' null, with an extra null ending the list. Both nulls are needed, or
