@@ -835,7 +835,7 @@ Friend Class ImageView
 
                 If lngFileSize >= 1024 Then
                     Dim sngFile2 As Single
-                    sngFile2 = CSng((lngFileSize + 1023) / 1024)
+                    sngFile2 = CSng(lngFileSize / 1024)
                     sngFile2 = CSng(Math.Round(sngFile2, 2))
                     strFileKind = sngFile2.ToString & "MB"
                 End If

@@ -784,9 +784,9 @@ gc:
                     Flag = True
                 End If
             End If
-            ' ThumbGPS covers every thumbnail position from 0 to intTotalKen - 1, not only this
-            ' folder.
-            ReDim ThumbGPS(intTotalKen - 1)
+            ' ThumbGPS covers every storage index that Q holds, not only this folder's. After a
+            ' delete, Q still holds indexes up to the old total.
+            ReDim ThumbGPS(GetUbound(Q))
             For tmpFile = 0 To FD - 1
                 ThumbGPS(tmpFile) = False
             Next
@@ -839,8 +839,9 @@ gc:
     End Sub
 
     ''' <summary>
-    ''' Rebuilds the selection from an earlier scan. It walks positions from intFolderKen to the end
-    ''' of ThumbGPS, maps each through Q, and stores the position relative to the folder start.
+    ''' Rebuilds the selection from an earlier scan. It walks the positions shown from intFolderKen,
+    ''' up to the end of ThumbGPS at most, maps each through Q, and stores the position relative to
+    ''' the folder start.
     ''' </summary>
     Private Sub SelectGPSPic()
         Dim FD As Integer
@@ -850,7 +851,7 @@ gc:
 
         FD = intFolderKen
         k = FD
-        For tmpFile = k To GetUbound(ThumbGPS)
+        For tmpFile = k To Math.Min(intTotalKen - 1, GetUbound(ThumbGPS))
             If ThumbGPS(Q(tmpFile)) = True Then
                 ShowFileNum += 1
                 PicNumStorage(ShowFileNum) = tmpFile - FD

@@ -187,9 +187,11 @@ Partial Public Class frmMain
                 ReDim Preserve ThumbGPS(GetUbound(ThumbGPS) + numPath)
             End If
 
+            Max000 = 0
             For FolderNameIndex = 1 To Length
                 If FlagDD(FolderNameIndex) = False Then
-                    strMyFile(intFileKen + FolderNameIndex) = strPath(FolderNameIndex)
+                    Max000 = Max000 + 1
+                    strMyFile(intFileKen + Max000) = strPath(FolderNameIndex)
                 End If
             Next FolderNameIndex
 

@@ -186,6 +186,7 @@ Partial Public Class frmMain
         Dim g As Graphics = Graphics.FromHwnd(Tv1.Handle)
 
         If nmcd.x1 = 0 Or nmcd.y1 = 0 Then
+            g.Dispose()
             Exit Sub
         End If
 
@@ -196,6 +197,7 @@ Partial Public Class frmMain
         Dim sNodeNum As String = "( " & node.Nodes.Count.ToString & " )"
 
         g.DrawString(sNodeNum, Tv1.Font, Brushes.Blue, tx, ty, System.Drawing.StringFormat.GenericTypographic)
+        g.Dispose()
 
     End Sub
 

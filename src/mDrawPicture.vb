@@ -222,7 +222,7 @@ Module mDrawPicture
 
     Declare Function JPGInfo Lib "View2.dll" Alias "GetPicInfo" (ByVal FileSTR As String, ByVal OffSet As Integer, ByVal Mode As Integer, ByRef Info As PictureInfo) As Integer
 #End If
-    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Pack:=1)> _
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Pack:=1, Size:=32)> _
     Structure PictureInfo
         Dim left_Renamed As Integer                                       ' 4バイト
         Dim top As Integer          ' 4バイト
@@ -388,7 +388,7 @@ Module mDrawPicture
 #If WINDOWS_DLL Then
     Public Declare Function CreateWaitableTimer Lib "kernel32" Alias "CreateWaitableTimerA" (ByVal lpSemaphoreAttributes As Integer, ByVal bManualReset As Integer, ByVal lpName As String) As Integer
     Public Declare Function OpenWaitableTimer Lib "kernel32" Alias "OpenWaitableTimerA" (ByVal dwDesiredAccess As Integer, ByVal bInheritHandle As Integer, ByVal lpName As String) As Integer
-    Public Declare Function SetWaitableTimer Lib "kernel32" (ByVal hTimer As Integer, ByVal lpDueTime As FILETIME, ByVal lPeriod As Integer, ByVal pfnCompletionRoutine As Integer, ByVal lpArgToCompletionRoutine As Integer, ByVal fResume As Integer) As Integer
+    Public Declare Function SetWaitableTimer Lib "kernel32" (ByVal hTimer As Integer, ByRef lpDueTime As FILETIME, ByVal lPeriod As Integer, ByVal pfnCompletionRoutine As Integer, ByVal lpArgToCompletionRoutine As Integer, ByVal fResume As Integer) As Integer
     Public Declare Function CancelWaitableTimer Lib "kernel32" (ByVal hTimer As Integer)
     Public Declare Function CloseHandle Lib "kernel32" (ByVal hObject As Integer) As Integer
     Public Declare Function WaitForSingleObject Lib "kernel32" (ByVal hHandle As Integer, ByVal dwMilliseconds As Integer) As Integer
@@ -2849,6 +2849,7 @@ noexif:
             lvitem.Text = Space(1)
             lvitem.SubItems.Add("Exif情報が取得できません。")
             objListView.Items.Add(lvitem)
+            objListView.EndUpdate()
 
         End Try
     End Sub
@@ -3021,6 +3022,7 @@ noexif:
             lvitem.Text = Space(1)
             lvitem.SubItems.Add("Exif情報が取得できません。")
             objListView.Items.Add(lvitem)
+            objListView.EndUpdate()
         End Try
     End Sub
 
@@ -3058,7 +3060,7 @@ noexif:
 
                     cPublicVar.SafelyFileReName(strFilePath, FileName, False)
                     ' The new path is used only if the renamed file exists afterwards; otherwise
-                    ' the original path is read. The rename is not undone here.
+                    ' the original path is read. The file gets its name back once it is read.
                     If My.Computer.FileSystem.FileExists(strExistingFilePath) = True Then
                         strFilePath = strExistingFilePath
                     Else
@@ -3069,6 +3071,9 @@ noexif:
             'Exif情報表示
             '移行確認中20070307
             JPEGExifDataShow(strFilePath, strFileName, objListView)
+            If strTmpOldFilePath <> String.Empty And strFilePath <> strTmpOldFilePath Then
+                cPublicVar.SafelyFileReName(strFilePath, IO.Path.GetFileName(strTmpOldFilePath), False)
+            End If
 
         ElseIf strExt = ".WEBP" Then
             HEICWebPExifDataShow(strFilePath, strFileName, objListView)

@@ -36,6 +36,14 @@ Public Class ExifViewerTests
         Finally
             cPublicVar.m_DegUnit = old
         End Try
+        ' A name outside Shift-JIS is read under a stand-in name, and the photo gets its own name back.
+        Dim other As String = Folder & "café.jpg"
+        IO.File.Copy(file, other)
+        Dim pane As New ListView()
+        mDrawPicture.ExifDataShow(other, "café.jpg", pane)
+        Assert.Contains(pane.Items.Cast(Of ListViewItem)(), Function(i) i.Text = "緯度")
+        Assert.True(IO.File.Exists(other))
+        Assert.False(IO.File.Exists(Folder & "photomas1.jpg"))
     End Sub
 
     ' A WebP's pane, read through Magick.NET, names exposure program 3 aperture priority.
@@ -51,6 +59,12 @@ Public Class ExifViewerTests
         Dim lv As New ListView()
         mDrawPicture.ExifDataShow(file, "e.webp", lv)
         Assert.Equal("絞り優先AE", lv.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = "露出プログラム").SubItems(1).Text)
+        ' A WebP that can't be read gives the error row, and the list repaints again (Mono's ListView
+        ' keeps BeginUpdate in its field updating and draws nothing while it is set).
+        IO.File.WriteAllText(Folder & "bad.webp", "not a picture")
+        mDrawPicture.ExifDataShow(Folder & "bad.webp", "bad.webp", lv)
+        Assert.Equal("Exif情報が取得できません。", lv.Items(0).SubItems(1).Text)
+        Assert.False(CBool(GetType(ListView).GetField("updating", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(lv)))
     End Sub
 
     ' Degrees to degree-minute-second text and back to decimal, with the hemisphere from the sign.
@@ -209,8 +223,13 @@ Public Class ExifViewerTests
     <Fact>
     Public Sub Viewer_NavigatesByButtonsMenuAndKeys()
         OpenViewer(64, 48, "a.jpg", "b.jpg", "c.jpg")
+        ' c.jpg padded to 1,500,000 bytes is 1465 KB, shown as 1.43MB.
+        Using fs As New FileStream(Folder & "c.jpg", FileMode.Open)
+            fs.SetLength(1500000)
+        End Using
         Viewer.cmdLast.PerformClick()
         Assert.EndsWith("[c.jpg]", Viewer.Text)
+        Assert.Equal("画像容量： 1.43MB", Viewer.StatusStrip1.Items(0).Text)
         Viewer.mnuBackward.PerformClick()
         Assert.EndsWith("[b.jpg]", Viewer.Text)
         Viewer.cmdFirst.PerformClick()

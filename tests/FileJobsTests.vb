@@ -25,6 +25,7 @@ Public Class FileJobsTests
     ' gets the next button of Pending.
     Private Sub Closer_Tick(sender As Object, e As EventArgs) Handles Closer.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If TypeOf f Is frmGPSResult AndAlso f.Visible Then f.Close()
             If TypeOf f Is frmPicOverWrite AndAlso f.Visible AndAlso Pending.Count > 0 Then
                 DirectCast(f.Controls.Find(Pending.Dequeue(), True)(0), Button).PerformClick()
             End If
@@ -39,6 +40,21 @@ Public Class FileJobsTests
         File.WriteAllText(Folder & name, text)
         Return Folder & name
     End Function
+
+    ' A 16 x 16 JPEG, with a GPS position (35N, 139E) when gps is True.
+    Private Sub MakePhoto(ByVal name As String, Optional ByVal gps As Boolean = False)
+        Using img As New ImageMagick.MagickImage(ImageMagick.MagickColors.Blue, 16, 16)
+            If gps Then
+                Dim exif As New ImageMagick.ExifProfile()
+                exif.SetValue(ImageMagick.ExifTag.GPSLatitudeRef, "N")
+                exif.SetValue(ImageMagick.ExifTag.GPSLatitude, {New ImageMagick.Rational(35, 1), New ImageMagick.Rational(0, 1), New ImageMagick.Rational(0, 1)})
+                exif.SetValue(ImageMagick.ExifTag.GPSLongitudeRef, "E")
+                exif.SetValue(ImageMagick.ExifTag.GPSLongitude, {New ImageMagick.Rational(139, 1), New ImageMagick.Rational(0, 1), New ImageMagick.Rational(0, 1)})
+                img.SetProfile(exif)
+            End If
+            img.Write(Folder & name, ImageMagick.MagickFormat.Jpeg)
+        End Using
+    End Sub
 
     ' M13: frmRename refuses a name that another file has, then renames to a free one.
     <Fact>
@@ -178,6 +194,31 @@ Public Class FileJobsTests
         Assert.False(File.Exists(Folder & "a.jpg"))
         Assert.Equal("b.jpg", mDrawPicture.strMyFile(1))
         Assert.Equal(1, Sky_eye.My.MyProject.Forms.frmMain.intFileKen)
+    End Sub
+
+    ' M8 after deletes: Q keeps the old storage numbers, yet the GPS search finds the tagged photo
+    ' left; once that one is deleted too, searching again finds none.
+    <Fact>
+    Public Sub GpsSearch_AfterDeletes_SelectsOnlyTheTaggedPhotosLeft()
+        MakePhoto("a.jpg", True)
+        MakePhoto("b.jpg")
+        MakePhoto("c.jpg", True)
+        Dim main = Sky_eye.My.MyProject.Forms.frmMain
+        mDrawPicture.mstrPath = Folder
+        mDrawPicture.strMyFile = {"", "a.jpg", "b.jpg", "c.jpg"}
+        mDrawPicture.PicNumStorage = {0, 0, 0, 0}
+        mDrawPicture.SelectedTotalNum = 1
+        main.m_Csh = New CShItem With {.Path = Folder}
+        SetMain("intFolderKen", 0) : SetMain("intFileKen", 3) : SetMain("intTotalKen", 3) : SetMain("FlagGPSSearchingCompleted", False)
+        SetMain("Q", New Integer() {0, 1, 2}) : SetMain("ThumbBitmap", New Integer() {0, 0, 0}) : SetMain("ThumbFileName", New String() {"a.jpg", "b.jpg", "c.jpg"})
+        Assert.True(main.ThumbnailPicDelete(main))
+        CallMain("GPS情報検索ToolStripButton1_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(1, mDrawPicture.SelectedTotalNum)
+        Assert.Equal(1, mDrawPicture.PicNumStorage(1))
+        Assert.True(main.ThumbnailPicDelete(main))
+        Assert.False(File.Exists(Folder & "c.jpg"))
+        CallMain("GPS情報検索ToolStripButton1_Click", Nothing, EventArgs.Empty)
+        Assert.Equal(0, mDrawPicture.SelectedTotalNum)
     End Sub
 
     ' M17: the tree's rename (frmMessage) renames the folder on disk; Del_Fold asks and deletes it.

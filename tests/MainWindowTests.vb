@@ -249,6 +249,30 @@ Public Class MainWindowTests
         End Try
     End Sub
 
+    ' M16: photos dropped onto the panel, one with a name the folder has (overwritten) before a new
+    ' one: the new name follows the folder's photo.
+    <Fact>
+    Public Sub DropOntoThePanelAddsTheNewNameAfterAnExistingOne()
+        Dim dropped As String = S.Dir("dropped"), dest As String = S.Dir("d")
+        Directory.CreateDirectory(dropped)
+        Directory.CreateDirectory(dest)
+        For Each name As String In {dest & "d1.jpg", dropped & "d1.jpg", dropped & "n.jpg"}
+            File.Copy(S.Dir("b") & "q1.jpg", name)
+        Next
+        S.Go(dest)
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each f As frmPicOverWrite In Application.OpenForms.OfType(Of frmPicOverWrite)().ToArray()
+                                        DirectCast(f.Controls.Find("btnOverWrite", True)(0), Button).PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        GetType(frmMain).GetMethod("DragDropPictureShow", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(S.Form, {New String() {dropped & "d1.jpg", dropped & "n.jpg"}, DragDropEffects.Copy})
+        answer.Dispose()
+        Assert.Equal(2, S.Form.intFileKen)
+        Assert.Equal({"d1.jpg", "n.jpg"}, mDrawPicture.strMyFile.Skip(1).Take(2))
+    End Sub
+
     ' M17: a folder tile's cut / copy / paste acts on the folder whose name the tile shows, with the
     ' folders made in an order other than their names' order.
     <Fact>
